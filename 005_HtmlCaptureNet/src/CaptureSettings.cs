@@ -1,0 +1,477 @@
+using System;
+using System.Drawing;
+using Syteren.HtmlCaptureNet;
+
+/// <summary>
+/// Holds the capture options with their defaults. Each setter checks its range, then logs the new
+/// value and only then stores it, so a value that fails its check is never logged or kept.
+/// </summary>
+internal sealed class CaptureSettings
+{
+	private Size mWindowSize = new Size(800, 600);
+	private string mUserAgent;
+	/// <summary>
+	/// Starts as an empty array, not null, so a body is always present even when none was set.
+	/// </summary>
+	private byte[] mPostData = new byte[]{};
+	private string mSaveFolder;
+	private CookieManager mCookies = new CookieManager();
+	private string mReferer;
+	private Proxy mProxy = new Proxy();
+	private Credential mCredential;
+	private string mLanguage;
+	private int mPageLoadWaiting = 1000;
+	private int mPageLoadTimeout = 60000;
+	private float mScrollScale = 1;
+	/// <summary>
+	/// Size.Empty is 0 by 0. SetMinSize accepts zero in either dimension, so this default passes
+	/// the same check a caller's value must pass.
+	/// </summary>
+	private Size mScreenSize = Size.Empty;
+	private bool mTraceEnabled;
+	private bool mImagesEnabled = true;
+	private bool mJavaScriptEnabled = true;
+	private bool mCookiesEnabled = true;
+	private bool mRedirectsEnabled = true;
+	private bool mPlugins = true;
+	private bool mCacheEnabled = true;
+
+	public CaptureSettings()
+	{
+	}
+
+	/// <summary>
+	/// ウィンドウサイズ（キャプチャサイズ）を取得します。
+	/// </summary>
+	/// <returns>ウィンドウサイズ</returns>
+	public Size GetViewportSize()
+	{
+		return mWindowSize;
+	}
+
+	/// <summary>
+	/// ウィンドウサイズ（キャプチャサイズ）を設定します。
+	/// </summary>
+	/// <param name="windowSize">ウィンドウサイズ</param>
+	public void SetViewportSize(Size windowSize)
+	{
+		// Width and height must each be between 1 and 10000, ends included. A size of 0 or 10001
+		// in either dimension throws before anything is logged.
+		if(windowSize.Width <= 0 || windowSize.Width > 10000)
+		{
+			throw new ArgumentOutOfRangeException(StringTable.ResolveString(-1508993228), StringTable.ResolveString(-1508986198));
+		}
+		if(windowSize.Height <= 0 || windowSize.Height > 10000)
+		{
+			throw new ArgumentOutOfRangeException(StringTable.ResolveString(-1508993224), StringTable.ResolveString(-1508986198));
+		}
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986292), new object[] { windowSize.Width, windowSize.Height });
+		mWindowSize = windowSize;
+	}
+
+	/// <summary>
+	/// ユーザーエージェントを取得します。
+	/// </summary>
+	/// <returns>ユーザーエージェント</returns>
+	public string GetUserAgent()
+	{
+		return mUserAgent;
+	}
+
+	/// <summary>
+	/// ユーザーエージェントを設定します。
+	/// </summary>
+	/// <param name="userAgent">ユーザーエージェント</param>
+	public void SetUserAgent(string userAgent)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986263), new object[] { userAgent });
+		mUserAgent = userAgent;
+	}
+
+	/// <summary>
+	/// ページ取得時に送信するデータを取得します。
+	/// </summary>
+	/// <returns>送信するデータ</returns>
+	public byte[] GetBody()
+	{
+		// Returns the stored array itself. Writing into it changes this object's body without
+		// going through SetBody and without a log entry.
+		return mPostData;
+	}
+
+	/// <summary>
+	/// ページ取得時に送信するデータを設定します。
+	/// </summary>
+	/// <param name="postData">送信するデータ</param>
+	public void SetBody(byte[] postData)
+	{
+		// The body is logged as ASCII text, so bytes above 127 appear altered in the log. The
+		// bytes that are stored are unchanged.
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986355), new object[] { System.Text.Encoding.ASCII.GetString(postData) });
+		mPostData = postData;
+	}
+
+	/// <summary>
+	/// 出力先フォルダを取得します。
+	/// </summary>
+	/// <returns>出力先フォルダ</returns>
+	public string GetSaveFolder()
+	{
+		return mSaveFolder;
+	}
+
+	/// <summary>
+	/// 出力先フォルダを設定します。
+	/// </summary>
+	/// <param name="saveFolder">出力先フォルダ</param>
+	public void SetSaveFolder(string saveFolder)
+	{
+		// Adds the suffix only when it is missing, so passing a folder that already ends with it
+		// does not double it. A null or empty folder is left as it is.
+		if(!String.IsNullOrEmpty(saveFolder) && !saveFolder.EndsWith(StringTable.ResolveString(-1508986333)))
+		{
+			saveFolder += StringTable.ResolveString(-1508986333);
+		}
+		// Only the logged text has the suffix replaced. The stored folder keeps it.
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986326), new object[] { saveFolder.Replace(StringTable.ResolveString(-1508986333), StringTable.ResolveString(-1508985906)) });
+		mSaveFolder = saveFolder;
+	}
+
+	/// <summary>
+	/// クッキー周りの設定を取得します。
+	/// </summary>
+	/// <returns>クッキー周りの設定</returns>
+	public CookieManager GetCookies()
+	{
+		return mCookies;
+	}
+
+	/// <summary>
+	/// クッキー周りの設定を設定します。
+	/// </summary>
+	/// <param name="cookies">クッキー周りの設定</param>
+	public void SetCookies(CookieManager cookies)
+	{
+		// This is the only setter that writes nothing to the log.
+		mCookies = cookies;
+	}
+
+	/// <summary>
+	/// リンク元URLを取得します。
+	/// </summary>
+	/// <returns>リンク元URL</returns>
+	public string GetReferer()
+	{
+		return mReferer;
+	}
+
+	/// <summary>
+	/// リンク元URLを設定します。
+	/// </summary>
+	/// <param name="referer">リンク元URL</param>
+	public void SetReferer(string referer)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508985869), new object[] { referer });
+		mReferer = referer;
+	}
+
+	/// <summary>
+	/// プロキシ設定を取得します。
+	/// </summary>
+	/// <returns>プロキシ設定</returns>
+	public Proxy GetProxy()
+	{
+		return mProxy;
+	}
+
+	/// <summary>
+	/// プロキシ設定を設定します。
+	/// </summary>
+	/// <param name="proxy">プロキシ設定</param>
+	public void SetProxy(Proxy proxy)
+	{
+		// An empty proxy is logged with a fixed message instead of its host and port.
+		string message;
+		if(!proxy.IsEmpty)
+		{
+			message = String.Format(StringTable.ResolveString(-1508985968), proxy.HostName, proxy.Port);
+		}
+		else
+		{
+			message = StringTable.ResolveString(-1508985922);
+		}
+		TraceLogger.LogInfo(message, new object[0]);
+		mProxy = proxy;
+	}
+
+	/// <summary>
+	/// 認証情報を取得します。
+	/// </summary>
+	/// <returns>認証情報</returns>
+	public Credential GetCredentials()
+	{
+		return mCredential;
+	}
+
+	/// <summary>
+	/// 認証情報を設定します。
+	/// </summary>
+	/// <param name="credential">認証情報</param>
+	public void SetCredentials(Credential credential)
+	{
+		// Logs only whether a credential is present, never its contents.
+		TraceLogger.LogInfo(credential.IsEmpty ? StringTable.ResolveString(-1508986047) : StringTable.ResolveString(-1508985941), new object[0]);
+		mCredential = credential;
+	}
+
+	/// <summary>
+	/// 言語を取得します。
+	/// </summary>
+	/// <returns>言語</returns>
+	public string GetLanguage()
+	{
+		return mLanguage;
+	}
+
+	/// <summary>
+	/// 言語を設定します。
+	/// </summary>
+	/// <param name="language">言語</param>
+	public void SetLanguage(string language)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508985991), new object[] { language });
+		mLanguage = language;
+	}
+
+	/// <summary>
+	/// ページ取得直後の待ち時間を取得します。
+	/// </summary>
+	/// <returns>ページ取得後の待ち時間</returns>
+	public int GetDelayMilliseconds()
+	{
+		return mPageLoadWaiting;
+	}
+
+	/// <summary>
+	/// ページ取得直後の待ち時間を設定します。
+	/// </summary>
+	/// <param name="pageLoadWaiting">ページ取得直後の待ち時間</param>
+	public void SetDelayMilliseconds(int pageLoadWaiting)
+	{
+		// Accepts 0 to 1000000 milliseconds, ends included. Zero means there is no wait after the
+		// page is fetched.
+		if(pageLoadWaiting < 0 || pageLoadWaiting > 1000000)
+		{
+			throw new ArgumentOutOfRangeException(StringTable.ResolveString(-1508986536), StringTable.ResolveString(-1508986086));
+		}
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986056), new object[] { pageLoadWaiting });
+		mPageLoadWaiting = pageLoadWaiting;
+	}
+
+	/// <summary>
+	/// ページ読み込みタイムアウトを取得します。
+	/// </summary>
+	/// <returns>読み込みタイムアウト時間</returns>
+	public int GetTimeoutMilliseconds()
+	{
+		return mPageLoadTimeout;
+	}
+
+	/// <summary>
+	/// ページ読み込みタイムアウトを設定します。
+	/// </summary>
+	/// <param name="pageLoadTimeout">読み込みタイムアウト時間</param>
+	public void SetTimeoutMilliseconds(int pageLoadTimeout)
+	{
+		// Only negative values are rejected. Zero passes, and there is no upper bound.
+		if(pageLoadTimeout < 0)
+		{
+			throw new ArgumentException(StringTable.ResolveString(-1508987687));
+		}
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987674), new object[] { pageLoadTimeout });
+		mPageLoadTimeout = pageLoadTimeout;
+	}
+
+	/// <summary>
+	/// 表示倍率を取得します。
+	/// </summary>
+	/// <returns>表示倍率</returns>
+	public float GetZoomFactor()
+	{
+		return mScrollScale;
+	}
+
+	/// <summary>
+	/// 表示倍率を設定します。
+	/// </summary>
+	/// <param name="scrollScale">表示倍率</param>
+	public void SetZoomFactor(float scrollScale)
+	{
+		// Accepts factors from 0.01 to 100, ends included. For example, 0.005 throws and 1.5 is
+		// stored.
+		if(scrollScale < 0.01f || scrollScale > 100)
+		{
+			throw new ArgumentException(StringTable.ResolveString(-1508987771));
+		}
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987823), new object[] { scrollScale });
+		mScrollScale = scrollScale;
+	}
+
+	/// <summary>
+	/// 最小サイズを取得します。
+	/// </summary>
+	/// <returns>最小サイズ</returns>
+	public Size GetMinSize()
+	{
+		return mScreenSize;
+	}
+
+	/// <summary>
+	/// 最小サイズを設定します。
+	/// </summary>
+	/// <param name="screenSize">最小サイズ</param>
+	public void SetMinSize(Size screenSize)
+	{
+		// Each dimension must be zero or more. Zero in a dimension is allowed, as the default
+		// shows.
+		if(screenSize.Width < 0 || screenSize.Height < 0)
+		{
+			throw new ArgumentException(StringTable.ResolveString(-1508987791));
+		}
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987873), new object[] { screenSize.Width, screenSize.Height });
+		mScreenSize = screenSize;
+	}
+
+	/// <summary>
+	/// トレースを出力するか取得します。
+	/// </summary>
+	/// <returns>トレースを出力するか</returns>
+	public bool GetTraceEnabled()
+	{
+		return mTraceEnabled;
+	}
+
+	/// <summary>
+	/// トレースを出力するか設定します。
+	/// </summary>
+	/// <param name="traceEnabled">トレースを出力するか</param>
+	public void SetTraceEnabled(bool traceEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987868), new object[] { traceEnabled });
+		mTraceEnabled = traceEnabled;
+	}
+
+	/// <summary>
+	/// 画像を読み込むか取得します。
+	/// </summary>
+	/// <returns>画像を読み込むか</returns>
+	public bool GetImagesEnabled()
+	{
+		return mImagesEnabled;
+	}
+
+	/// <summary>
+	/// 画像を読み込むか設定します。
+	/// </summary>
+	/// <param name="imagesEnabled">画像を読み込むか</param>
+	public void SetImagesEnabled(bool imagesEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987451), new object[] { imagesEnabled });
+		mImagesEnabled = imagesEnabled;
+	}
+
+	/// <summary>
+	/// スクリプトが実行されるか取得します。
+	/// </summary>
+	/// <returns>スクリプトを実行するか</returns>
+	public bool GetScriptsEnabled()
+	{
+		return mJavaScriptEnabled;
+	}
+
+	/// <summary>
+	/// スクリプトが実行されるか設定します。
+	/// </summary>
+	/// <param name="javaScriptEnabled">スクリプトを実行するか</param>
+	public void SetScriptsEnabled(bool javaScriptEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987423), new object[] { javaScriptEnabled });
+		mJavaScriptEnabled = javaScriptEnabled;
+	}
+
+	/// <summary>
+	/// クッキーを利用するか取得します。
+	/// </summary>
+	/// <returns>クッキーを利用するか</returns>
+	public bool GetCookiesEnabled()
+	{
+		return mCookiesEnabled;
+	}
+
+	/// <summary>
+	/// クッキーを利用するか設定します。
+	/// </summary>
+	/// <param name="cookiesEnabled">クッキーを利用するか</param>
+	public void SetCookiesEnabled(bool cookiesEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987520), new object[] { cookiesEnabled });
+		mCookiesEnabled = cookiesEnabled;
+	}
+
+	/// <summary>
+	/// リダイレクトに従うか取得します。
+	/// </summary>
+	/// <returns>リダイレクトに従うか</returns>
+	public bool GetRedirectsEnabled()
+	{
+		return mRedirectsEnabled;
+	}
+
+	/// <summary>
+	/// リダイレクトに従うか設定します。
+	/// </summary>
+	/// <param name="redirectsEnabled">リダイレクトに従うか</param>
+	public void SetRedirectsEnabled(bool redirectsEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987486), new object[] { redirectsEnabled });
+		mRedirectsEnabled = redirectsEnabled;
+	}
+
+	/// <summary>
+	/// プラグインを利用するか取得します。
+	/// </summary>
+	/// <returns>プラグインを利用するか</returns>
+	public bool GetPluginsEnabled()
+	{
+		return mPlugins;
+	}
+
+	/// <summary>
+	/// プラグインを利用するか設定します。
+	/// </summary>
+	/// <param name="plugins">プラグインを利用するか</param>
+	public void SetPluginsEnabled(bool plugins)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987569), new object[] { plugins });
+		mPlugins = plugins;
+	}
+
+	/// <summary>
+	/// キャッシュを利用するか取得します。
+	/// </summary>
+	/// <returns>キャッシュを利用するか</returns>
+	public bool GetCacheEnabled()
+	{
+		return mCacheEnabled;
+	}
+
+	/// <summary>
+	/// キャッシュを利用するか設定します。
+	/// </summary>
+	/// <param name="cacheEnabled">キャッシュを利用するか</param>
+	public void SetCacheEnabled(bool cacheEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987543), new object[] { cacheEnabled });
+		mCacheEnabled = cacheEnabled;
+	}
+}

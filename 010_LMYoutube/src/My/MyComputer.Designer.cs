@@ -1,0 +1,8 @@
+using Microsoft.VisualBasic.Devices;
+
+namespace LMYoutube.My
+{
+    internal class MyComputer : Computer
+    {
+    }
+}

@@ -1,0 +1,56 @@
+Partial Class TabLMSimpleForm
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents EditRadioChoiceAdd As System.Windows.Forms.Button
+    Friend WithEvents EditRadioNewChoice As System.Windows.Forms.TextBox
+    Friend WithEvents EditRadioChoices As System.Windows.Forms.ListBox
+    Friend WithEvents EditRadioDefaultChoice As System.Windows.Forms.ComboBox
+    Friend WithEvents EditRadioCaption As System.Windows.Forms.TextBox
+    Friend WithEvents EditCheckboxDefaultChoiceLabel As System.Windows.Forms.Label
+    Friend WithEvents EditCheckboxNewChoiceLabel As System.Windows.Forms.Label
+    Friend WithEvents EditCheckboxChoicesLabel As System.Windows.Forms.Label
+    Friend WithEvents EditCheckboxCaptionLabel As System.Windows.Forms.Label
+    Friend WithEvents EditCheckboxDeleteButton As System.Windows.Forms.Button
+    Friend WithEvents EditCheckboxDownButton As System.Windows.Forms.Button
+    Friend WithEvents EditCheckboxUpButton As System.Windows.Forms.Button
+    Friend WithEvents EditCheckboxChoiceAdd As System.Windows.Forms.Button
+    Friend WithEvents EditCheckboxNewChoice As System.Windows.Forms.TextBox
+    Friend WithEvents EditCheckboxChoices As System.Windows.Forms.ListBox
+    Friend WithEvents EditCheckboxDefaultChoice As System.Windows.Forms.ComboBox
+    Friend WithEvents EditCheckboxCaption As System.Windows.Forms.TextBox
+    Friend WithEvents FormColorCombo As LanneTec.UCLibColorCombo
+    Friend WithEvents EditTextValidation As System.Windows.Forms.ComboBox
+    Friend WithEvents EditTextValidationLabel As System.Windows.Forms.Label
+    Friend WithEvents ConfigureFormButton As System.Windows.Forms.Button
+    Friend WithEvents PanelSubmitButtonEdit As System.Windows.Forms.Panel
+    Friend WithEvents submitButtonText As System.Windows.Forms.TextBox
+    Friend WithEvents submitButtonLabel As System.Windows.Forms.Label
+    Friend WithEvents BackgroundColorCombo As LanneTec.UCLibColorCombo
+    Friend WithEvents PanelDateEdit As System.Windows.Forms.Panel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents EditDateDefaultValue As System.Windows.Forms.TextBox
+    Friend WithEvents EditDateCaption As System.Windows.Forms.TextBox
+    Friend WithEvents TextFontButton As System.Windows.Forms.Button
+    Friend WithEvents SubmitFontButton As System.Windows.Forms.Button
+    Friend WithEvents TextFontLabel As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents PanelFileUploadEdit As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents EditFileCaption As System.Windows.Forms.TextBox
+    Friend WithEvents PanelAgreeboxRGPDEdit As System.Windows.Forms.Panel
+    Friend WithEvents agreeboxRGPDText As System.Windows.Forms.TextBox
+    Friend WithEvents agreeboxRGPDLabel As System.Windows.Forms.Label
+    Friend WithEvents agreeboxRGPDPrivacyPolicyLinkBtn As System.Windows.Forms.Button
+    Friend WithEvents agreeboxRGPDPrivacyPolicyLinkText As System.Windows.Forms.TextBox
+    Friend WithEvents agreeboxRGPDPrivacyPolicyLinkLabel As System.Windows.Forms.Label
+    Friend WithEvents agreeboxRGPDPrivacyPolicyTitleText As System.Windows.Forms.TextBox
+    Friend WithEvents agreeboxRGPDPrivacyPolicyTitleLabel As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents PrivacyPolicyButtonLabel As System.Windows.Forms.Label
+    Friend WithEvents PrivacyPolicyButton As System.Windows.Forms.Button
+    Friend WithEvents agreeboxRGPDPrivacyPolicyLabel As System.Windows.Forms.Label
+End Class
