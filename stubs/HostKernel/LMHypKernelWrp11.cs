@@ -1,0 +1,210 @@
+// Stand-in for the host's kernel COM wrapper (LMHypKernelWrp11): one page held in memory, its
+// objects, palette, paths and application data, and the page file and export that the host
+// program writes. Only the members that the parts call.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Text;
+using KernelManageObject;
+
+namespace LMHypKernelWrp11
+{
+    public interface ILMKernel
+    {
+        string GetEditFont();
+        string GetEditFontRef();
+        float GetEditFontSizeRef();
+        void GetOpenFileInitialDirectory(string key, ref string directory);
+        void SetOpenFileInitialDirectory(string key, string filename);
+    }
+
+    public class CLMKernel : ILMKernel
+    {
+        /// <summary>Creates the plug-in for a dllname; the host program registers its page objects here.</summary>
+        public static Func<string, CLMManageObject> ObjectFactory = dll => null;
+
+        public readonly List<CLMObject> Objects = new List<CLMObject>();
+        private readonly Dictionary<string, string> m_appData = new Dictionary<string, string>();
+
+        /// <summary>The project folder, ending with a separator.</summary>
+        public string ScnPath { get; set; } = "";
+        /// <summary>The page file (.pag) of the page being edited.</summary>
+        public string PageFilename { get; set; } = "";
+        /// <summary>The folder the page is exported to, ending with a separator.</summary>
+        public string WebPath { get; set; } = "";
+
+        public CLMKernel LMKernel => this;
+
+        public string GetEditFont() => "Arial";
+        public string GetEditFontRef() => "Arial";
+        public float GetEditFontSizeRef() => 8.25f;
+
+        public void GetOpenFileInitialDirectory(string key, ref string directory)
+        {
+            if (m_appData.TryGetValue("OpenFile_" + key, out string d)) directory = d;
+        }
+
+        public void SetOpenFileInitialDirectory(string key, string filename)
+        {
+            m_appData["OpenFile_" + key] = Path.GetDirectoryName(filename);
+        }
+
+        /// <summary>Places a new object of the given plug-in on the page, with its default size.</summary>
+        public CLMObject AddObject(string dllname, CLMManageObject manage, int x = 10, int y = 10)
+        {
+            int n = 1;
+            string prefix = Path.GetFileNameWithoutExtension(dllname);
+            while (Objects.Any(o => o.objectname == prefix + n)) n++;
+            var obj = new CLMObject(this, dllname, prefix + n) { x = x, y = y, ManageObject = manage };
+            manage.Init(obj);
+            int w = 100, h = 100;
+            manage.GetDefaultWH(ref w, ref h);
+            obj.w = w;
+            obj.h = h;
+            Objects.Add(obj);
+            return obj;
+        }
+
+        /// <summary>
+        /// Page file: a header, then for each object its dllname, name, geometry, the count of the
+        /// records that follow, the object's page marker tag and the records its Save wrote.
+        /// </summary>
+        public void SavePage(string path)
+        {
+            var fio = KernFileIO.KernFileIO.Create(path);
+            fio.WriteString("PAGE 1");
+            fio.WriteString(Objects.Count.ToString());
+            foreach (var obj in Objects)
+            {
+                obj.ManageObject.PreSave();
+                var records = new StringBuilder();
+                var objFio = KernFileIO.KernFileIO.ToRecords(records);
+                objFio.WriteString(obj.ManageObject.SetPageMarkerTag());
+                obj.ManageObject.Save(objFio);
+                objFio.Close();
+                string[] lines = records.ToString().Split('\n');
+                fio.WriteString(obj.dllname);
+                fio.WriteString(obj.objectname);
+                fio.WriteString(obj.x + " " + obj.y + " " + obj.w + " " + obj.h);
+                fio.WriteString((lines.Length - 1).ToString());
+                for (int i = 0; i < lines.Length - 1; i++) fio.WriteRecordLine(lines[i]);
+            }
+            fio.Close();
+            PageFilename = path;
+        }
+
+        /// <summary>Reads a page file back; an object whose Load fails is left out and named in the result.</summary>
+        public List<string> LoadPage(string path)
+        {
+            var failed = new List<string>();
+            var fio = KernFileIO.KernFileIO.Open(path);
+            try
+            {
+                string s = null;
+                fio.LoadStringW(ref s);
+                if (s != "PAGE 1") throw new InvalidDataException("not a page file: " + path);
+                Objects.Clear();
+                fio.LoadStringW(ref s);
+                int count = int.Parse(s);
+                for (int i = 0; i < count; i++)
+                {
+                    string dll = null, name = null, geom = null, nrec = null;
+                    fio.LoadStringW(ref dll);
+                    fio.LoadStringW(ref name);
+                    fio.LoadStringW(ref geom);
+                    fio.LoadStringW(ref nrec);
+                    var records = new StringBuilder();
+                    for (int r = int.Parse(nrec); r > 0; r--) records.Append(fio.ReadRecordLine()).Append('\n');
+                    var g = geom.Split(' ').Select(int.Parse).ToArray();
+                    var manage = ObjectFactory(dll);
+                    if (manage == null) { failed.Add(name); continue; }
+                    var obj = new CLMObject(this, dll, name) { x = g[0], y = g[1], w = g[2], h = g[3], ManageObject = manage };
+                    manage.Init(obj);
+                    var objFio = KernFileIO.KernFileIO.FromRecords(records.ToString());
+                    string tag = null;
+                    objFio.LoadStringW(ref tag);
+                    if (tag != manage.SetPageMarkerTag() || !manage.Load(objFio)) { failed.Add(name); continue; }
+                    Objects.Add(obj);
+                }
+            }
+            finally
+            {
+                fio.Close();
+            }
+            PageFilename = path;
+            return failed;
+        }
+
+        public void GetCurrentHTMLName(out string path)
+        {
+            path = WebPath + Path.GetFileNameWithoutExtension(PageFilename == "" ? "index" : PageFilename) + ".html";
+        }
+
+        /// <summary>
+        /// Writes the page's html file into WebPath: the CSS, the layout and the scripts that
+        /// each object's export methods produce, in page order.
+        /// </summary>
+        public string ExportPage()
+        {
+            Directory.CreateDirectory(WebPath);
+            GetCurrentHTMLName(out string htmlName);
+            var css = new StringBuilder();
+            var body = new StringBuilder();
+            var pre = new StringBuilder();
+            var next = new StringBuilder();
+            var script = new StringBuilder();
+            var js = new StringBuilder();
+            var cssFio = KernFileIO.KernFileIO.ToText(css);
+            var bodyFio = KernFileIO.KernFileIO.ToText(body);
+            var preFio = KernFileIO.KernFileIO.ToText(pre);
+            var nextFio = KernFileIO.KernFileIO.ToText(next);
+            var scriptFio = KernFileIO.KernFileIO.ToText(script);
+            var jsFio = KernFileIO.KernFileIO.ToText(js);
+            int zindex = 1;
+            foreach (var obj in Objects)
+            {
+                var m = obj.ManageObject;
+                string id = obj.objectname;
+                string cssObj = "#" + id + " {position:absolute;left:" + obj.x + "px;top:" + obj.y + "px;width:" + obj.w + "px;height:" + obj.h + "px;z-index:" + zindex + ";}";
+                m.ExportCSSObject(cssFio, cssObj, "", id, zindex, true, obj.x, obj.y, obj.w, obj.h);
+                int tab = 1;
+                m.ExportHTMLLayoutObjectPre(bodyFio, "", "", obj.objectname, id, ref tab);
+                m.ExportToDHTML(scriptFio, id, "'" + id + "'");
+                m.ExportDHTMLOtherScriptPre(preFio, zindex, jsFio);
+                m.ExportDHTMLOtherScriptNext(nextFio, zindex, jsFio);
+                zindex++;
+            }
+            string html = "<!DOCTYPE html>\n<html>\n<head>\n<meta charset=\"utf-8\">\n<title>" + Path.GetFileNameWithoutExtension(htmlName) + "</title>\n"
+                + "<style>\n" + css + "</style>\n" + pre + "</head>\n<body>\n" + body
+                + "<script>\nvar LMObjects = []; var objindex = 0;\nfunction LMDiv(id) { return document.getElementById(id); }\n" + script + "</script>\n"
+                + next + "</body>\n</html>\n";
+            File.WriteAllText(htmlName, html);
+            if (js.Length > 0) File.WriteAllText(Path.ChangeExtension(htmlName, ".js"), js.ToString());
+            return htmlName;
+        }
+    }
+
+    /// <summary>One object placed on the page: its name, plug-in, geometry and the plug-in instance.</summary>
+    public class CLMObject
+    {
+        private readonly CLMKernel m_kernel;
+
+        public CLMObject(CLMKernel kernel, string dllname, string objectname)
+        {
+            m_kernel = kernel;
+            this.dllname = dllname;
+            this.objectname = objectname;
+        }
+
+        public string dllname { get; set; }
+        public string objectname { get; set; }
+        public int x { get; set; }
+        public int y { get; set; }
+        public int w { get; set; }
+        public int h { get; set; }
+        public CLMManageObject ManageObject { get; set; }
+
+        public void GetKernel(out object kernel) => kernel = m_kernel;
+    }
+}
