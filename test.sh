@@ -11,7 +11,9 @@ mapfile -t dlls < <(ls -1 */tests/bin/Debug/*.Tests.dll stubs/*/tests/bin/Debug/
 log=$(mktemp)
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "${dlls[@]}" -parallel none -noshadow 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
-awk '/Total: [0-9]+, Errors/ && !/GRAND/ { gsub(",",""); t+=$3; e+=$5; f+=$7; s+=$9 }
-     END { printf "%d passed, %d failed, %d skipped\n", t-e-f-s, f+e, s }' "$log"
+awk '/Total: *[0-9]+, Errors/ {
+       for (k = 1; k <= NF; k++) { v = $(k + 1); gsub(",", "", v)
+         if ($k == "Total:") t += v; if ($k == "Errors:") e += v; if ($k == "Failed:") f += v; if ($k == "Skipped:") s += v } }
+     END { printf "%d passed, %d failed, %d skipped\n", t - e - f - s, f + e, s }' "$log"
 rm -f "$log"
 exit $rc

@@ -1,0 +1,142 @@
+// The editor window: the page drawn with each object's Draw, the Insert menu, the selected
+// object's tab and property grid, and File Open/Save/Export and Edit Copy/Paste.
+using System;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using LMHypKernelWrp11;
+
+namespace Host
+{
+    public class EditorForm : Form
+    {
+        private readonly CLMKernel m_kernel;
+        private readonly Panel m_page = new DoubleBufferedPanel { Dock = DockStyle.Fill, BackColor = Color.White, AutoScroll = true };
+        private readonly TabControl m_tabs = new TabControl { Dock = DockStyle.Fill };
+        private readonly TabPage m_objectTab = new TabPage("Object");
+        private readonly PropertyGrid m_grid = new PropertyGrid { Dock = DockStyle.Bottom, Height = 260 };
+        private CLMObject m_selected;
+        private CLMObject m_copied;
+
+        public EditorForm(CLMKernel kernel)
+        {
+            m_kernel = kernel;
+            Text = "Page editor - " + kernel.PageFilename;
+            Size = new Size(1200, 800);
+
+            var menu = new MenuStrip();
+            var file = new ToolStripMenuItem("&File");
+            file.DropDownItems.Add("&Open...", null, (s, e) => OpenPage());
+            file.DropDownItems.Add("&Save", null, (s, e) => Run(() => m_kernel.SavePage(m_kernel.PageFilename)));
+            file.DropDownItems.Add("Save &As...", null, (s, e) => SavePageAs());
+            file.DropDownItems.Add("&Export...", null, (s, e) => ExportPage());
+            file.DropDownItems.Add("E&xit", null, (s, e) => Close());
+            var edit = new ToolStripMenuItem("&Edit");
+            edit.DropDownItems.Add("&Copy", null, (s, e) => m_copied = m_selected);
+            edit.DropDownItems.Add("&Paste", null, (s, e) => Paste());
+            var insert = new ToolStripMenuItem("&Insert");
+            foreach (var entry in PageObjects.All)
+                insert.DropDownItems.Add(entry.Name, null, (s, e) => Run(() => Select(Program.Insert(m_kernel, entry.DllName))));
+            if (PageObjects.All.Count == 0)
+                insert.DropDownItems.Add(new ToolStripMenuItem("(no page objects)") { Enabled = false });
+            menu.Items.AddRange(new ToolStripItem[] { file, edit, insert });
+
+            m_tabs.TabPages.Add(m_objectTab);
+            var side = new Panel { Dock = DockStyle.Right, Width = 420 };
+            side.Controls.Add(m_tabs);
+            side.Controls.Add(m_grid);
+            Controls.Add(m_page);
+            Controls.Add(side);
+            Controls.Add(menu);
+            MainMenuStrip = menu;
+
+            m_page.Paint += PaintPage;
+            m_page.MouseDown += (s, e) => Select(m_kernel.Objects.LastOrDefault(o => new Rectangle(o.x, o.y, o.w, o.h).Contains(e.Location)));
+        }
+
+        private void PaintPage(object sender, PaintEventArgs e)
+        {
+            foreach (var obj in m_kernel.Objects)
+            {
+                obj.ManageObject.Draw(e.Graphics, obj.x, obj.y, obj.w, obj.h);
+                if (obj == m_selected)
+                    e.Graphics.DrawRectangle(Pens.DodgerBlue, obj.x - 1, obj.y - 1, obj.w + 1, obj.h + 1);
+            }
+        }
+
+        /// <summary>Shows the object's own tab and its property class.</summary>
+        private void Select(CLMObject obj)
+        {
+            m_selected = obj;
+            m_objectTab.Controls.Clear();
+            m_grid.SelectedObject = null;
+            if (obj != null)
+            {
+                obj.ManageObject.ShowTabElement(m_objectTab);
+                m_grid.SelectedObject = obj.ManageObject.GetPropertyClass();
+            }
+            m_page.Invalidate();
+        }
+
+        private void Paste()
+        {
+            if (m_copied == null) return;
+            Run(() =>
+            {
+                var copy = Program.Insert(m_kernel, m_copied.dllname);
+                copy.ManageObject.CopyFrom(m_copied.ManageObject);
+                copy.x = m_copied.x + 10;
+                copy.y = m_copied.y + 10;
+                copy.w = m_copied.w;
+                copy.h = m_copied.h;
+                Select(copy);
+            });
+        }
+
+        private void OpenPage()
+        {
+            using (var dlg = new OpenFileDialog { Filter = "Pages|*.pag" })
+            {
+                if (dlg.ShowDialog(this) != DialogResult.OK) return;
+                Run(() =>
+                {
+                    var failed = m_kernel.LoadPage(dlg.FileName);
+                    if (failed.Count > 0) MessageBox.Show(this, "Not loaded: " + string.Join(", ", failed));
+                    Text = "Page editor - " + m_kernel.PageFilename;
+                    Select(null);
+                });
+            }
+        }
+
+        private void SavePageAs()
+        {
+            using (var dlg = new SaveFileDialog { Filter = "Pages|*.pag", FileName = m_kernel.PageFilename })
+            {
+                if (dlg.ShowDialog(this) != DialogResult.OK) return;
+                Run(() => m_kernel.SavePage(dlg.FileName));
+                Text = "Page editor - " + m_kernel.PageFilename;
+            }
+        }
+
+        private void ExportPage()
+        {
+            using (var dlg = new FolderBrowserDialog())
+            {
+                if (dlg.ShowDialog(this) != DialogResult.OK) return;
+                m_kernel.WebPath = dlg.SelectedPath.TrimEnd('/', '\\') + System.IO.Path.DirectorySeparatorChar;
+                Run(() => MessageBox.Show(this, "Exported " + m_kernel.ExportPage()));
+            }
+        }
+
+        private void Run(Action action)
+        {
+            try { action(); }
+            catch (Exception ex) { MessageBox.Show(this, ex.Message, Text); }
+        }
+
+        private class DoubleBufferedPanel : Panel
+        {
+            public DoubleBufferedPanel() { DoubleBuffered = true; }
+        }
+    }
+}
