@@ -79,7 +79,7 @@ Public Class FormFLVConverter
             ' get the length of the source video
             Try
                 ' len stays 0 if this throws, and the timer then shows no progress.
-                len = enc.GetVideoTimeLength(value)
+                len = If(value.Length > 0, enc.GetVideoTimeLength(value), 0)
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
