@@ -11,6 +11,8 @@ namespace SolviZa
         LargeImages,
         SmallImages,
         DontDisplayImages,
+        /// <summary>Older name of LargeImages: large images on headers and on the Outlook icon bar buttons.</summary>
+        LargeImagesOnActiveGroupButtons = LargeImages,
     }
 
     /// <summary>
@@ -45,6 +47,10 @@ namespace SolviZa
         Normal,
         Accordion,
         Outlook,
+        /// <summary>Older name of Normal, where groups expand on their own and the whole bar scrolls.</summary>
+        Windows = Normal,
+        /// <summary>Older name of Normal, where the bar and its groups scroll as one.</summary>
+        SynchronizedScrollingMode = Normal,
     }
 
     /// <summary>
@@ -55,6 +61,8 @@ namespace SolviZa
         Auto,
         UsePreferredSize,
         UseSize,
+        /// <summary>Older name of Auto, which keeps a content control's own height unless it is an items container.</summary>
+        PreserveTheLastContentControlHeight = Auto,
     }
 
     /// <summary>

@@ -2346,7 +2346,7 @@ namespace SolviZa
 				// this single field.
 				foreach( NavigationBarGroup group in groups )
 				{
-					group.ThisInvokesExpandedChanged();
+					group.OnExpandedChanged();
 				}
 
 				if( this.expandedGroup != null )

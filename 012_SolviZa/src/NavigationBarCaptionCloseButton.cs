@@ -22,7 +22,7 @@ namespace SolviZa
 			if (!Enabled || e.Button != MouseButtons.Left)
 				return;
 
-		    GroupedNavigationBar.OnCloseButtonClicked();
+		    GroupedNavigationBar.InvokeOnCloseButtonClick();
 		}
         #endregion
 

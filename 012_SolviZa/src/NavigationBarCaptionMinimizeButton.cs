@@ -23,9 +23,9 @@ namespace SolviZa
 
 			// When minimized it asks the bar to expand; otherwise it asks the bar to collapse.
 			if (GroupedNavigationBar.Minimized)
-				GroupedNavigationBar.OnExpandButtonClicked();
+				GroupedNavigationBar.InvokeOnRestoreButtonClick();
 			else
-				GroupedNavigationBar.OnCollapseButtonClicked();
+				GroupedNavigationBar.InvokeOnMinimizeButtonClick();
 		}
         #endregion
 

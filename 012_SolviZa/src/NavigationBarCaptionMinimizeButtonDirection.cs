@@ -9,5 +9,7 @@ namespace SolviZa
     {
         Left,
         Right,
+        /// <summary>Older name of Left, the default.</summary>
+        Up = Left,
     }
 }

@@ -289,8 +289,8 @@ namespace SolviZa
         }
 
         /// <summary>
-        /// Used only in Windows mode. In Outlook mode the expanded state is derived from the bar's
-        /// ExpandedGroup.
+        /// Used only in Windows mode. In Accordion and Outlook modes the expanded state is derived
+        /// from the bar's ExpandedGroup.
         /// </summary>
         private bool _expanded = true;
 
@@ -332,8 +332,8 @@ namespace SolviZa
                 if (GroupedNavigationBar == null)
                     return true;
 
-                // In Outlook mode at most one group is expanded: the one the bar points to.
-                if (GroupedNavigationBar.BehaviorMode == GroupedNavigationBarBehaviorMode.Outlook)
+                // In Accordion and Outlook modes at most one group is expanded: the one the bar points to.
+                if (GroupedNavigationBar.BehaviorMode != GroupedNavigationBarBehaviorMode.Windows)
                     return GroupedNavigationBar.ExpandedGroup == this;
 
                 return _expanded;
@@ -343,9 +343,9 @@ namespace SolviZa
                 if (GroupedNavigationBar == null)
                     return;
 
-                if (GroupedNavigationBar.BehaviorMode == GroupedNavigationBarBehaviorMode.Outlook)
+                if (GroupedNavigationBar.BehaviorMode != GroupedNavigationBarBehaviorMode.Windows)
                 {
-                    // In Outlook mode, collapsing any group clears ExpandedGroup, even when this
+                    // In Accordion and Outlook modes, collapsing any group clears ExpandedGroup, even when this
                     // group was not the expanded one. AllowExpandOrCollapse is not checked here.
                     if (value)
                         GroupedNavigationBar.ExpandedGroup = this;

@@ -665,11 +665,11 @@ namespace SolviZa
         /// Item selection changes are forwarded to the bar first, then raised to this container's
         /// subscribers.
         /// </summary>
-        internal void ReflectItemSelectionChanged(NavigationBarItem item)
+        internal void InvokeItemSelectionChanged(NavigationBarItem item)
         {
             if (GroupedNavigationBar != null)
             {
-                GroupedNavigationBar.ReflectItemSelectionChanged(item);
+                GroupedNavigationBar.InvokeOnSelectedItemChanged(item);
             }
 
             if (evItemSelectionChanged != null)

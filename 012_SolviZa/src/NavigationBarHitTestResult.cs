@@ -18,7 +18,7 @@ namespace SolviZa
         /// <summary>
         /// Represents the container in which hit test was performed.
         /// </summary>
-        public readonly Control Control;
+        public readonly System.Windows.Forms.Control Control;
 
         #endregion
 
@@ -34,7 +34,7 @@ namespace SolviZa
         /// <param name="type">The result type of hit test.</param>
         /// <param name="control">The container in which hit test was performed</param>
         /// <param name="target">The object on which hit was performed.</param>
-        public NavigationBarHitTestResult(NavigationBarHitTestResultType type, Control control, object target)
+        public NavigationBarHitTestResult(NavigationBarHitTestResultType type, System.Windows.Forms.Control control, object target)
         {
             // Type and Control are fixed at construction, while Target stays writable after the
             // result is created.

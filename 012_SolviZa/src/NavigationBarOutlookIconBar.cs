@@ -236,7 +236,7 @@ namespace SolviZa {
         /// Large images are used only in large-on-active mode and only when small-only is off.
         /// </summary>
         public bool UseLargeGroupHeaderImage {
-            get { return GroupedNavigationBar.GroupHeaderImageMode == NavigationBarGroupHeaderImageMode.LargeImagesOnActiveGroupButtons 
+            get { return GroupedNavigationBar.GroupHeaderImageMode == GroupedNavigationBarGroupHeaderImageMode.LargeImagesOnActiveGroupButtons 
                 && !GroupedNavigationBar.DisplayOnlySmallImagesInOutlookIconBar; }
         }
     }

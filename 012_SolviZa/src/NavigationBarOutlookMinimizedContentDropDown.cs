@@ -49,7 +49,7 @@ namespace SolviZa {
         /// Assumes ExpandedGroup is not null while minimized.
         /// </summary>
         void popup_DropDown_VisibleChanged() {
-            Control control = GroupedNavigationBar.ExpandedGroup.ContentControl;
+            System.Windows.Forms.Control control = GroupedNavigationBar.ExpandedGroup.ContentControl;
             if (control != null) {
                 GroupedNavigationBar.Controls.Remove(control);
                 popupChildControl.ContentControl = control;
@@ -57,7 +57,7 @@ namespace SolviZa {
         }
 
         void groupedNavigationBar_MinimizedChanged() {
-            Control control = popupChildControl.ContentControl;
+            System.Windows.Forms.Control control = popupChildControl.ContentControl;
             if (control != null) {
                 popupChildControl.ContentControl = null;
                 GroupedNavigationBar.Controls.Add(control);

@@ -10,7 +10,7 @@ namespace SolviZa {
         public readonly NavigationBarOutlookMinimizedContentDropDown DropDown;
         public readonly NavigationBarOutlookMinimizedContentPopup Popup;
         NavigationBarOutlookMinimizedContentPopupHResizer hResizer;
-        Control contentControl;
+        System.Windows.Forms.Control contentControl;
 
         public NavigationBarOutlookMinimizedContentPopupChildControl(NavigationBarOutlookMinimizedContentDropDown dropDown, NavigationBarOutlookMinimizedContentPopup popup) {
             DropDown = dropDown;
@@ -41,7 +41,7 @@ namespace SolviZa {
             }
         }
 
-        public Control ContentControl {
+        public System.Windows.Forms.Control ContentControl {
             get {
                 return contentControl;
             }
