@@ -126,4 +126,17 @@ internal sealed class ArcPathBuilder2
             AddArcSegment(path, last.X, last.Y, centerX, centerY, startAngle + segment * sweepAngle / segments, startAngle + (segment + 1) * sweepAngle / segments, radiusX, radiusY, rotation);
         }
     }
+
+    /// <summary>
+    /// Adds a quadratic curve as the cubic Bezier that traces it: each cubic control point lies two
+    /// thirds of the way from an end point to the quadratic control point.
+    /// </summary>
+    public static void AddQuadraticBezier(GraphicsPath path, float startX, float startY, float controlX, float controlY, float endX, float endY)
+    {
+        float c1x = startX + (2f / 3f) * (controlX - startX);
+        float c1y = startY + (2f / 3f) * (controlY - startY);
+        float c2x = endX + (2f / 3f) * (controlX - endX);
+        float c2y = endY + (2f / 3f) * (controlY - endY);
+        path.AddBezier(startX, startY, c1x, c1y, c2x, c2y, endX, endY);
+    }
 }

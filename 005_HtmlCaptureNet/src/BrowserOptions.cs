@@ -87,4 +87,38 @@ internal struct BrowserOptions
         return true;
     }
     #endregion
+
+    #region Item style
+
+    // ParseOptions fills defaultOptions from id 175, proxyOptions from id 183 and cacheOptions
+    // from id 190: the fill colour, the line colour and the line width an item paints with.
+    public ParsedShade FillStyle
+    {
+        get { return defaultOptions; }
+    }
+
+    public ParsedShade LineStyle
+    {
+        get { return proxyOptions; }
+    }
+
+    public LengthValue2 LineWidth
+    {
+        get { return cacheOptions; }
+    }
+
+    /// <summary>
+    /// Reads an item's style from its element: the two attributes the item itself passes over
+    /// (ids 12 and 160) hold "name:value;..." lists that ParseOptions takes in.
+    /// </summary>
+    public void LoadItem(TransformableItem item, System.Xml.XmlNode node)
+    {
+        foreach (int id in new int[] { 12, 160 })
+        {
+            System.Xml.XmlAttribute attribute = node.Attributes[NameRegistry.GetName(id)];
+            if (attribute != null)
+                ParseOptions(attribute.Value);
+        }
+    }
+    #endregion
 }

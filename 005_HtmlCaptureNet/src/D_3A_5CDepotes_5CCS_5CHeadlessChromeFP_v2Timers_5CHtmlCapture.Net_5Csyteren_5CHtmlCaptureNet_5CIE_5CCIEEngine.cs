@@ -55,6 +55,15 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 
 	}
 
+	/// <summary>
+	/// A bare component, the browser a scene item drives, is not a drawn shape; it reports the
+	/// window kind. Each shape derived from it reports its own kind.
+	/// </summary>
+	public override ShapeKind2 GetKind()
+	{
+		return ShapeKind2.Window;
+	}
+
 	public GraphicsPath GetOutline()
 	{
 		return path;
@@ -67,10 +76,10 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 		// coordinates.
 		g.Transform = GetWorldTransform();
 
-		SolidBrush myBrush = new SolidBrush(this.Persister.FillStyle.Color);
+		SolidBrush myBrush = new SolidBrush(this.Persister.FillStyle.Shade);
 		e.Graphics.FillPath(myBrush, path);
 
-		Pen p = new Pen(Persister.LineStyle.Color, (float)Persister.LineWidth);
+		Pen p = new Pen(Persister.LineStyle.Shade, (float)Persister.LineWidth);
 		e.Graphics.DrawPath(p, path);
 	}
 
@@ -196,7 +205,7 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 			InternetSession3.ApplyDirectConnection();
 		}
 
-		foreach (string name in settings.GetCookies().GetKeys())
+		foreach (string name in settings.GetCookies().GetNames())
 		{
 			InternetSession3.SyncCookies(name, settings.GetCookies()[name]);
 		}

@@ -1,3 +1,4 @@
+using Syteren.HtmlCaptureNet;
 using System.Drawing;
 
 /// <summary>

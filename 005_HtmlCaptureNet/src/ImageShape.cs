@@ -1,3 +1,5 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Shape whose bitmap is rendered from the element's inner HTML at load time.
 /// </summary>

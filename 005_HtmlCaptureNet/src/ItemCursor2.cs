@@ -1,7 +1,9 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Forward-only cursor over root's direct children; the first Advance moves onto the first child.
 /// </summary>
-internal sealed class ItemCursor2
+internal sealed class ItemCursor2 : System.IDisposable
 {
   private Node root;
   private Node current;
@@ -37,5 +39,13 @@ internal sealed class ItemCursor2
 
     // Once current is null, later calls keep returning false until Rewind.
     return !(this.current == null);
+  }
+
+  /// <summary>
+  /// Ends a walk: the cursor goes back to the start, as after Rewind.
+  /// </summary>
+  public void Dispose()
+  {
+    this.Rewind();
   }
 }

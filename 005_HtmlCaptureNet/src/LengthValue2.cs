@@ -10,6 +10,15 @@ internal struct LengthValue2
     public HandleKind unit;
     public float number;
     public float pixels;
+
+    public LengthValue2(bool hasValue, HandleKind unit, float number, float pixels)
+    {
+        this.hasValue = hasValue;
+        this.unit = unit;
+        this.number = number;
+        this.pixels = pixels;
+    }
+
     public static implicit operator LengthValue2(float px)
     {           
         return new LengthValue2

@@ -1,3 +1,5 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Line shape whose four endpoint lengths come from markup attributes and whose path is rebuilt
 /// from them in ResetState.

@@ -1,3 +1,5 @@
+using Syteren.HtmlCaptureNet;
+
 internal sealed class PageThumbnail : CaptureComponent
 {
 	public PageThumbnail()

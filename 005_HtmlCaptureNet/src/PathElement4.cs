@@ -1,3 +1,4 @@
+using Syteren.HtmlCaptureNet;
 using System;
 using System.Xml;
 using System.Drawing.Drawing2D;
@@ -35,7 +36,7 @@ internal sealed class PathElement4 : CaptureComponent
 
     protected override void LoadChildNodes(XmlNode attr)
     {
-        SetClipPath(attr.Attributes["clip-path"]);
+        LoadAttribute(attr.Attributes["clip-path"]);
 
         base.LoadChildNodes(attr);
     }

@@ -1,3 +1,5 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Panel that paints grid, scene and overlay into an offscreen bitmap, then copies it to the screen
 /// in a single draw.

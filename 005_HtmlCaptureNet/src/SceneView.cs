@@ -7,6 +7,8 @@ using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 using System.Xml;
 
+namespace Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// A scene of layers that can be loaded from a file, painted into views and hit tested.
 /// </summary>
@@ -73,7 +75,7 @@ internal sealed class SceneView : FillableItem
 		{
 			rootItems.Clear();
 			List<TransformableItem> others = new List<TransformableItem>();
-			ItemCursor2 cursor = GetChildren().GetCursor();
+			ItemCursor2 cursor = GetChildren().CreateView();
 			try {
 				while(cursor.Advance()) {
 					TransformableItem item = (TransformableItem)cursor.GetCurrent();
@@ -336,7 +338,7 @@ internal sealed class SceneView : FillableItem
 		else return null;
 	}
 
-	protected override void ReleaseFillBrush()
+	protected override void ClearChildren()
 	{
 		if(itemsById != null) {
 			itemsById.Clear();
@@ -345,24 +347,24 @@ internal sealed class SceneView : FillableItem
 			rootItems.Clear();
 		}
 		isBuilt = false;
-		base.ReleaseFillBrush();
+		base.ClearChildren();
 	}
 
-	protected override void OnItemAdded(Node child, Node parent)
+	protected override void OnChildInserted(Node child, Node parent)
 	{
 		isBuilt = false;
-		base.OnItemAdded(child, parent);
+		base.OnChildInserted(child, parent);
 	}
 
-	protected override void OnItemRemoved(Node child, Node parent)
+	protected override void OnChildRemoved(Node child, Node parent)
 	{
 		isBuilt = false;
-		base.OnItemRemoved(child, parent);
+		base.OnChildRemoved(child, parent);
 	}
 
-	protected override void OnItemMoved(Node child, Node from, Node into)
+	protected override void OnChildMoved(Node child, Node from, Node into)
 	{
 		isBuilt = false;
-		base.OnItemMoved(child, from, into);
+		base.OnChildMoved(child, from, into);
 	}
 }

@@ -1,3 +1,5 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Alternate shape node.
 /// </summary>

@@ -262,7 +262,7 @@ internal abstract class TransformableItem : Node
 
         // With a delay configured, a successful load waits until the status becomes TimeOut. That
         // status has to be set elsewhere, or this loop never ends.
-        if (this.status == Status.Success && this.GetPage().GetDelayMilliseconds() > 0)
+        if (this.status == Status.Ok && this.GetPage().GetDelayMilliseconds() > 0)
         {
             #region wait TimeOut
             while (this.status != Status.TimeOut)
@@ -274,7 +274,7 @@ internal abstract class TransformableItem : Node
 
         // With tracing enabled a snapshot is taken even after a failed load, so the page can be
         // inspected.
-        if( this.status == Status.Success || this.GetPage().GetTraceEnabled() )
+        if( this.status == Status.Ok || this.GetPage().GetTraceEnabled() )
         {
             this.SetThumbnail(this.component.CaptureImage());
         }

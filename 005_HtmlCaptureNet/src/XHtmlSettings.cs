@@ -45,25 +45,19 @@ internal sealed class IeFeatureManager : System.IDisposable, IBrowserPool
     /// <summary>
     /// Retrieve the identifier
     /// </summary>
-    public string Identifier
+    public string Identifier()
     {
-        get
-        {
-            return StringTable.ResolveString(-1508985560);
-        }
+        return StringTable.ResolveString(-1508985560);
     }
 
     /// <summary>
     /// Retrieve a value indicating whether the manager is initialized
     /// </summary>
-    public bool HasBrowser
+    public bool HasBrowser()
     {
-        get
+        lock(lockObject)
         {
-            lock(lockObject)
-            {
-                return initialized;
-            }
+            return initialized;
         }
     }
 

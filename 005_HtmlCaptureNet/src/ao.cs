@@ -1,4 +1,6 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Callback with three ConfigElement arguments.
 /// </summary>
-internal delegate void FvTripleCallback(ConfigElement p0, ConfigElement p1, ConfigElement p2);
+internal delegate void FvTripleCallback(Node p0, Node p1, Node p2);

@@ -1,3 +1,5 @@
+using Syteren.HtmlCaptureNet;
+
 /// <summary>
 /// Callbacks taking three or four Node arguments, or a SceneView with a ref bool flag.
 /// </summary>

@@ -1,4 +1,6 @@
-internal delegate void AgQuadCallback(XmlNodeBase p0, XmlNodeBase p1, XmlNodeBase p2, XmlNodeBase p3);
+using Syteren.HtmlCaptureNet;
+
+internal delegate void AgQuadCallback(Node p0, Node p1, Node p2, Node p3);
 internal delegate void DoubleCallbackD(double p0);
 /// <summary>
 /// Event callbacks for downloads, redirects and frame events registered on IBrowser.
@@ -10,10 +12,10 @@ internal delegate void JcEventCallback(object p0, TextEventArgs p1);
 /// Callback with no argument that returns a T0.
 /// </summary>
 internal delegate T0 ResultCallback<T0>();
-internal delegate void NkQuadCallback(Node2 p0, Node2 p1, Node2 p2, Node2 p3);
-internal delegate void MjCallback(Document3 p0);
+internal delegate void NkQuadCallback(Node p0, Node p1, Node p2, Node p3);
+internal delegate void MjCallback(SceneView p0);
 internal delegate void MvCallback(SceneView p0);
 internal delegate void VoidCallback();
 internal delegate void DoubleCallbackC(double p0);
-internal delegate void GgVetoCallback(Diagram p0, ref bool p1);
+internal delegate void GgVetoCallback(SceneView p0, ref bool p1);
 internal delegate void MmEventCallback(object p0, IndexEventArgs p1);

@@ -32,13 +32,13 @@ namespace Syteren.HtmlCaptureNet
                 else
                     TraceLogger.LogInfo("Clearing cached cookte on url {0}", new object[] { url });
 
-                // Setting null or empty keeps the key, so the url still appears in GetUrls and
+                // Setting null or empty keeps the key, so the url still appears in GetNames and
                 // reads back as that value.
                 cookies[url] = value;
             }
         }
 
-        internal string[] GetUrls()
+        internal string[] GetNames()
         {
             // The array is a copy of the keys, so later changes to the store leave it unchanged.
             string[] s = new string[cookies.Count];

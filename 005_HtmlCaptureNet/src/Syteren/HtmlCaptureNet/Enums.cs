@@ -1,6 +1,6 @@
 namespace Syteren.HtmlCaptureNet
 {
-    public struct Proxy
+    public partial struct Proxy
     {
         private string host;
         private int port;
@@ -10,7 +10,7 @@ namespace Syteren.HtmlCaptureNet
         public static readonly Proxy Empty;
     }
 
-    public struct Credential
+    public partial struct Credential
     {
         private string userName;
         private string password;
