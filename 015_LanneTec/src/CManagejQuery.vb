@@ -624,7 +624,7 @@ Public Class CManagejQuery
 
         ' Only entries ending in .css or .js (case-insensitive) are emitted, in the order
         ' FileArray yields them. Other entries are ignored, and scripts load in the listed order.
-        For Each str In filearr
+        For Each str As Object In filearr
             Dim str2 As String = CStr(str)
             If (str2.ToLower.EndsWith(".css")) Then
                 strhtml += "<link rel='stylesheet' type='text/css' href='./wc-jquerymobile/" + str2 + "' />" + vbNewLine
@@ -674,7 +674,7 @@ Public Class CManagejQuery
 
         Dim filearr As FileArray = New FileArray(filepath)
 
-        For Each str In filearr
+        For Each str As Object In filearr
             Dim str2 As String = CStr(str)
             If (str2.ToLower.EndsWith(".css")) Then
                 strhtml += "<link rel='stylesheet' type='text/css' href='./wc-jquery/" + str2 + "' />" + vbNewLine

@@ -1221,14 +1221,14 @@ Public Class ClassBasePropertiesObject
             If m_Links.Count = 0 Then
                 Return Nothing
             Else
-                Return m_Links.Item(0)
+                Return m_Links(0)
             End If
         End Get
 
         Set(ByVal Value As CLink)
             ' With no links the assignment is silently dropped.
             If m_Links.Count Then
-                m_Links.Item(0) = Value
+                m_Links(0) = Value
             End If
         End Set
     End Property

@@ -433,7 +433,7 @@ Public Class CColorEditor
             bleuinit = CInt(colort(2))
         End If
 
-        Dim util As New LMUtilRes11.Util
+        Dim util As New LanneTec.Util
         Dim Color As System.Drawing.Color
 
         Dim chooseColor As Boolean = util.ChooseColor(GetKernel(objeted), GetFormOwner(objeted), System.Drawing.Color.FromArgb(rougeinit, vertinit, bleuinit), Color)

@@ -369,7 +369,7 @@ Public Class CFontDisplayConverter
 
     Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object, ByVal destinationType As System.Type) As Object
         If (value <> "") Then
-            Dim stock() As String = Strings.Split((value), ",")
+            Dim stock() As String = Microsoft.VisualBasic.Strings.Split((value), ",")
             Dim fname As String
             fname = stock(stock.Length - 1).Replace("~", " ")
             If (fname.IndexOf("""") >= 0) Then

@@ -263,7 +263,7 @@ Public Class FormAnchorChooser
             Me.Location = New Point(CType(regkey.GetValue("X", Me.Location.X), Integer), CType(regkey.GetValue("Y", Me.Location.Y), Integer))
             Me.WindowState = CType(regkey.GetValue("WindowState", FormWindowState.Normal), FormWindowState)
             ' This runs after every stored value has been applied, so it sees the final bounds.
-            LMUtilRes11.VBHelpers.ForceOnScreen(Me)
+            LanneTec.VBHelpers.ForceOnScreen(Me)
             m_loadingReg = False
         End If
     End Sub

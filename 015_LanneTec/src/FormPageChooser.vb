@@ -145,7 +145,7 @@ Public Class FormPageChooser
                              CType(regkey.GetValue("Y", Me.Location.Y), Integer))
             Me.WindowState = DirectCast(regkey.GetValue("WindowState", FormWindowState.Normal), FormWindowState)
             ' Runs after all saved values are applied, so it sees the final bounds.
-            LanneTec.ForceOnScreen(Me)
+            LanneTec.VBHelpers.ForceOnScreen(Me)
             Me.m_loadingReg = False
         End If
     End Sub

@@ -101,7 +101,7 @@ Partial Public Class LM2CheckedListBox
     ''' </summary>
     Public Sub Add(ByVal name As String, _
                   ByVal info As String, _
-                  ByVal netcomclass, _
+                  ByVal netcomclass As Object, _
                   ByVal check1 As Integer, _
                   ByVal check2 As Integer, _
                   ByVal lbitmap As Integer, _
@@ -165,7 +165,7 @@ Partial Public Class LM2CheckedListBox
     Public Sub Insert(ByVal Index As Integer, _
                       ByVal name As String, _
                       ByVal info As String, _
-                      ByVal netcomclass, _
+                      ByVal netcomclass As Object, _
                       ByVal check1 As Integer, _
                       ByVal check2 As Integer, _
                       ByVal lbitmap As Integer, _

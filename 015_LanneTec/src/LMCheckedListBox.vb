@@ -55,7 +55,7 @@ Public Class LMCheckedListBox
             m_names.Items(index) = newname
     End Sub
 
-    Public Sub Add(name As String, info As String, check As Boolean, lbitmap As Integer)
+    Public Sub Add(name As String, info As String, Optional check As Boolean = False, Optional lbitmap As Integer = 0)
         m_names.Items.Add(name)
         m_infos.Add(info)
         If lbitmap = 0 Then

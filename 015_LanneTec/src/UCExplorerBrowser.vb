@@ -503,7 +503,7 @@ Public Class UCExplorerBrowser
             Try
                 ' Children are rebuilt with fresh icons. Only UnauthorizedAccessException is
                 ' caught, and children added before it stay in the list.
-                For Each dir In dirInfo.GetDirectories()
+                For Each dir As DirectoryInfo In dirInfo.GetDirectories()
                     Dim str As String = ""
                     Dim id As Integer = uc.GetBitmap(dir.FullName, str)
                     Me.Nodes.

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 
 namespace KernelManageObject
 {
-    public abstract class CLMManageObject
+    public abstract partial class CLMManageObject
     {
         /// <summary>Each page object's tab, created once per dllname and reused for the next object.</summary>
         public static Dictionary<string, object> m_tabelems = new Dictionary<string, object>();
@@ -30,6 +30,9 @@ namespace KernelManageObject
         public virtual void CopyFrom(CLMManageObject obj) { }
         public virtual object GetPropertyClass() => null;
         public virtual void ShowTabElement(TabPage tab) { }
+        /// <summary>True when the host should wait for the object's preview page to load.</summary>
+        public virtual bool IsUsingWebBrowser() => false;
+        public virtual string GetLinkToWebPage() => "";
 
         /// <summary>Writes the object's CSS rule, and the frame's rule where there is one.</summary>
         public virtual bool ExportCSSObject(KernFileIO.KernFileIO fio, string strCSSObj, string strCSSFrame, string userid, int zindex, bool visible, int x, int y, int w, int h)

@@ -10,16 +10,24 @@ using KernelManageObject;
 
 namespace LMHypKernelWrp11
 {
-    public interface ILMKernel
+    public partial interface ILMKernel
     {
         string GetEditFont();
         string GetEditFontRef();
         float GetEditFontSizeRef();
         void GetOpenFileInitialDirectory(string key, ref string directory);
         void SetOpenFileInitialDirectory(string key, string filename);
+        string ScnPath { get; set; }
+        void GetRegKeyBase(out string key);
+        void GetApplicationData(string key, out string value);
     }
 
-    public class CLMKernel : ILMKernel
+    /// <summary>The kernel's coclass name.</summary>
+    public class CLMKernelClass : CLMKernel
+    {
+    }
+
+    public partial class CLMKernel : ILMKernel
     {
         /// <summary>Creates the plug-in for a dllname; the host program registers its page objects here.</summary>
         public static Func<string, CLMManageObject> ObjectFactory = dll => null;
@@ -186,7 +194,7 @@ namespace LMHypKernelWrp11
     }
 
     /// <summary>One object placed on the page: its name, plug-in, geometry and the plug-in instance.</summary>
-    public class CLMObject
+    public partial class CLMObject : ILMObject
     {
         private readonly CLMKernel m_kernel;
 
