@@ -223,11 +223,12 @@ namespace LMHypKernelWrp11
             }
         }
 
-        /// <summary>Gadgets a link can open; the stand-in host has none.</summary>
+        /// <summary>The built-in actions a link can run instead of leading to a page (id 4, the smart object, is not offered).</summary>
         public void GetListGadget(out int[] ids, out string[] labels)
         {
-            ids = new int[0];
-            labels = new string[0];
+            ids = new[] { 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12 };
+            labels = new[] { "Print the page", "Add to favourites", "Send the page by e-mail", "Smart object", "Previous page", "Next page",
+                "Home page", "Close the window", "Reload the page", "Full screen", "Top of the page", "Site map" };
         }
 
         public string FileToRelatifPathWeb(string path)

@@ -30,6 +30,22 @@ namespace KernelManageObject
         public virtual void CopyFrom(CLMManageObject obj) { }
         public virtual object GetPropertyClass() => null;
         public virtual void ShowTabElement(TabPage tab) { }
+        /// <summary>The shared tabs: the object initialises the host's general, position, actions and roll-over tabs.</summary>
+        public virtual void SetTabOptions(object tab) { }
+        public virtual void SetTabPosition(object tab) { }
+        public virtual void SetTabActions(object tab) { }
+        public virtual void SetTabRollOver(object tab) { }
+        public virtual object GetTabLink(object tab) => tab;
+        public virtual string GetPresetName() => "";
+        public virtual string GetInfo() => "";
+        public virtual int WantLink() => 0;
+        public virtual bool WantDefaultVisualActions() => true;
+        public virtual bool WantAdvancedVisualActions() => false;
+        public virtual bool WantDefaultMouseEvents() => true;
+        public virtual bool WantDefaultControlBarActions() => true;
+        public virtual void SizeChange(ref int xi, ref int yi, ref int wi, ref int hi) { }
+        public virtual void GetAnchorFlags(ref bool bMove, ref bool bForceProportional, ref bool bLeft, ref bool bTop, ref bool bRight, ref bool bBottom) { }
+
         /// <summary>True when the host should wait for the object's preview page to load.</summary>
         public virtual bool IsUsingWebBrowser() => false;
         public virtual string GetLinkToWebPage() => "";
