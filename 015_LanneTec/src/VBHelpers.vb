@@ -491,6 +491,10 @@ Finished:
         Dim pageNameSav As String
         Dim fi As FileInfo
         Dim pageName As String
+        ' Paths built with "\" are compared with the folder listing below, which uses the
+        ' platform's separator.
+        fileout = fileout.Replace("\", Path.DirectorySeparatorChar)
+        fileouttmp = fileouttmp.Replace("\", Path.DirectorySeparatorChar)
 
         kernel.GetCurrentHTMLName(currenthtmlname)
         fi = New FileInfo(currenthtmlname)

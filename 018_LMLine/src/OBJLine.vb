@@ -12,6 +12,7 @@ Imports System.Drawing.Drawing2D
 Public Class OBJLine
     Inherits CLMManageObject
     Private m_kernel As CLMKernel
+    Private m_vbh As VBHelpers
     Public m_netcomclass As LinePropertyClass
     Public m_defaultLightAngle As Int32 = 135
     Public m_defaultElevation As Int32 = 6
@@ -73,7 +74,7 @@ Public Class OBJLine
             m_objectwrp.margin_top = 3
             m_objectwrp.margin_bottom = 3
             m_objectwrp.margin_left = 0
-            m_objectwrp.margin_left = 0
+            m_objectwrp.margin_right = 0
             m_objectwrp.IsFullWidth = -1
         End If
     End Sub
@@ -202,7 +203,7 @@ Public Class OBJLine
             Me.Draw(gr, 0, 0, w, h, m_bmplineFull)
             ' The image goes to a temporary name first; OptimiseFileCompare then settles the final
             ' file and returns the url used in the CSS.
-            bmp.Save(strObjectTmpFN)
+            bmp.Save(strObjectTmpFN.Replace("\", IO.Path.DirectorySeparatorChar))
 
             If (Context.CoreCtx.IsMobile) Then
                 Dim szLeftFN As String = strObjectFI.DirectoryName & "\images\" & strObjectFI.Name.Substring(0, strObjectFI.Name.Length - strObjectFI.Extension.Length) & "_" & Me.m_objectwrp.objectname
@@ -210,17 +211,17 @@ Public Class OBJLine
                 gr = Graphics.FromImage(bmp)
                 Me.Draw(gr, 0, 0, w, h, m_bmplineMiddle)
                 ' The file names end in middle, left and right, matching the urls built below.
-                m_bmplineMiddle.Save(szLeftFN & "middle.png")
+                m_bmplineMiddle.Save((szLeftFN & "middle.png").Replace("\", IO.Path.DirectorySeparatorChar))
 
                 bmp = New Bitmap(w, h, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 gr = Graphics.FromImage(bmp)
                 Me.Draw(gr, 0, 0, w, h, m_bmplineLeft)
-                m_bmplineLeft.Save(szLeftFN & "left.png")
+                m_bmplineLeft.Save((szLeftFN & "left.png").Replace("\", IO.Path.DirectorySeparatorChar))
 
                 bmp = New Bitmap(w, h, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                 gr = Graphics.FromImage(bmp)
                 Me.Draw(gr, 0, 0, w, h, m_bmplineRight)
-                m_bmplineRight.Save(szLeftFN & "right.png")
+                m_bmplineRight.Save((szLeftFN & "right.png").Replace("\", IO.Path.DirectorySeparatorChar))
             End If
         Catch ex As Exception
         End Try
@@ -450,9 +451,9 @@ Public Class OBJLine
 
         N = 4
         For u = 0 To w - 1
-            Dim ptrtempcol As IntPtr = ptrBmp.ToInt32 + u * decal
+            Dim ptrtempcol As IntPtr = ptrBmp.ToInt64 + u * decal
             For v = 0 To h - 1
-                p0 = ptrtempcol.ToInt32 + v * N
+                p0 = ptrtempcol.ToInt64 + v * N
                 value = Marshal.ReadByte(p0, 3)
                 ' Only pixels whose alpha is exactly Ashadow seed the blur, so the shadow must
                 ' have been drawn without antialiasing; graphics3 keeps the default smoothing for
@@ -462,7 +463,7 @@ Public Class OBJLine
                         Dim vi As Int32 = u + i
                         If vi < 0 Then Continue For
                         If vi >= w Then Continue For
-                        Dim ptrtempcol2 As IntPtr = ptrBmp.ToInt32 + vi * decal
+                        Dim ptrtempcol2 As IntPtr = ptrBmp.ToInt64 + vi * decal
                         For j = -espmax To espmax
                             ' The centre is the seed pixel itself.
                             If i = 0 And j = 0 Then Continue For
@@ -470,7 +471,7 @@ Public Class OBJLine
                             If uj < 0 Then Continue For
                             If uj >= h Then Continue For
                             Try
-                                p1 = ptrtempcol2.ToInt32 + uj * N
+                                p1 = ptrtempcol2.ToInt64 + uj * N
                                 value = Marshal.ReadByte(p1, 3)
                                 ' Seed pixels are never overwritten, and a pixel's alpha is only
                                 ' ever raised, so where kernels overlap the strongest value wins.

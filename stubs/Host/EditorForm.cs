@@ -14,6 +14,11 @@ namespace Host
         private readonly Panel m_page = new DoubleBufferedPanel { Dock = DockStyle.Fill, BackColor = Color.White, AutoScroll = true };
         private readonly TabControl m_tabs = new TabControl { Dock = DockStyle.Fill };
         private readonly TabPage m_objectTab = new TabPage("Object");
+        private readonly LanneTec.LMTabGeneral m_general = new LanneTec.LMTabGeneral { Dock = DockStyle.Fill };
+        private readonly LanneTec.LMTabPosition m_position = new LanneTec.LMTabPosition { Dock = DockStyle.Fill };
+        private readonly LanneTec.LMTabActionOnly m_actions = new LanneTec.LMTabActionOnly { Dock = DockStyle.Fill };
+        private readonly LanneTec.LMTabRollOver m_rollOver = new LanneTec.LMTabRollOver { Dock = DockStyle.Fill };
+        private readonly LanneTec.LMTabAction m_events = new LanneTec.LMTabAction { Dock = DockStyle.Fill };
         private readonly PropertyGrid m_grid = new PropertyGrid { Dock = DockStyle.Bottom, Height = 260 };
         private CLMObject m_selected;
         private CLMObject m_copied;
@@ -32,6 +37,7 @@ namespace Host
             file.DropDownItems.Add("&Export...", null, (s, e) => ExportPage());
             file.DropDownItems.Add("E&xit", null, (s, e) => Close());
             var edit = new ToolStripMenuItem("&Edit");
+            edit.DropDownItems.Add("&Undo", null, (s, e) => { m_kernel.Undo(); Select(m_selected); });
             edit.DropDownItems.Add("&Copy", null, (s, e) => m_copied = m_selected);
             edit.DropDownItems.Add("&Paste", null, (s, e) => Paste());
             var insert = new ToolStripMenuItem("&Insert");
@@ -42,6 +48,13 @@ namespace Host
             menu.Items.AddRange(new ToolStripItem[] { file, edit, insert });
 
             m_tabs.TabPages.Add(m_objectTab);
+            foreach (var (text, tab) in new (string, Control)[] { ("General", m_general), ("Position", m_position), ("Actions", m_actions), ("Roll-over", m_rollOver), ("Events", m_events) })
+            {
+                var page = new TabPage(text);
+                page.Controls.Add(tab);
+                m_tabs.TabPages.Add(page);
+            }
+            m_kernel.Changed += (s, e) => { m_page.Invalidate(); m_grid.Refresh(); };
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);
             side.Controls.Add(m_grid);
@@ -72,8 +85,16 @@ namespace Host
             m_grid.SelectedObject = null;
             if (obj != null)
             {
-                obj.ManageObject.ShowTabElement(m_objectTab);
-                m_grid.SelectedObject = obj.ManageObject.GetPropertyClass();
+                var m = obj.ManageObject;
+                m.ShowTabElement(m_objectTab);
+                m.SetTabOptions(m_general);
+                m.SetTabPosition(m_position);
+                m.SetTabActions(m_actions);
+                m.SetTabRollOver(m_rollOver);
+                obj.GetEventsName(out string[] events);
+                obj.GetEventsDescription(out string[] descriptions);
+                m_events.SetTabActionData("en", "en", m_kernel, obj, "", true, true, events, descriptions);
+                m_grid.SelectedObject = m.GetPropertyClass();
             }
             m_page.Invalidate();
         }

@@ -1,12 +1,13 @@
 // The page objects the host offers in its Insert menu: a name, the plug-in's dllname and how to
-// create it. Each page-object part adds its line here when it joins the host.
+// create it. Each page-object part adds its entry in a file of its own (PageObjects.NNN_Name.cs)
+// through Register.
 using System;
 using System.Collections.Generic;
 using KernelManageObject;
 
 namespace Host
 {
-    public static class PageObjects
+    public static partial class PageObjects
     {
         public class Entry
         {
@@ -15,9 +16,17 @@ namespace Host
             public Func<CLMManageObject> Create;
         }
 
-        public static readonly List<Entry> All = new List<Entry>
+        private static List<Entry> s_all;
+
+        /// <summary>Every registered page object; reading it runs the registrations of all the parts' files.</summary>
+        public static List<Entry> All => s_all ?? (s_all = new List<Entry>());
+
+        private static Entry Register(string name, string dllname, Func<CLMManageObject> create)
         {
-        };
+            var entry = new Entry { Name = name, DllName = dllname, Create = create };
+            All.Add(entry);
+            return entry;
+        }
 
         public static CLMManageObject Create(string dllname)
         {

@@ -69,7 +69,7 @@ namespace Host
             }
             catch (Exception ex)
             {
-                Console.Error.WriteLine(ex.Message);
+                Console.Error.WriteLine(ex);
                 return 1;
             }
             if (Has("--exit"))

@@ -185,7 +185,7 @@ namespace LMHypKernelWrp11
         public void GetRegKeyBase(out string key) => key = "Software\\HostKernel\\";
         public void GetApplicationData(string key, out string value) => value = m_appData.TryGetValue(key, out string v) ? v : "";
         public void SetApplicationData(string key, string value) => m_appData[key] = value;
-        public void GetAppliactionLanguage(out string lang) => lang = "en";
+        public void GetAppliactionLanguage(out string lang) => lang = "en-US";
 
         private int[] m_customColors = new int[16];
         public void GetCustomColors(out int[] colors) => colors = (int[])m_customColors.Clone();

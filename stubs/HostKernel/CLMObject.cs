@@ -52,7 +52,7 @@ namespace LMHypKernelWrp11
         public bool IsSelected { get; set; }
         public bool IsVirtual { get; set; }
         public bool SupportsAlternate { get; set; } = true;
-        public bool SupportsApparition { get; set; } = true;
+        public bool SupportsApparition { get; set; }
         public bool SupportsFrame { get; set; } = true;
 
         /// <summary>The page object itself is the root; placed objects are not.</summary>

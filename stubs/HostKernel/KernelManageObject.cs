@@ -16,6 +16,13 @@ namespace KernelManageObject
 
         public abstract void Init(object objet);
 
+        /// <summary>Whether the object offers appearance effects: kept on its wrapper, where the general tab reads it.</summary>
+        public bool SupportsApparition
+        {
+            get => (m_privateobjectwrp as LMHypKernelWrp11.CLMObject)?.SupportsApparition ?? false;
+            set { if (m_privateobjectwrp is LMHypKernelWrp11.CLMObject o) o.SupportsApparition = value; }
+        }
+
         public virtual string ObjectName => "";
         public virtual void GetDefaultWH(ref int w, ref int h) { }
         public virtual string SetPageMarkerTag() => "OBJECT {";

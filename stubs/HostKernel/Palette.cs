@@ -23,7 +23,7 @@ namespace LMHypKernelWrp11
         private readonly List<PaletteColor> m_palette = new List<PaletteColor>
         {
             new PaletteColor { Name = "GlobalColor1", R = 51, G = 102, B = 153 },
-            new PaletteColor { Name = "GlobalColor2", R = 230, G = 235, B = 245 },
+            new PaletteColor { Name = "GlobalColor2", R = 102, G = 153, B = 204 },
             new PaletteColor { Name = "GlobalRollover", R = 255, G = 153, B = 0 },
             new PaletteColor { Name = "GlobalSelect", R = 204, G = 51, B = 0 },
             new PaletteColor { Name = "Color5", R = 0, G = 0, B = 0 },
