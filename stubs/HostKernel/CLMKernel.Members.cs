@@ -68,7 +68,18 @@ namespace LMHypKernelWrp11
         public string GetCurrentTitlePage() => PageObject.Title;
 
         // Host notifications: the editor redraws the page.
-        public void ReflectSizeChange(string name) => RaiseChanged();
+        /// <summary>The object is drawn anew at its new size (once: a redraw that reports its own size change stops here).</summary>
+        public void ReflectSizeChange(string name)
+        {
+            var obj = Objects.FirstOrDefault(o => o.objectname == name);
+            if (obj?.ManageObject != null && m_regenerating.Add(name))
+            {
+                try { obj.ManageObject.ReGenerate(); }
+                finally { m_regenerating.Remove(name); }
+            }
+            RaiseChanged();
+        }
+        private readonly HashSet<string> m_regenerating = new HashSet<string>();
         public void ReflectPropertyChange(string name) => RaiseChanged();
         public void PlaceFloatingBoxs() => RaiseChanged();
         public void ForceEventObjectModified() => RaiseChanged();

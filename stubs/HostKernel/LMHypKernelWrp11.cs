@@ -71,6 +71,7 @@ namespace LMHypKernelWrp11
             obj.w = w;
             obj.h = h;
             Objects.Add(obj);
+            manage.ReGenerate();
             return obj;
         }
 
@@ -134,6 +135,7 @@ namespace LMHypKernelWrp11
                     objFio.LoadStringW(ref tag);
                     if (tag != manage.SetPageMarkerTag() || !manage.Load(objFio)) { failed.Add(name); continue; }
                     Objects.Add(obj);
+                    manage.ReGenerate();
                 }
             }
             finally
