@@ -68,7 +68,7 @@ namespace LMHypKernelWrp11
         public string GetCurrentTitlePage() => PageObject.Title;
 
         // Host notifications: the editor redraws the page.
-        /// <summary>The object is drawn anew at its new size (once: a redraw that reports its own size change stops here).</summary>
+        /// <summary>The object is drawn anew after a change of its size or properties (once: a redraw that reports its own change stops here).</summary>
         public void ReflectSizeChange(string name)
         {
             var obj = Objects.FirstOrDefault(o => o.objectname == name);
@@ -80,7 +80,7 @@ namespace LMHypKernelWrp11
             RaiseChanged();
         }
         private readonly HashSet<string> m_regenerating = new HashSet<string>();
-        public void ReflectPropertyChange(string name) => RaiseChanged();
+        public void ReflectPropertyChange(string name) => ReflectSizeChange(name);
         public void PlaceFloatingBoxs() => RaiseChanged();
         public void ForceEventObjectModified() => RaiseChanged();
         public void RegenerateObjects()
