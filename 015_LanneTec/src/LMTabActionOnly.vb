@@ -243,10 +243,10 @@ Public Class LMTabActionOnly
             For i = 0 To UcEventAction21.lbEventAction.Items.Count - 1
                 v = Split(UcEventAction21.lbEventAction.Items(i).ToString, ":")
 
-                ' Only items with at least two colons count. The event name is the text before the
-                ' first colon, and the action is everything after it, trimmed, so "Click : A : B"
-                ' gives "Click" and "A : B".
-                If UBound(v) >= 2 Then
+                ' Items are "event : object.action" and need a colon. The event name is the text
+                ' before the first colon, and the action is everything after it, trimmed, so
+                ' "Click : A : B" gives "Click" and "A : B".
+                If UBound(v) >= 1 Then
                     fctname = Trim$(RTrim$(Mid$(UcEventAction21.lbEventAction.Items(i).ToString, 1, InStr(1, UcEventAction21.lbEventAction.Items(i).ToString, ":", CompareMethod.Text) - 1)))
                     objectaction = Trim$(RTrim$(Mid$(UcEventAction21.lbEventAction.Items(i).ToString, InStr(1, UcEventAction21.lbEventAction.Items(i).ToString, ":", CompareMethod.Text) + 1, Len(UcEventAction21.lbEventAction.Items(i).ToString) - InStr(1, UcEventAction21.lbEventAction.Items(i).ToString, ":", CompareMethod.Text))))
                     AddEventObjectAction(cur, fctname, objectaction)
@@ -313,7 +313,7 @@ Public Class LMTabActionOnly
             For i = 0 To UcEventAction21.lbEventAction.Items.Count - 1
                 v = Split(UcEventAction21.lbEventAction.Items(i).ToString, ":")
 
-                If UBound(v) >= 2 Then
+                If UBound(v) >= 1 Then
                     fctname = Trim$(RTrim$(Mid$(UcEventAction21.lbEventAction.Items(i).ToString, 1, InStr(1, UcEventAction21.lbEventAction.Items(i).ToString, ":", CompareMethod.Text) - 1)))
                     objectaction = Trim$(RTrim$(Mid$(UcEventAction21.lbEventAction.Items(i).ToString, InStr(1, UcEventAction21.lbEventAction.Items(i).ToString, ":", CompareMethod.Text) + 1, Len(UcEventAction21.lbEventAction.Items(i).ToString) - InStr(1, UcEventAction21.lbEventAction.Items(i).ToString, ":", CompareMethod.Text))))
                     AddEventObjectAction(cur, fctname, objectaction)

@@ -32,7 +32,7 @@ namespace Host
             var menu = new MenuStrip();
             var file = new ToolStripMenuItem("&File");
             file.DropDownItems.Add("&Open...", null, (s, e) => OpenPage());
-            file.DropDownItems.Add("&Save", null, (s, e) => Run(() => m_kernel.SavePage(m_kernel.PageFilename)));
+            file.DropDownItems.Add("&Save", null, (s, e) => Run(() => { CommitTabs(); m_kernel.SavePage(m_kernel.PageFilename); }));
             file.DropDownItems.Add("Save &As...", null, (s, e) => SavePageAs());
             file.DropDownItems.Add("&Export...", null, (s, e) => ExportPage());
             file.DropDownItems.Add("E&xit", null, (s, e) => Close());
@@ -54,7 +54,12 @@ namespace Host
                 page.Controls.Add(tab);
                 m_tabs.TabPages.Add(page);
             }
+            m_general.SetKernel(m_kernel);
+            m_position.SetKernel(m_kernel);
+            m_actions.SetKernel(m_kernel);
+            m_rollOver.SetKernel(m_kernel);
             m_kernel.Changed += (s, e) => { m_page.Invalidate(); m_grid.Refresh(); };
+            m_tabs.Deselected += (s, e) => CommitTabs();
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);
             side.Controls.Add(m_grid);
@@ -77,9 +82,19 @@ namespace Host
             }
         }
 
+        /// <summary>The action and roll-over tabs write their lists into the page script when left.</summary>
+        private void CommitTabs()
+        {
+            if (m_selected == null) return;
+            m_actions.OK();
+            m_rollOver.OK();
+            m_events.OK();
+        }
+
         /// <summary>Shows the object's own tab and its property class.</summary>
         private void Select(CLMObject obj)
         {
+            if (obj != m_selected) CommitTabs();
             m_selected = obj;
             m_objectTab.Controls.Clear();
             m_grid.SelectedObject = null;

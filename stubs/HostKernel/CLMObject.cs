@@ -109,11 +109,11 @@ namespace LMHypKernelWrp11
 
         /// <summary>The script events and actions an object offers; a page object has the mouse and load events.</summary>
         private static readonly string[] s_events = { "OnClick", "OnMouseOver", "OnMouseOut", "OnLoad" };
-        private static readonly string[] s_actions = { "Show", "Hide", "Toggle" };
+        private static readonly string[] s_actions = { "Show();", "Hide();" };
         public void GetEventsName(out string[] names) => names = (string[])s_events.Clone();
-        public void GetEventsDescription(out string[] names) => names = (string[])s_events.Clone();
+        public void GetEventsDescription(out string[] names) => names = new[] { "Click", "Mouse over", "Mouse out", "Page loaded" };
         public void GetActionsName(out string[] names) => names = (string[])s_actions.Clone();
-        public void GetActionsDescription(out string[] names) => names = (string[])s_actions.Clone();
+        public void GetActionsDescription(out string[] names) => names = new[] { "Show", "Hide" };
 
         /// <summary>No native bitmap handle is made here: 0, and the lists show the name alone.</summary>
         public int GetThumnail(int tw, int th) => 0;

@@ -77,7 +77,8 @@ namespace LMHypKernelWrp11
 
         /// <summary>
         /// Page file: a header, then for each object its dllname, name, geometry, the count of the
-        /// records that follow, the object's page marker tag and the records its Save wrote.
+        /// records that follow, the object's page marker tag and the records its Save wrote; then
+        /// the page script.
         /// </summary>
         public void SavePage(string path)
         {
@@ -99,6 +100,7 @@ namespace LMHypKernelWrp11
                 fio.WriteString((lines.Length - 1).ToString());
                 for (int i = 0; i < lines.Length - 1; i++) fio.WriteRecordLine(lines[i]);
             }
+            fio.WriteString(LMScript);
             fio.Close();
             PageFilename = path;
         }
@@ -137,6 +139,8 @@ namespace LMHypKernelWrp11
                     Objects.Add(obj);
                     manage.ReGenerate();
                 }
+                string script = null;
+                LMScript = fio.LoadStringW(ref script) ? script : "";
             }
             finally
             {
@@ -177,7 +181,7 @@ namespace LMHypKernelWrp11
                 var m = obj.ManageObject;
                 string id = obj.objectname;
                 string cssObj = "#" + id + " {position:absolute;left:" + obj.x + "px;top:" + obj.y + "px;width:" + obj.w + "px;height:" + obj.h + "px;z-index:" + zindex + ";}";
-                m.ExportCSSObject(cssFio, cssObj, "", id, zindex, true, obj.x, obj.y, obj.w, obj.h);
+                m.ExportCSSObject(cssFio, cssObj, "", id, zindex, obj.IsInitialyVisible, obj.x, obj.y, obj.w, obj.h);
                 int tab = 1;
                 m.ExportHTMLLayoutObjectPre(bodyFio, "", "", obj.objectname, id, ref tab);
                 m.ExportToDHTML(scriptFio, id, "'" + id + "'");
@@ -187,7 +191,14 @@ namespace LMHypKernelWrp11
             }
             string html = "<!DOCTYPE html>\n<html>\n<head>\n<meta charset=\"utf-8\">\n<title>" + Path.GetFileNameWithoutExtension(htmlName) + "</title>\n"
                 + "<style>\n" + css + "</style>\n" + pre + "</head>\n<body>\n" + body
-                + "<script>\nvar LMObjects = []; var objindex = 0;\nfunction LMDiv(id) { return document.getElementById(id); }\n" + script + "</script>\n"
+                + "<script>\nvar LMObjects = []; var objindex = 0;\n"
+                + "function LMDiv(id) { var e = document.getElementById(id); if (e) { e.Show = function () { e.style.visibility = 'visible'; }; e.Hide = function () { e.style.visibility = 'hidden'; }; } return e; }\n"
+                + "function LMRollOver(id, visible) { var e = LMDiv(id); if (e) { if (visible) e.Show(); else e.Hide(); } }\n"
+                + script + LMScript
+                + string.Concat(Objects.Select(o => "LMDiv('" + o.objectname + "');\n"))
+                + string.Concat(Objects.SelectMany(o => new[] { "OnClick", "OnMouseEnter", "OnMouseLeave", "OnMouseOver", "OnMouseOut" }.Select(ev =>
+                    "if (typeof " + o.objectname + "_" + ev + " === 'function') document.getElementById('" + o.objectname + "')." + ev.ToLowerInvariant() + " = " + o.objectname + "_" + ev + ";\n")))
+                + "</script>\n"
                 + next + "</body>\n</html>\n";
             File.WriteAllText(htmlName, html);
             if (js.Length > 0) File.WriteAllText(Path.ChangeExtension(htmlName, ".js"), js.ToString());

@@ -130,7 +130,7 @@ namespace LMScriptParserPrj11
     /// <summary>
     /// Reads and rewrites the handlers of the page script: each handler is
     /// "function NAME()\n{\n...\n}", one statement a line. An event's actions are
-    /// "object.action();" statements; a roll-over handler shows (visible -1) or hides (0) objects
+    /// "object.Action();" statements; a roll-over handler shows (visible -1) or hides (0) objects
     /// with "LMRollOver('object', visible);".
     /// </summary>
     public partial class CLMScriptParser10
@@ -163,12 +163,12 @@ namespace LMScriptParserPrj11
         public void SetRollOverObjectsInFunction(string script, string name, string[] objects, int visible, out string newScript) =>
             newScript = Rewrite(script, name, objects?.Select(o => "LMRollOver('" + o + "', " + visible + ");"));
 
-        /// <summary>The event's actions as "object.action".</summary>
+        /// <summary>The event's actions as "object.Action();".</summary>
         public void GetEventActionInFunction(string script, string name, out string[] actions) =>
-            actions = Statements(script, name, @"([\w.]+)\(\);");
+            actions = Statements(script, name, @"(?m)^\s*(\w+\.\w+\(.*\);)\s*$");
 
         public void SetEventActionInFunction(string script, string name, string[] actions, out string newScript) =>
-            newScript = Rewrite(script, name, actions?.Select(a => a + "();"));
+            newScript = Rewrite(script, name, actions);
     }
 }
 
