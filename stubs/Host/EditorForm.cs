@@ -109,7 +109,9 @@ namespace Host
                 obj.GetEventsName(out string[] events);
                 obj.GetEventsDescription(out string[] descriptions);
                 m_events.SetTabActionData("en", "en", m_kernel, obj, "", true, true, events, descriptions);
-                m_grid.SelectedObject = m.GetPropertyClass();
+                var props = m.GetPropertyClass();
+                (props as LanneTec.ClassBasePropertiesObject)?.Init(m_kernel, m_grid);
+                m_grid.SelectedObject = props;
             }
             m_page.Invalidate();
         }
