@@ -118,7 +118,7 @@ namespace LMWebCreatorCommon
           using (var ms = new MemoryStream(imageBytes))
           using (var bmp = new Bitmap(ms))
           {
-            bmp.Save(outputPath, ImageFormat.Png);
+            bmp.Save(outputPath.Replace('\\', Path.DirectorySeparatorChar), ImageFormat.Png);
           }
 
           return true;
