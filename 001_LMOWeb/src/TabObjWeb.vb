@@ -107,6 +107,11 @@ Public Class TabObjWeb
     End Sub
 
     Private Sub LnkCokiesHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LnkCookiesHelp.LinkClicked
-        Process.Start(BelreRio.links.CookieHelp)
+        ' Mono 6 no longer hands a URL to the desktop's opener itself; xdg-open does it there.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", BelreRio.links.CookieHelp)
+        Else
+            Process.Start(BelreRio.links.CookieHelp)
+        End If
     End Sub
 End Class

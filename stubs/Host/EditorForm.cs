@@ -41,7 +41,7 @@ namespace Host
             edit.DropDownItems.Add("&Copy", null, (s, e) => m_copied = m_selected);
             edit.DropDownItems.Add("&Paste", null, (s, e) => Paste());
             var insert = new ToolStripMenuItem("&Insert");
-            foreach (var entry in PageObjects.All)
+            foreach (var entry in PageObjects.All.OrderBy(e => e.Name))
                 insert.DropDownItems.Add(entry.Name, null, (s, e) => Run(() => Select(Program.Insert(m_kernel, entry.DllName))));
             if (PageObjects.All.Count == 0)
                 insert.DropDownItems.Add(new ToolStripMenuItem("(no page objects)") { Enabled = false });
