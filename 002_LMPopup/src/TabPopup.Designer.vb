@@ -56,10 +56,10 @@ Partial Class TabPopup
         Me.CheckModal = New System.Windows.Forms.CheckBox()
         Me.butObj = New System.Windows.Forms.Button()
         Me.ImageUtilList = New System.Windows.Forms.ImageList(Me.components)
-        Me.UcLibColorMargin = New MiriLioRes9.UCLibColorCombo()
+        Me.UcLibColorMargin = New LanneTec.UCLibColorCombo()
         Me.butPage = New System.Windows.Forms.Button()
         Me.butUrl = New System.Windows.Forms.Button()
-        Me.txtSrc = New LMUtilRes9.LMPathBox()
+        Me.txtSrc = New LMUtilRes11.LMPathBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label16 = New System.Windows.Forms.Label()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
@@ -266,7 +266,6 @@ Partial Class TabPopup
         Me.UcLibColorMargin.MinimumSize = New System.Drawing.Size(20, 22)
         Me.UcLibColorMargin.Name = "UcLibColorMargin"
         Me.UcLibColorMargin.NoPalette = False
-        Me.UcLibColorMargin.TransText = Nothing
         '
         'butPage
         '
@@ -355,11 +354,11 @@ Partial Class TabPopup
     Friend WithEvents TextCloseEffectDuration As System.Windows.Forms.TextBox
     Friend WithEvents TextOpenEffectDuration As System.Windows.Forms.TextBox
     Friend WithEvents butUrl As System.Windows.Forms.Button
-    Friend WithEvents txtSrc As LMUtilRes9.LMPathBox
+    Friend WithEvents txtSrc As LMUtilRes11.LMPathBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents ImageUtilList As System.Windows.Forms.ImageList
     Friend WithEvents butPage As System.Windows.Forms.Button
-    Public WithEvents UcLibColorMargin As MiriLioRes9.UCLibColorCombo
+    Public WithEvents UcLibColorMargin As LanneTec.UCLibColorCombo
     Friend WithEvents butObj As System.Windows.Forms.Button
     Friend WithEvents CheckModal As System.Windows.Forms.CheckBox
     Friend WithEvents CheckMoveable As System.Windows.Forms.CheckBox

@@ -4,17 +4,17 @@ Imports LMPopup.OBJPopup
 ''' edit pushes an undo entry on m_kernel before it changes a field of m_Popup.
 ''' </summary>
 Public Class TabPopup
-    Public m_objwrp As LMHypKernelWrp9.CLMObject
+    Public m_objwrp As LMHypKernelWrp11.CLMObject
     Public m_Popup As OBJPopup
-    Public m_kernel As LMHypKernelWrp9.CLMKernel
+    Public m_kernel As LMHypKernelWrp11.CLMKernel
     Public lang As String
     Public slang As String
     ''' <summary>
-    ''' The kernel is fetched before InitializeComponent because LMInitControls needs it.
+    ''' The kernel is fetched before InitializeComponent.
     ''' appLanguage must contain a hyphen: "fr-FR" gives lang "fr" and slang "FR". Without a hyphen,
     ''' slanguage(1) throws IndexOutOfRangeException.
     ''' </summary>
-    Sub New(ByVal objmanage As OBJPopup, ByVal obj As LMHypKernelWrp9.CLMObject)
+    Sub New(ByVal objmanage As OBJPopup, ByVal obj As LMHypKernelWrp11.CLMObject)
 
         m_Popup = objmanage
         m_objwrp = obj
@@ -26,7 +26,7 @@ Public Class TabPopup
         slang = slanguage(1)
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         InitializeComponent()
-        MiriLioRes9.VBHelpers.LMInitControls(Me.Controls, m_kernel)
+        LanneTec.VBHelpers.LMInitControls(Me.Controls)
 
     End Sub
     Dim m_blnInitDone As Boolean = False
@@ -41,6 +41,15 @@ Public Class TabPopup
         FillPopupTab()
         m_blnInitDone = True
 
+    End Sub
+    ''' <summary>
+    ''' Points the cached tab at another popup and fills it again; m_kernel is kept.
+    ''' </summary>
+    Public Sub Reset(ByVal objmanage As OBJPopup, ByVal obj As LMHypKernelWrp11.CLMObject)
+        m_blnInitDone = False
+        m_Popup = objmanage
+        m_objwrp = obj
+        Init()
     End Sub
     Dim ResMan As System.Resources.ResourceManager = New System.Resources.ResourceManager("LMPopup.strings", Me.GetType().Assembly)
     ''' <summary>
@@ -88,7 +97,7 @@ Public Class TabPopup
     End Sub
 
     Private Sub butObj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butObj.Click
-        Dim objdialog As New MiriLioRes9.FormObjectChooser(Me.m_kernel, True, m_objwrp.objectname)
+        Dim objdialog As New LanneTec.FormObjectChooser(Me.m_kernel, True, m_objwrp.objectname)
         objdialog.ObjectName = Me.txtSrc.Text
         ' Dialogs are owned by the first open form of the application.
         objdialog.ShowDialog(System.Windows.Forms.Application.OpenForms(0))
@@ -108,7 +117,7 @@ Public Class TabPopup
     End Sub
 
     Private Sub butPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPage.Click
-        Dim objdialog As New MiriLioRes9.FormPageChooser(Me.m_kernel)
+        Dim objdialog As New LanneTec.FormPageChooser()
         objdialog.PageName = Me.txtSrc.Text
         objdialog.ShowDialog(System.Windows.Forms.Application.OpenForms(0))
         If objdialog.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -121,7 +130,7 @@ Public Class TabPopup
     End Sub
 
     Private Sub butUrl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butUrl.Click
-        Dim objdialog As New MiriLioRes9.FormURL(Me.m_kernel)
+        Dim objdialog As New LanneTec.FormURL(Me.m_kernel)
         ' The address dialog is prefilled only when the source is a web address. A page name
         ' ending in ".pag" (any case) or an element source containing "OBJ:" (exact case) opens it
         ' empty.

@@ -13,7 +13,6 @@ Public Class OBJSimpleButton
 #Region "PRIVATE_MEMBERS"
     Private m_ResMan As New Resources.ResourceManager("LMSimpleButton.strings", Me.GetType().Assembly)
 
-    Public m_bitmapThumbnail As Bitmap
     Public m_netcomclass As SimpleButtonPropertyClass
     Dim m_vbh As New LanneTec.VBHelpers()
 
@@ -30,11 +29,13 @@ Public Class OBJSimpleButton
     Enum TextPosition
         TOP
         BOTTOM
+        NONE
     End Enum
 
     Enum IconType
         ICON
         IMAGE
+        NONE
     End Enum
 
     Enum IconSize
@@ -46,6 +47,7 @@ Public Class OBJSimpleButton
     End Enum
 
     Enum ButtonSize
+        CUSTOM = 0
         VERY_SMALL = 1
         SMALL
         NORMAL
@@ -61,19 +63,20 @@ Public Class OBJSimpleButton
     Public m_iconClassName As String = "fa-user"
     Public m_textPos As TextPosition = TextPosition.BOTTOM
     Public m_iconType As IconType = IconType.ICON
-    Private m_iconImgSrc As String = ""
+    Public m_iconImgSrc As String = ""
     ''' <summary>
     ''' This is stored as a plain Integer so it can be written straight into class names. For
     ''' example, NORMAL (3) becomes "fa-3x" and "img-size-fa-3x".
     ''' </summary>
-    Private m_iconSize As Integer = IconSize.NORMAL
+    Public m_iconSize As Integer = IconSize.NORMAL
     ''' <summary>
     ''' The value 0 is not an enum member. GetAnchorFlags, SetTabPosition, GetDefaultWH and
     ''' setButtonSize all treat 0 as a free size with no preset.
     ''' </summary>
-    Private m_buttonSize As Integer = ButtonSize.NORMAL
+    Public m_buttonSize As Integer = ButtonSize.NORMAL
     Public m_text As String = ""
     Public m_borderRadius As Integer = 0
+    Dim m_content As LitJson.JsonData
 #End Region
 
     Public Overrides Sub Init(ByVal objet As Object)
@@ -221,13 +224,13 @@ Public Class OBJSimpleButton
             m_iconSize = m_content.Item("m_iconSize").ToString()
 
             ' These three keys are optional. Files without them keep the field defaults.
-            If m_content.Contains("m_BorderColor") Then
+            If m_content.ContainsKey("m_BorderColor") Then
                 m_BorderColor = m_content.Item("m_BorderColor")
             End If
-            If m_content.Contains("m_BorderThickness") Then
+            If m_content.ContainsKey("m_BorderThickness") Then
                 m_BorderThickness = m_content.Item("m_BorderThickness")
             End If
-            If m_content.Contains("m_borderRadius") Then
+            If m_content.ContainsKey("m_borderRadius") Then
                 m_borderRadius = m_content.Item("m_borderRadius")
             End If
         Catch
@@ -324,6 +327,7 @@ Public Class OBJSimpleButton
         result &= "background-color: " & bgDefaultCssColor & "; background-image: none; " &
                 "filter:progid:DXImageTransform.Microsoft.gradient(startColorstr='" & bgDefaultRgba & "',endColorstr='" & bgDefaultRgba2 & "', GradientType=0); -ms-filter:progid:DXImageTransform.Microsoft.gradient(startColorstr='" & bgDefaultRgba & "',endColorstr='" & bgDefaultRgba2 & "', GradientType=0);"
         Dim bgGradient As String = "background-image: -ms-linear-gradient(top, " & bgDefaultCssColorLighter & " 0%, " & bgDefaultCssColorDarker & " 100%);" & "background-image: -moz-linear-gradient(top, " & bgDefaultCssColorLighter & " 0%, " & bgDefaultCssColorDarker & " 100%);" & "background-image: -o-linear-gradient(top, " & bgDefaultCssColorLighter & " 0%, " & bgDefaultCssColorDarker & " 100%);" & "background-image: -webkit-gradient(linear, left top, left bottom, color-stop(0, " & bgDefaultCssColorLighter & "), color-stop(1, " & bgDefaultCssColorDarker & "));" & "background-image: -webkit-linear-gradient(top, " & bgDefaultCssColorLighter & " 0%, " & bgDefaultCssColorDarker & " 100%);" & "background-image: linear-gradient(to bottom, " & bgDefaultCssColorLighter & " 0%, " & bgDefaultCssColorDarker & " 100%);"
+        result &= bgGradient
 
         Dim hoverColorName As String = "GlobalRollover"
         Dim hoverOpacity As Double
@@ -351,9 +355,9 @@ Public Class OBJSimpleButton
         Dim hoverCssColorLighter As String = "rgba(" & hoverColorLighter.R & ", " & hoverColorLighter.G & ", " & hoverColorLighter.B & ", " & hoverOpacity.ToString("N3", System.Globalization.CultureInfo.InvariantCulture) & ")"
         Dim hoverCssColorDarker As String = "rgba(" & hoverColorDarker.R & ", " & hoverColorDarker.G & ", " & hoverColorDarker.B & ", " & hoverOpacity.ToString("N3", System.Globalization.CultureInfo.InvariantCulture) & ")"
 
-        Dim hoverCss As String = "background-color: " & hoverCssColor & "background-image: -ms-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: -moz-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: -o-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: -webkit-gradient(linear, left top, left bottom, color-stop(0, " & hoverCssColorLighter & "), color-stop(1, " & hoverCssColorDarker & "));" & "background-image: -webkit-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: linear-gradient(to bottom, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);background-image: none; " &
+        Dim hoverCss As String = "background-color: " & hoverCssColor & ";background-image: -ms-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: -moz-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: -o-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: -webkit-gradient(linear, left top, left bottom, color-stop(0, " & hoverCssColorLighter & "), color-stop(1, " & hoverCssColorDarker & "));" & "background-image: -webkit-linear-gradient(top, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);" & "background-image: linear-gradient(to bottom, " & hoverCssColorLighter & " 0%, " & hoverCssColorDarker & " 100%);background-image: none; " &
                             "filter:progid:DXImageTransform.Microsoft.gradient(startColorstr=" & bgDefaultRgba & ",endColorstr=" & bgDefaultRgba2 & ", GradientType=0); -ms-filter:progid:DXImageTransform.Microsoft.gradient(startColorstr=" & bgDefaultRgba & ",endColorstr=" & bgDefaultRgba2 & ", GradientType=0);"
-        Return "#" & Me.ObjectName & "{" & result & "}" & vbCrLf
+        Return "#" & Me.ObjectName & "{" & result & "}" & vbCrLf & "#" & Me.ObjectName & ":hover{" & hoverCss & "}" & vbCrLf
     End Function
 
     Private Function getCSSIconBgColor() As String
@@ -420,6 +424,7 @@ Public Class OBJSimpleButton
 
     Public Overrides Function ExportCSSObject(ByVal fio As KernFileIO.KernFileIO, ByVal strCSSObj As String, ByVal strCSSFrame As String, ByVal userid As String, ByVal zindex As Integer, ByVal visible As Boolean, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer) As Boolean
         fio.WriteString(BuildCSSString(strCSSObj))
+        Return True
     End Function
 
     Protected Overrides Function BuildCSSString(Optional strCSSObj As String = "") As String
@@ -676,28 +681,28 @@ Public Class OBJSimpleButton
     Protected Overrides Sub ApplyPropertyBagToObject(ByRef jsonDataContent As LitJson.JsonData)
         MyBase.ApplyPropertyBagToObject(jsonDataContent)
         Try
-            If jsonDataContent.Contains("Color1") AndAlso CStr(jsonDataContent.Item("Color1")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("Color1") AndAlso CStr(jsonDataContent.Item("Color1")) <> "NULL" Then
                 Me.m_Color = CStr(jsonDataContent.Item("Color1"))
             End If
-            If jsonDataContent.Contains("BorderColor1") AndAlso CStr(jsonDataContent.Item("BorderColor1")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("BorderColor1") AndAlso CStr(jsonDataContent.Item("BorderColor1")) <> "NULL" Then
                 Me.m_BorderColor = CStr(jsonDataContent.Item("BorderColor1"))
             End If
-            If jsonDataContent.Contains("IconColor1") AndAlso CStr(jsonDataContent.Item("IconColor1")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("IconColor1") AndAlso CStr(jsonDataContent.Item("IconColor1")) <> "NULL" Then
                 Me.m_iconColor = CStr(jsonDataContent.Item("IconColor1"))
             End If
-            If jsonDataContent.Contains("TextText") AndAlso CStr(jsonDataContent.Item("TextText")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("TextText") AndAlso CStr(jsonDataContent.Item("TextText")) <> "NULL" Then
                 Me.m_text = CStr(jsonDataContent.Item("TextText"))
             End If
-            If jsonDataContent.Contains("TextPosition") AndAlso CStr(jsonDataContent.Item("TextPosition")) <> "NULL" Then
-                ' TextPosition and IconType arrive as integers: 0 is TOP or ICON, and 1 is BOTTOM
-                ' or IMAGE.
+            If jsonDataContent.ContainsKey("TextPosition") AndAlso CStr(jsonDataContent.Item("TextPosition")) <> "NULL" Then
+                ' TextPosition and IconType arrive as integers: 0 is TOP or ICON, 1 is BOTTOM
+                ' or IMAGE, and 2 is NONE.
                 Me.m_textPos = CType(CInt(CStr(jsonDataContent.Item("TextPosition"))), TextPosition)
             End If
-            If jsonDataContent.Contains("TextSize") AndAlso CStr(jsonDataContent.Item("TextSize")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("TextSize") AndAlso CStr(jsonDataContent.Item("TextSize")) <> "NULL" Then
                 Me.m_textFont.lfHeight = CInt(CStr(jsonDataContent.Item("TextSize")))
             End If
             ' TextColor is skipped only when its value is lowercase "null".
-            If jsonDataContent.Contains("TextColor") AndAlso CStr(jsonDataContent.Item("TextColor")) <> "null" Then
+            If jsonDataContent.ContainsKey("TextColor") AndAlso CStr(jsonDataContent.Item("TextColor")) <> "null" Then
                 Dim r As Integer
                 Dim g As Integer
                 Dim b As Integer
@@ -708,16 +713,16 @@ Public Class OBJSimpleButton
                 ' For example, 0.5 gives 128.
                 Me.m_textFont.col = Color.FromArgb(CInt(opacity * 255), CInt(r), CInt(g), CInt(b))
             End If
-            If jsonDataContent.Contains("IconType") AndAlso CStr(jsonDataContent.Item("IconType")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("IconType") AndAlso CStr(jsonDataContent.Item("IconType")) <> "NULL" Then
                 Me.m_iconType = CType(CInt(CStr(jsonDataContent.Item("IconType"))), IconType)
             End If
-            If jsonDataContent.Contains("IconImage") AndAlso CStr(jsonDataContent.Item("IconImage")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("IconImage") AndAlso CStr(jsonDataContent.Item("IconImage")) <> "NULL" Then
                 Me.m_iconImgSrc = m_kernel.FileToAbsolutePath(CStr(jsonDataContent.Item("IconImage")))
             End If
-            If jsonDataContent.Contains("IconCharacter") AndAlso CStr(jsonDataContent.Item("IconCharacter")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("IconCharacter") AndAlso CStr(jsonDataContent.Item("IconCharacter")) <> "NULL" Then
                 Me.m_iconClassName = CStr(jsonDataContent.Item("IconCharacter"))
             End If
-            If jsonDataContent.Contains("IconSize") AndAlso CStr(jsonDataContent.Item("IconSize")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("IconSize") AndAlso CStr(jsonDataContent.Item("IconSize")) <> "NULL" Then
                 ' IconSize arrives as the integer 1 to 5 and is used directly in the fa-Nx class
                 ' names.
                 Me.m_iconSize = CInt(CStr(jsonDataContent.Item("IconSize")))

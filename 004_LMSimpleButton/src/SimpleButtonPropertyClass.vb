@@ -32,7 +32,7 @@ Public Class SimpleButtonPropertyClass
 
     End Function
 
-    Public Overridable Overloads Sub Init(ByVal kernel As Object, ByVal propertygrid As System.Windows.Forms.PropertyGrid)
+    Public Overrides Sub Init(ByVal kernel As Object, ByVal propertygrid As System.Windows.Forms.PropertyGrid)
 
         MyBase.Init(kernel, propertygrid)
 
@@ -101,7 +101,7 @@ Public Class SimpleButtonPropertyClass
         End Set
     End Property
 
-    <GlobalizedCategoryAttribute("CAT_DIMENSIONS")> Public Property ButtonSize() As String
+    <GlobalizedCategoryAttribute("CAT_DIMENSIONS"), TypeConverter(GetType(ButtonSizeChoice))> Public Property ButtonSize() As String
         Get
             ' The label array is indexed by the enum value, so its order must match the ButtonSize
             ' numbering: CUSTOM at 0 through VERY_BIG at 5.
@@ -196,8 +196,6 @@ Public Class SimpleButtonPropertyClass
         Private m_btn As OBJSimpleButton
         Public Sub New(ByRef basePropertyDescriptor As PropertyDescriptor, ByVal _object As LMHypKernelWrp11.CLMObject, ByVal _btn As OBJSimpleButton)
             MyBase.New(basePropertyDescriptor, _object)
-            m_object = _object
-            m_object.GetKernel(m_kernel)
             m_btn = _btn
         End Sub
 

@@ -511,13 +511,12 @@ Public Class TabSimpleButton
 
         'Changes icon position
         IconPositionSelection.Items.Clear()
-        ' Item order is the stored value: index 0 is no text, 1 is bottom and 2 is top, written
-        ' straight to m_textPos. A stored m_textPos greater than 2 makes SelectedIndex throw
-        ' ArgumentOutOfRangeException.
+        ' Item order runs against the TextPosition values: index 0 is no text (NONE = 2), 1 is
+        ' bottom (BOTTOM = 1) and 2 is top (TOP = 0), so the index is 2 - m_textPos.
         IconPositionSelection.Items.Add(ResMan.GetObject("RES_NO_TEXT"))
         IconPositionSelection.Items.Add(ResMan.GetObject("RES_BOTTOM"))
         IconPositionSelection.Items.Add(ResMan.GetObject("RES_TOP"))
-        IconPositionSelection.SelectedIndex = m_obj.m_textPos
+        IconPositionSelection.SelectedIndex = 2 - m_obj.m_textPos
 
         IconSizeSelection.Items.Clear()
         ' m_iconSize is 1-based while the index is 0-based, so m_iconSize 3 selects index 2, the
@@ -776,13 +775,13 @@ Public Class TabSimpleButton
     End Sub
 
     ''' <summary>
-    ''' The index is stored as it is, matching the 0 to 2 order set up in FilljQButtonTab. Only a
+    ''' The index maps back to TextPosition as 2 - index, the reverse of FilljQButtonTab. Only a
     ''' property change is reflected.
     ''' </summary>
     Private Sub IconPositionSelection_SelectedIndexChanged(sender As Object, e As EventArgs) Handles IconPositionSelection.SelectedIndexChanged
         If m_blnInitDone = False Then Exit Sub
         m_kernel.PushUndoModifyObject(m_objwrp, False)
-        m_obj.m_textPos = IconPositionSelection.SelectedIndex
+        m_obj.m_textPos = 2 - IconPositionSelection.SelectedIndex
 
 
         m_kernel.ReflectPropertyChange(m_objwrp.objectname)

@@ -9,6 +9,7 @@ using LitJson;
 using LanneTec;
 using KernelManageObject;
 using LMWebCreatorCommon;
+using Context = LMWebCreatorCommon.Context;
 
 namespace LMYoutube
 {
@@ -77,8 +78,7 @@ namespace LMYoutube
                 m_objectwrp.margin_top = 3;
                 m_objectwrp.margin_bottom = 3;
                 m_objectwrp.margin_left = 0;
-                // The left margin is written twice here; the right margin is not set at all.
-                m_objectwrp.margin_left = 0;
+                m_objectwrp.margin_right = 0;
             }
 
             InitializeContent();
@@ -191,8 +191,7 @@ namespace LMYoutube
         {
             try
             {
-                // Start and end may be stored as numbers from the defaults, or as strings from the
-                // property bag. Both are read through their text form.
+                // Start and end are read through their text form.
                 string raw = m_content[key].ToString().Trim();
                 double value;
                 // Invariant culture keeps the decimal point as ".", so " 12.5 " gives "12.5". Text
@@ -377,27 +376,27 @@ namespace LMYoutube
             try {
 
                 //src
-                if (jsonDataContent.Contains("vidSrc") && jsonDataContent["vidSrc"].ToString() != "")
+                if (jsonDataContent.ContainsKey("vidSrc") && jsonDataContent["vidSrc"].ToString() != "")
                 {
                     m_content["src"] = jsonDataContent["vidSrc"].ToString();
                 }
 
                 //startTime
-                if (jsonDataContent.Contains("startTime") && jsonDataContent["startTime"].ToString() != "")
+                if (jsonDataContent.ContainsKey("startTime") && jsonDataContent["startTime"].ToString() != "")
                 {
-                    m_content["start"] = jsonDataContent["startTime"].ToString();
+                    m_content["start"] = int.Parse(jsonDataContent["startTime"].ToString());
                 }
 
                 //endTime
-                if (jsonDataContent.Contains("endTime") && jsonDataContent["endTime"].ToString() != "")
+                if (jsonDataContent.ContainsKey("endTime") && jsonDataContent["endTime"].ToString() != "")
                 {
-                    m_content["end"] = jsonDataContent["endTime"].ToString();
+                    m_content["end"] = int.Parse(jsonDataContent["endTime"].ToString());
                 }
 
                 //autoplay
-                if (jsonDataContent.Contains("autoplay") && jsonDataContent["autoplay"].ToString() != "")
+                if (jsonDataContent.ContainsKey("autoplay") && jsonDataContent["autoplay"].ToString() != "")
                 {
-                    m_content["autoplay"] = jsonDataContent["autoplay"].ToString();
+                    m_content["autoplay"] = int.Parse(jsonDataContent["autoplay"].ToString());
                 }
 
             }

@@ -22,6 +22,7 @@ namespace LMYoutube
 
         internal System.Windows.Forms.Panel PanelBottom;
         internal System.Windows.Forms.Panel PanelName;
+        internal LanneTec.UCManageNameAndAlt UcManageNameAndAlt1;
         internal System.Windows.Forms.Panel Panel1;
         private System.Windows.Forms.Label label1;
         private System.Windows.Forms.TextBox txtSrc;
