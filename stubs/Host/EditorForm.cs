@@ -45,7 +45,12 @@ namespace Host
                 insert.DropDownItems.Add(entry.Name, null, (s, e) => Run(() => Select(Program.Insert(m_kernel, entry.DllName))));
             if (PageObjects.All.Count == 0)
                 insert.DropDownItems.Add(new ToolStripMenuItem("(no page objects)") { Enabled = false });
-            menu.Items.AddRange(new ToolStripItem[] { file, edit, insert });
+            var screens = new ToolStripMenuItem("&Screens");
+            foreach (var entry in Screens.All.OrderBy(e => e.Menu))
+                screens.DropDownItems.Add(entry.Menu, null, (s, e) => Run(() => { entry.Open(m_kernel, this); Select(m_selected); m_page.Invalidate(); }));
+            if (Screens.All.Count == 0)
+                screens.DropDownItems.Add(new ToolStripMenuItem("(no screens)") { Enabled = false });
+            menu.Items.AddRange(new ToolStripItem[] { file, edit, insert, screens });
 
             m_tabs.TabPages.Add(m_objectTab);
             foreach (var (text, tab) in new (string, Control)[] { ("General", m_general), ("Position", m_position), ("Actions", m_actions), ("Roll-over", m_rollOver), ("Events", m_events) })

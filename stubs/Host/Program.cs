@@ -4,6 +4,7 @@
 //   --project DIR       the project folder (default: a "project" folder beside the page)
 //   --open FILE.pag     open a page file
 //   --insert DLLNAME    insert a page object (repeatable)
+//   --show SCREEN       open one of the host-level screens (Screens.All: its Argument)
 //   --save FILE.pag     save the page
 //   --export DIR        export the page as html into DIR
 //   --exit              run the steps above without a window and exit
@@ -56,6 +57,9 @@ namespace Host
                     var obj = Insert(kernel, args[i + 1]);
                     Console.WriteLine("inserted " + obj.objectname + " " + obj.w + "x" + obj.h);
                 }
+                foreach (var screen in Screens.All)
+                    if (Arg("--show") == screen.Argument)
+                        screen.Open(kernel, null);
                 if (Arg("--save") != null)
                 {
                     kernel.SavePage(Path.GetFullPath(Arg("--save")));
