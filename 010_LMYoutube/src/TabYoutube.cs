@@ -424,7 +424,7 @@ namespace LMYoutube
                 {
                     //keeping only one param "v"
                     case "V":
-                        txtSrc.Text = txtSrc.Text.Split('?')[0] + m.ToString();
+                        txtSrc.Text = txtSrc.Text.Split('?')[0] + "?" + m.ToString().Substring(1);
                         break;
                 }
             }

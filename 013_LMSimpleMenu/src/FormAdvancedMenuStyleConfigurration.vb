@@ -4,6 +4,7 @@ Public Class FormAdvancedMenuStyleConfigurration
     Protected MenuStyleConfiguration As MenuStyleConfigurationUserControl
     Private m_init As Boolean = False
     Private m_kernel As CLMKernel
+    Private m_simplemenu As OBJSimpleMenu
 
     Private Sub PushUndo()
         m_simplemenu.PushUndo()

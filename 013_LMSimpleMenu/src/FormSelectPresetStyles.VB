@@ -5,6 +5,7 @@ Public Class FormSelectPresetStyles
 	Public m_tmpcontent As String
 	Dim m_kernel As LMHypKernelWrp11.CLMKernel
 	Dim menuStyleManager As MenuLibraryStyleManager
+	Dim m_simplemenu As OBJSimpleMenu
 
 	Public Sub New(ByVal simplemenu As OBJSimpleMenu, ByRef kernel As LMHypKernelWrp11.CLMKernel)
 		m_init = False

@@ -5,6 +5,7 @@ Public Class ItemStyleConfigurationUserControl
 
     Public m_menuLevel As MenuLevelType
     Private m_init As Boolean = False
+    Private m_simpleMenu As OBJSimpleMenu
 
     Public Sub New()
         ' L'appel à InitializeComponent() est requis par le concepteur.
@@ -211,29 +212,23 @@ Public Class ItemStyleConfigurationUserControl
 
     Private Sub FontBtn_Click(sender As Object, e As EventArgs) Handles FontBtn.Click
         Dim formFont As New FormChooseFont(m_simpleMenu.GetKernel())
-        Dim res As Boolean = False
-        If MenuLevel = MenuLevelType.Primary Then
-            res = formFont.ChooseFontStr(m_simpleMenu.MenuConfiguration.PrimaryTextFont.fontcolorStr)
-        Else
-            res = formFont.ChooseFontStr(m_simpleMenu.MenuConfiguration.SecondaryTextFont.fontcolorStr)
-        End If
-        ' Undo and redraw happen only when the font dialog returns True, so a cancelled dialog
+        Dim font As CLogFont = If(MenuLevel = MenuLevelType.Primary, m_simpleMenu.MenuConfiguration.PrimaryTextFont, m_simpleMenu.MenuConfiguration.SecondaryTextFont)
+        Dim fontStr As String = font.fontcolorStr
+        ' The dialog edits a copy: undo is pushed before the font changes, and a cancelled dialog
         ' leaves no undo step.
-        If res Then
+        If formFont.ChooseFontStr(fontStr) Then
             PushUndo()
+            font.fontcolorStr = fontStr
             RegenerateObject()
         End If
     End Sub
     Private Sub HoverFontButton_Click(sender As Object, e As EventArgs) Handles HoverFontButton.Click
         Dim formFont As New FormChooseFont(m_simpleMenu.GetKernel())
-        Dim res As Boolean = False
-        If MenuLevel = MenuLevelType.Primary Then
-            res = formFont.ChooseFontStr(m_simpleMenu.MenuConfiguration.PrimaryHoverTextFont.fontcolorStr)
-        Else
-            res = formFont.ChooseFontStr(m_simpleMenu.MenuConfiguration.SecondaryHoverTextFont.fontcolorStr)
-        End If
-        If res Then
+        Dim font As CLogFont = If(MenuLevel = MenuLevelType.Primary, m_simpleMenu.MenuConfiguration.PrimaryHoverTextFont, m_simpleMenu.MenuConfiguration.SecondaryHoverTextFont)
+        Dim fontStr As String = font.fontcolorStr
+        If formFont.ChooseFontStr(fontStr) Then
             PushUndo()
+            font.fontcolorStr = fontStr
             RegenerateObject()
         End If
     End Sub

@@ -257,8 +257,7 @@ Public Class MenuConfigurationManager
         RecursiveLoadBranches(element, config.Elements, fio, alreadyExists)
         fio.Close()
 
-        ' This saves element.MenuConfiguration, not the cached config returned below.
-        If alreadyExists Then SaveConfigurationToFile(element.MenuInstance.Name, element.MenuConfiguration)
+        If alreadyExists Then SaveConfigurationToFile(element.MenuInstance.Name, config)
         Return config
     End Function
     Public Sub RecursiveSaveBranches(ByRef elements As List(Of MenuElement), ByRef fio As KernFileIO.KernFileIO)

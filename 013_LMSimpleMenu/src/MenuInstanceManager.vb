@@ -177,7 +177,7 @@ Public Class MenuInstanceManager
             ' Redraws run on a background thread, and every exception is swallowed.
             AddHandler bw.DoWork, Sub(sender, e)
                                       Try
-                                          For i = 0 To objectsOtherGroup.Count
+                                          For i = 0 To objectsOtherGroup.Count - 1
                                               With objectsOtherGroup.ElementAt(i)
                                                   Kernel.ReflectPropertyChange(.ObjectName)
                                                   Kernel.ReflectSizeChange(.ObjectName)

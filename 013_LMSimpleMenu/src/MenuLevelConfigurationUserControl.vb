@@ -103,12 +103,11 @@ Public Class MenuLevelConfigurationUserControl
         Me.LevelList.Items.Add(newElement.Name)
         EnsureButtonsEnabledDisabled()
         ' Selecting the first row here raises ElementSeleted before ElementAdded; the added event
-        ' carries the element at the current selection.
+        ' carries the new element.
         If Me.LevelList.SelectedIndex = (-1) Then
             Me.LevelList.SelectedIndex = 0
         End If
-        Dim newEml = Elements(Me.LevelList.SelectedIndex)
-        RaiseEvent ElementAdded(UserControlIndex, newEml)
+        RaiseEvent ElementAdded(UserControlIndex, newElement)
     End Sub
 
     Private Sub RemoveElementLevel()

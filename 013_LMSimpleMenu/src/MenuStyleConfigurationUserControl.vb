@@ -7,6 +7,7 @@ Public Class MenuStyleConfigurationUserControl
     ''' </summary>
     Dim m_init As Boolean = False
     Dim m_kernel As LMHypKernelWrp11.CLMKernel
+    Dim m_simpleMenu As OBJSimpleMenu
 
     Public Sub New()
 

@@ -359,7 +359,11 @@ Partial Public Class OBJSimpleMenu
 
         ' The file is named after the instance, so every object sharing a menu instance writes and
         ' references the same script. MenuConfiguration must be loaded before this runs.
-        File.WriteAllText(String.Concat(m_kernel.ScnPath, "Web\", MenuInstance.Name, ".simplemnu.js"), jsContent)
+        File.WriteAllText(String.Concat(m_kernel.WebPath, MenuInstance.Name, ".simplemnu.js"), jsContent)
+
+        ' The menu runtime that the script calls ships beside this plug-in and goes into the site.
+        File.Copy(Path.Combine(Path.GetDirectoryName(Me.GetType().Assembly.Location), "LMSimpleMenu", "lmsimplemenu.js"), String.Concat(m_kernel.WebPath, "lmsimplemenu.js"), True)
+        fio.WriteString("<script type='text/javascript' src='lmsimplemenu.js'></script>")
 
         Dim relativePath = m_kernel.FileToRelatifPathWeb(String.Concat(m_kernel.WebPath, MenuInstance.Name, ".simplemnu.js"))
         fio.WriteString("<script type='text/javascript' src='" & relativePath & "'></script>")
@@ -509,55 +513,55 @@ Partial Public Class OBJSimpleMenu
         Try
             Dim iNumElements As String
             ' The string "NULL" marks a property that should be left unchanged.
-            If (jsonDataContent.Contains("PrimaryColor") = True AndAlso CStr(jsonDataContent("PrimaryColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("PrimaryColor") = True AndAlso CStr(jsonDataContent("PrimaryColor")) <> "NULL") Then
                 MenuConfiguration.PrimaryColor = CStr(jsonDataContent("PrimaryColor"))
             End If
 
-            If (jsonDataContent.Contains("SecondaryColor") = True AndAlso CStr(jsonDataContent("SecondaryColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("SecondaryColor") = True AndAlso CStr(jsonDataContent("SecondaryColor")) <> "NULL") Then
                 MenuConfiguration.SecondaryColor = CStr(jsonDataContent("SecondaryColor"))
             End If
 
-            If (jsonDataContent.Contains("PrimaryBorderColor") = True AndAlso CStr(jsonDataContent("PrimaryBorderColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("PrimaryBorderColor") = True AndAlso CStr(jsonDataContent("PrimaryBorderColor")) <> "NULL") Then
                 MenuConfiguration.PrimaryBorderColor = CStr(jsonDataContent("PrimaryBorderColor"))
             End If
 
-            If (jsonDataContent.Contains("SecondaryBorderColor") = True AndAlso CStr(jsonDataContent("SecondaryBorderColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("SecondaryBorderColor") = True AndAlso CStr(jsonDataContent("SecondaryBorderColor")) <> "NULL") Then
                 MenuConfiguration.SecondaryBorderColor = CStr(jsonDataContent("SecondaryBorderColor"))
             End If
 
-            If (jsonDataContent.Contains("PrimaryGradientColor") = True AndAlso CStr(jsonDataContent("PrimaryGradientColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("PrimaryGradientColor") = True AndAlso CStr(jsonDataContent("PrimaryGradientColor")) <> "NULL") Then
                 MenuConfiguration.PrimaryGradientColor = CStr(jsonDataContent("PrimaryGradientColor"))
             End If
 
-            If (jsonDataContent.Contains("SecondaryGradientColor") = True AndAlso CStr(jsonDataContent("SecondaryGradientColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("SecondaryGradientColor") = True AndAlso CStr(jsonDataContent("SecondaryGradientColor")) <> "NULL") Then
                 MenuConfiguration.SecondaryGradientColor = CStr(jsonDataContent("SecondaryGradientColor"))
             End If
 
-            If (jsonDataContent.Contains("PrimaryHoverColor") = True AndAlso CStr(jsonDataContent("PrimaryHoverColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("PrimaryHoverColor") = True AndAlso CStr(jsonDataContent("PrimaryHoverColor")) <> "NULL") Then
                 MenuConfiguration.PrimaryHoverColor = CStr(jsonDataContent("PrimaryHoverColor"))
             End If
 
-            If (jsonDataContent.Contains("SecondaryHoverColor") = True AndAlso CStr(jsonDataContent("SecondaryHoverColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("SecondaryHoverColor") = True AndAlso CStr(jsonDataContent("SecondaryHoverColor")) <> "NULL") Then
                 MenuConfiguration.SecondaryHoverColor = CStr(jsonDataContent("SecondaryHoverColor"))
             End If
 
-            If (jsonDataContent.Contains("PrimaryHoverGradientColor") = True AndAlso CStr(jsonDataContent("PrimaryHoverGradientColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("PrimaryHoverGradientColor") = True AndAlso CStr(jsonDataContent("PrimaryHoverGradientColor")) <> "NULL") Then
                 MenuConfiguration.PrimaryHoverGradientColor = CStr(jsonDataContent("PrimaryHoverGradientColor"))
             End If
 
-            If (jsonDataContent.Contains("SecondaryHoverGradientColor") = True AndAlso CStr(jsonDataContent("SecondaryHoverGradientColor")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("SecondaryHoverGradientColor") = True AndAlso CStr(jsonDataContent("SecondaryHoverGradientColor")) <> "NULL") Then
                 MenuConfiguration.SecondaryHoverGradientColor = CStr(jsonDataContent("SecondaryHoverGradientColor"))
             End If
 
-            If (jsonDataContent.Contains("Orientation") = True AndAlso CStr(jsonDataContent("Orientation")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("Orientation") = True AndAlso CStr(jsonDataContent("Orientation")) <> "NULL") Then
                 MenuConfiguration.Type = CStr(jsonDataContent("Orientation"))
             End If
 
-            If (jsonDataContent.Contains("PrimarySpacing") = True AndAlso CStr(jsonDataContent("PrimarySpacing")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("PrimarySpacing") = True AndAlso CStr(jsonDataContent("PrimarySpacing")) <> "NULL") Then
                 MenuConfiguration.PrimarySpacing = CStr(jsonDataContent("PrimarySpacing"))
             End If
 
-            If (jsonDataContent.Contains("NumElements") = True AndAlso CStr(jsonDataContent("NumElements")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("NumElements") = True AndAlso CStr(jsonDataContent("NumElements")) <> "NULL") Then
                 iNumElements = CStr(jsonDataContent("NumElements"))
                 ' VB array bounds are inclusive, so each array has NumElements + 1 slots, for
                 ' example indexes 0 to 3 for 3 elements.
@@ -566,13 +570,13 @@ Partial Public Class OBJSimpleMenu
                 Dim iInNewPage(iNumElements) As String
                 Dim iNumInfosTab(iNumElements) As String
                 For i As Integer = 0 To CInt(iNumElements) - 1 Step 1
-                    If jsonDataContent.Contains("Element" & CStr(i) & "Name") = True AndAlso CStr(jsonDataContent("Element" & CStr(i) & "Name")) <> "NULL" Then
+                    If jsonDataContent.ContainsKey("Element" & CStr(i) & "Name") = True AndAlso CStr(jsonDataContent("Element" & CStr(i) & "Name")) <> "NULL" Then
                         strName(i) = CStr(jsonDataContent("Element" & CStr(i) & "Name"))
                     End If
-                    If jsonDataContent.Contains("Element" & CStr(i) & "URL") = True AndAlso CStr(jsonDataContent("Element" & CStr(i) & "URL")) <> "NULL" Then
+                    If jsonDataContent.ContainsKey("Element" & CStr(i) & "URL") = True AndAlso CStr(jsonDataContent("Element" & CStr(i) & "URL")) <> "NULL" Then
                         strUrl(i) = CStr(jsonDataContent("Element" & CStr(i) & "URL"))
                     End If
-                    If jsonDataContent.Contains("Element" & CStr(i) & "OpenNewPage") = True AndAlso CStr(jsonDataContent("Element" & CStr(i) & "OpenNewPage")) <> "NULL" Then
+                    If jsonDataContent.ContainsKey("Element" & CStr(i) & "OpenNewPage") = True AndAlso CStr(jsonDataContent("Element" & CStr(i) & "OpenNewPage")) <> "NULL" Then
                         iInNewPage(i) = CStr(jsonDataContent("Element" & CStr(i) & "OpenNewPage"))
                     End If
                 Next i

@@ -7,6 +7,8 @@ Imports LanneTec
 Public Class SimpleMenuPropertyClass
 	Inherits ClassBasePropertiesObject
 
+	Private m_obj As OBJSimpleMenu
+
 	Public Sub New(objet As CLMObject, manobjet As CLMManageObject)
 		MyBase.New()
 		m_obj = Nothing

@@ -84,7 +84,7 @@ Public Class OBJjQNavbar
 		item.m_data_theme = GetStringFromLoad(tokens(2))
 		item.m_data_icon = tokens(3)
 		item.m_active = CBool(tokens(4))
-		item.m_branch.LinkTo = GetStringFromLoad(m_kernel.FileToAbsolutePath(tokens(5)))
+		item.m_branch.LinkTo = m_kernel.FileToAbsolutePath(GetStringFromLoad(tokens(5)))
 		item.m_branch.jQEffect = GetStringFromLoad(tokens(6))
 	End Sub
 
@@ -191,7 +191,7 @@ Public Class OBJjQNavbar
 		strCSSObj = updateStrCSSObj(strCSSObj, dico, Nothing)
 
 		fio.WriteString(strCSSObj & BuildCSSString(""))
-
+		Return True
 	End Function
 
 	Public Function BuildCSSStringByState(Optional isActive As Boolean = False) As String

@@ -420,18 +420,11 @@ Public Class UCItemEditor
         ''' <summary>
         ''' MousePosition is in screen coordinates, so the strip's client origin is converted first.
         ''' The hit area is the whole 18-pixel strip at the right edge over the full row height,
-        ''' wider than the 16x16 square painted. When the pointer is inside, an undo step is also
-        ''' pushed.
+        ''' wider than the 16x16 square painted.
         ''' </summary>
         Private Function InsideDeleteButton() As Boolean
-            Dim r As POINTAPI
-            r.X = m_panel.Width - 18
-            r.Y = 0
-            ClientToScreen(m_panel.Handle.ToInt32, r)
+            Dim r As Point = m_panel.PointToScreen(New Point(m_panel.Width - 18, 0))
             If MousePosition.X >= r.X And MousePosition.X <= r.X + 18 And MousePosition.Y >= r.Y And MousePosition.Y <= r.Y + m_panel.Height Then
-                Dim kernel As LMHypKernelWrp11.CLMKernel
-                m_editor.m_jQNavbar.m_objectwrp.GetKernel(kernel)
-                kernel.PushUndoModifyObject(m_editor.m_jQNavbar.m_objectwrp)
                 Return True
             End If
             Return False
@@ -465,6 +458,9 @@ Public Class UCItemEditor
             If Not bidon Then
                 ''delete me
                 If InsideDeleteButton() Then
+                    Dim kernel As LMHypKernelWrp11.CLMKernel
+                    m_editor.m_jQNavbar.m_objectwrp.GetKernel(kernel)
+                    kernel.PushUndoModifyObject(m_editor.m_jQNavbar.m_objectwrp)
 
                     ' Removing this row from its parent's list detaches its whole branch, so
                     ' CommitBranch no longer writes it. The descendants are only hidden. The

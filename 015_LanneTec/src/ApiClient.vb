@@ -17,7 +17,7 @@ Public Class ApiClient
     ''' </summary>
     Private Shared Function CreateClient() As HttpClient
         Dim client As New HttpClient()
-        client.BaseAddress = New Uri("https://wcapi.vendor.example")
+        client.BaseAddress = New Uri(WebRequestHelper.ResolveUrl("https://wcapi.vendor.example"))
         client.DefaultRequestHeaders.Add("Accept", "application/json")
         Return client
     End Function

@@ -51,6 +51,8 @@ Public Class ClassLocalizeProject
         Try
 
             Dim fminfo As New FileInfo(Application.ExecutablePath)
+            ' No database, no connection: one that cannot open (Mono has no OleDb) kills the process when finalised.
+            If Not File.Exists(fminfo.Directory.FullName & "\loc.mdb") Then Exit Sub
             cn = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + fminfo.Directory.FullName + "\loc.mdb;User Id=admin;Password=;")
             cn.Open()
             cmd = New OleDbCommand("SELECT * FROM Table1", cn)

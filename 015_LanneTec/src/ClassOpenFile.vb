@@ -141,7 +141,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetSoundFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetSoundFile = Filename
         Else
             'Insert the filename 
@@ -189,7 +189,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetAnimFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetAnimFile = Filename
         Else
             'Insert the filename 
@@ -236,7 +236,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetFlashFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetFlashFile = Filename
         Else
             'Insert the filename 
@@ -288,7 +288,7 @@ Public Class ClassOpenFile
 
         FileNames(0) = OpenFile.GetFlashVideoFile(parent, "", InitialDirectory)
 
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetFlashVideoFile = Filename
         Else
             'Insert the filename 
@@ -335,7 +335,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetHTML5VideoFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetHTML5VideoFile = Filename
         Else
             'Insert the filename 
@@ -360,7 +360,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetLinkFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetLinkFile = Filename
         Else
             ' No folder is stored for links. The next call starts again in Pages unless Filename
@@ -383,7 +383,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetProjectFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetProjectFile = Filename
         Else
             'Insert the filename 
@@ -434,7 +434,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetPageFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetPageFile = Filename
         Else
             Return FileNames(0)
@@ -456,7 +456,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetExeFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetExeFile = Filename
         Else
             'Insert the filename 
@@ -483,7 +483,7 @@ Public Class ClassOpenFile
         Dim FileNames(0) As String
 
         FileNames(0) = OpenFile.GetPodcastFile(parent, "", InitialDirectory)
-        If (FileNames Is Nothing) Then
+        If (FileNames(0) = "") Then
             GetPodcastFile = Filename
         Else
             'Insert the filename 

@@ -82,6 +82,7 @@ Public Class CToolTipEditor
                 propobject.ToolTip = ucstr.EditText
 
             End If
+            value = ucstr.EditText
             ' Called once after every selected object has been written, using the first object's
             ' kernel.
             propobject.m_kernel.UndoPropertyMarkEnd(True)
@@ -90,8 +91,7 @@ Public Class CToolTipEditor
         ucstr.Dispose()
         ucstr = Nothing
 
-        ' The original value is returned so the grid does not reassign the property. The write
-        ' already happened through ToolTip above.
+        ' The written text is returned, so a grid that assigns the returned value keeps it.
         Return value
 
     End Function
@@ -375,6 +375,7 @@ Public Class COpenImageFileEditor
         Else
             SetValue(objeted, sfichier)
         End If
+        value = sfichier
 
         GetKernel(objeted).UndoPropertyMarkEnd(True)
         GetKernel(objeted).ForceEventObjectModified()
@@ -458,6 +459,7 @@ Public Class CColorEditor
         Else
             SetValue(objeted, result)
         End If
+        value = result
 
 
         GetKernel(objeted).UndoPropertyMarkEnd(True)

@@ -62,6 +62,7 @@ Public Class CColorPaletteEditor
             Else
                 SetValue(objet, Form.GetColor(True))
             End If
+            value = Form.GetColor(True)
 
             GetKernel(objet).UndoPropertyMarkEnd(True)
             GetKernel(objet).ForceEventObjectModified()
@@ -193,6 +194,7 @@ Public Class CFontEditor
         Else
             SetValue(objet, str)
         End If
+        value = str
 
         GetKernel(objet).UndoPropertyMarkEnd(True)
         GetKernel(objet).ForceEventObjectModified()
@@ -302,6 +304,7 @@ Public Class CFontEditorNoColor
         Else
             SetValue(objet, str)
         End If
+        value = str
 
         GetKernel(objet).UndoPropertyMarkEnd(True)
         GetKernel(objet).ForceEventObjectModified()
@@ -456,6 +459,7 @@ Public Class CPositionEditor
         Else
             SetValue(objet, libpos.TextPos.Position)
         End If
+        value = libpos.TextPos.Position
 
 
         Dim kernel As LMHypKernelWrp11.CLMKernel

@@ -282,7 +282,7 @@ Public Class FormAnchorPageChooser
         Dim thead As String = ""
 
         Dim ob As CLMObject
-        AppCtx.Kernel.GetObjectFromName(thename, ob)
+        m_activekernel.GetObjectFromName(thename, ob)
         If Not ob Is Nothing Then
             thead = ob.Info
         End If
@@ -356,7 +356,10 @@ Public Class FormAnchorPageChooser
             Me.Width = CInt(hklm.GetValue("Width", Me.Width))
             Me.Height = CInt(hklm.GetValue("Height", Me.Height))
             Me.Location = New Point(CInt(hklm.GetValue("X", Me.Location.X)), CInt(hklm.GetValue("Y", Me.Location.Y)))
-            Splitter1.SplitPosition = CInt(hklm.GetValue("SplitPosition", Splitter1.SplitPosition))
+            ' Mono's splitter answers -1 until it is laid out: that position is not restored, it would
+            ' shrink the left panel to its minimum.
+            Dim split As Integer = CInt(hklm.GetValue("SplitPosition", -1))
+            If split > 0 Then Splitter1.SplitPosition = split
             ' WindowState is applied after the bounds, so the restored size stays the one saved in
             ' Normal state.
             Me.WindowState = CType(hklm.GetValue("WindowState", FormWindowState.Normal), FormWindowState)

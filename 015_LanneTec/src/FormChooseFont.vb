@@ -151,11 +151,11 @@ Public Class FormChooseFont
         cboFontFace.Text = strFontFace
 
         Dim PixelsPerInch As Integer
-        ' The screen's vertical pixels per inch are used by both size conversions, and the DC is
-        ' released right away.
-        Dim oDC As IntPtr = GetDC(0)
-        PixelsPerInch = GetDeviceCaps(oDC, LOGPIXELSY)
-        ReleaseDC(0, oDC)
+        ' The screen's vertical pixels per inch are used by both size conversions, and the graphics
+        ' is released right away.
+        Using oDC As Graphics = Me.CreateGraphics()
+            PixelsPerInch = CInt(oDC.DpiY)
+        End Using
         ' A negative lfHeight is the character height in pixels; points = -72 * lfHeight / dpi.
         ' For example, -16 at 96 dpi gives 12, and -13 gives 9.75.
         cboFontSize.Text = (-1 * (72 * logfont.lfHeight) / PixelsPerInch)
@@ -245,9 +245,9 @@ Public Class FormChooseFont
         cboFontFace.Text = strFontFace
 
         Dim PixelsPerInch As Integer
-        Dim oDC As IntPtr = GetDC(0)
-        PixelsPerInch = GetDeviceCaps(oDC, LOGPIXELSY)
-        ReleaseDC(0, oDC)
+        Using oDC As Graphics = Me.CreateGraphics()
+            PixelsPerInch = CInt(oDC.DpiY)
+        End Using
 
         cboFontSize.Text = (-1 * (72 * logfont.lfHeight) / PixelsPerInch)
         chkBold.Checked = (logfont.lfWeight = FW_BOLD)

@@ -126,17 +126,19 @@ Public Class FormLibComboParams
             ' Hit test for a 17-pixel strip at the list box's right edge, inside the frame and
             ' left of any vertical scroll bar. Only a click there opens the picker.
             checkBoxClientLocation.X = Me.colorlib.Width
-            If (GetWindowLong(Me.colorlib.Handle.ToInt32, GWL_STYLE) And WS_VSCROLL) <> 0 Then
-                checkBoxClientLocation.X -= GetSystemMetrics(SystemMetric.SM_CXHSCROLL)
+            If Me.colorlib.PreferredHeight > Me.colorlib.Height Then
+                checkBoxClientLocation.X -= SystemInformation.HorizontalScrollBarArrowWidth
             End If
-            checkBoxClientLocation.X -= GetSystemMetrics(SystemMetric.SM_CXDLGFRAME)
+            checkBoxClientLocation.X -= SystemInformation.FixedFrameBorderSize.Width
             checkBoxClientLocation.X -= 17
-            checkBoxClientLocation.Y = GetSystemMetrics(SystemMetric.SM_CXDLGFRAME)
+            checkBoxClientLocation.Y = SystemInformation.FixedFrameBorderSize.Width
             'checkBoxClientLocation is the origin of the checkbox relative to
             'the window that contains checkbox.  We need to convert this to be
             'relative to the screen.
-            ClientToScreen(Me.colorlib.Handle.ToInt32, checkBoxClientLocation)
-            If Control.MousePosition.X >= checkBoxClientLocation.X And Control.MousePosition.X <= checkBoxClientLocation.X + 17 And Control.MousePosition.Y >= checkBoxClientLocation.Y And Control.MousePosition.Y <= checkBoxClientLocation.Y + Me.colorlib.Height - GetSystemMetrics(SystemMetric.SM_CXDLGFRAME) Then
+            Dim screenLocation As Point = Me.colorlib.PointToScreen(New Point(checkBoxClientLocation.X, checkBoxClientLocation.Y))
+            checkBoxClientLocation.X = screenLocation.X
+            checkBoxClientLocation.Y = screenLocation.Y
+            If Control.MousePosition.X >= checkBoxClientLocation.X And Control.MousePosition.X <= checkBoxClientLocation.X + 17 And Control.MousePosition.Y >= checkBoxClientLocation.Y And Control.MousePosition.Y <= checkBoxClientLocation.Y + Me.colorlib.Height - SystemInformation.FixedFrameBorderSize.Width Then
                 Me.ShowColorPicker()
             End If
 

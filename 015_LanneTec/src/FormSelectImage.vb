@@ -105,12 +105,12 @@ Public Class FormSelectImage
             Dim img As LibImage = CType(cat.ListObjects.Item(i), LibImage)
             Dim bmp As Bitmap
             If img.Thumbnail = "" Then
-                bmp = Image.FromFile(m_apppath & "Lib\Materials\Images\notfound.bmp")
+                bmp = Image.FromFile((m_apppath & "Lib\Materials\Images\notfound.bmp").Replace("\", IO.Path.DirectorySeparatorChar))
             Else
                 Try
-                    bmp = Image.FromFile(img.Thumbnail)
+                    bmp = Image.FromFile(img.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar))
                 Catch
-                    bmp = Image.FromFile(m_apppath & "Lib\Materials\Images\notfound.bmp")
+                    bmp = Image.FromFile((m_apppath & "Lib\Materials\Images\notfound.bmp").Replace("\", IO.Path.DirectorySeparatorChar))
                 End Try
             End If
 
@@ -606,7 +606,10 @@ Public Class FormSelectImage
         Me.Width = CInt(key.GetValue("Width", Me.Width))
         Me.Height = CInt(key.GetValue("Height", Me.Height))
         Me.Location = New Point(CInt(key.GetValue("X", Me.Location.X)), CInt(key.GetValue("Y", Me.Location.Y)))
-        Me.Splitter1.SplitPosition = CInt(key.GetValue("SplitPosition", Me.Splitter1.SplitPosition))
+        ' Mono's splitter answers -1 until it is laid out: that position is not restored, it would
+        ' shrink the left panel to its minimum.
+        Dim split As Integer = CInt(key.GetValue("SplitPosition", -1))
+        If split > 0 Then Me.Splitter1.SplitPosition = split
         ' Applied after the bounds so leaving the maximized state returns to the stored size.
         Me.WindowState = CInt(key.GetValue("WindowState", FormWindowState.Normal))
         VBHelpers.ForceOnScreen(Me)

@@ -303,9 +303,9 @@ Public Class FormSelectMenu
     End Sub
 
     Private Sub FormSelectMenu_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        ' Unless OK was chosen, closing is refused while the palette file is missing. Cancel and
-        ' Escape cannot leave the dialog then.
-        If (Me.DialogResult <> DialogResult.OK) AndAlso Not (New FileInfo(Context.AppCtx.Kernel.PaletteFilename).Exists) Then
+        ' Unless OK was chosen, closing is refused once the caller's menu file was deleted here
+        ' (butDelete clears m_initialFilename). Cancel and Escape cannot leave the dialog then.
+        If (Me.DialogResult <> DialogResult.OK) AndAlso m_initialFilename = "" Then
             MsgBox(m_ResMan.GetString("RES_MENU_DELETED"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
         End If

@@ -74,6 +74,19 @@ Public Class FormSelectSound
 
 #End Region
 
+    ''' <summary>
+    ''' apppath is set on the first activation only; the libraries are read from its Lib folder.
+    ''' </summary>
+    Protected Overrides Sub OnActivated(ByVal e As System.EventArgs)
+        MyBase.OnActivated(e)
+        If Not m_blnInitDone Then
+            apppath = New FileInfo(Application.ExecutablePath).Directory.FullName & "\"
+            LoadLibFiles()
+            UpdateListCategories()
+            m_blnInitDone = True
+        End If
+    End Sub
+
     Private Sub RefreshDlg()
         LoadLibFiles()
         UpdateListCategories()
@@ -509,7 +522,10 @@ Public Class FormSelectSound
         Me.Width = CInt(regkey.GetValue("Width", Me.Width))
         Me.Height = CInt(regkey.GetValue("Height", Me.Height))
         Me.Location = New Point(CInt(regkey.GetValue("X", Me.Location.X)), CInt(regkey.GetValue("Y", Me.Location.Y)))
-        Me.Splitter1.SplitPosition = CInt(regkey.GetValue("SplitPosition", Me.Splitter1.SplitPosition))
+        ' Mono's splitter answers -1 until it is laid out: that position is not restored, it would
+        ' shrink the left panel to its minimum.
+        Dim split As Integer = CInt(regkey.GetValue("SplitPosition", -1))
+        If split > 0 Then Me.Splitter1.SplitPosition = split
         ' Applied last so the Normal bounds are already set before the form is maximized or
         ' minimized.
         Me.WindowState = CType(CInt(regkey.GetValue("WindowState", FormWindowState.Normal)), FormWindowState)

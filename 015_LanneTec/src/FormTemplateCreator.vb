@@ -136,7 +136,7 @@ Public Class FormTemplateCreator
     Private Sub FormTemplateCreator_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.TCBrowser.LoadHandler = New CustomLoadHandler(Me)
-        Me.TCBrowser.LoadUrl(GetPageLink)
+        Me.TCBrowser.LoadUrl(WebRequestHelper.ResolveUrl(GetPageLink))
         TCBrowser.JavascriptObjectRepository.Register("app", New AppBridge(Me), isAsync:=False, options:=New BindingOptions())
 
         WebPageLoading()

@@ -437,7 +437,7 @@ Public Class UCCreatePage
             curitem.Tag = curstyle
             ' Each description becomes one style holding one page, with its image keyed Temp plus
             ' the description.
-            ListViewStyleVx.LargeImageList.Images.Add("Temp" & pageName, Image.FromFile(curPage.Thumbnail))
+            ListViewStyleVx.LargeImageList.Images.Add("Temp" & pageName, Image.FromFile(curPage.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
             curitem.ImageIndex = ListViewStyleVx.LargeImageList.Images.IndexOfKey("Temp" & pageName)
             ListViewStyleVx.Items.Add(curitem)
         Next
@@ -812,13 +812,13 @@ Public Class UCCreatePage
         ' LoadProjectFiles makes default.lml. Every thumbnail loaded here must exist, because
         ' Image.FromFile throws on a missing file.
         curstyle = catStyles.ListObjects(1)
-        imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+        imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         ' i + 1 turns the 0-based counter into a Collection index. Starting at 1 skips item 1,
         ' which is already added.
         For i = 1 To catStyles.ListObjects.Count - 1
             curstyle = catStyles.ListObjects(i + 1)
             Dim finf As System.IO.FileInfo = New System.IO.FileInfo(curstyle.LibFilename)
-            If finf.Name.ToLower.StartsWith("wc7_st") Then imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+            If finf.Name.ToLower.StartsWith("wc7_st") Then imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         Next
 
         ListViewStyleV7.BeginUpdate()
@@ -861,11 +861,11 @@ Public Class UCCreatePage
         imglist.ImageSize = New Drawing.Size(width, height + 6)
         imglist.ColorDepth = ColorDepth.Depth24Bit
         curstyle = catStyles.ListObjects(1)
-        imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+        imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         For i = 1 To catStyles.ListObjects.Count - 1
             curstyle = catStyles.ListObjects(i + 1)
             Dim finf As System.IO.FileInfo = New System.IO.FileInfo(curstyle.LibFilename)
-            If finf.Name.ToLower.StartsWith("wc6_st") Then imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+            If finf.Name.ToLower.StartsWith("wc6_st") Then imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         Next
 
         ListViewStyleV6.BeginUpdate()
@@ -906,11 +906,11 @@ Public Class UCCreatePage
         imglist.ImageSize = New Drawing.Size(width, height + 6)
         imglist.ColorDepth = ColorDepth.Depth24Bit
         curstyle = catStyles.ListObjects(1)
-        imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+        imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         For i = 1 To catStyles.ListObjects.Count - 1
             curstyle = catStyles.ListObjects(i + 1)
             Dim finf As System.IO.FileInfo = New System.IO.FileInfo(curstyle.LibFilename)
-            If finf.Name.ToLower.StartsWith("v5") Then imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+            If finf.Name.ToLower.StartsWith("v5") Then imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         Next
 
         ListViewStyleV5.BeginUpdate()
@@ -957,7 +957,7 @@ Public Class UCCreatePage
             curstyle = catStyles.ListObjects(i + 1)
             Dim finf As System.IO.FileInfo = New System.IO.FileInfo(curstyle.LibFilename)
             If Not (finf.Name.ToLower.StartsWith("wc6_st") Or finf.Name.ToLower.StartsWith("v5")) Then
-                imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail))
+                imglist.Images.Add(curstyle.Filename, Image.FromFile(curstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
             End If
         Next
 
@@ -1032,9 +1032,9 @@ Public Class UCCreatePage
         For i = 0 To pag.Count - 1
             Dim curlibpage As LibPage = pag(i + 1)
             If System.IO.File.Exists(curlibpage.Thumbnail) Then
-                imglist.Images.Add(curlibpage.Filename, Image.FromFile(curlibpage.Thumbnail))
+                imglist.Images.Add(curlibpage.Filename, Image.FromFile(curlibpage.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
             Else
-                imglist.Images.Add(curlibpage.Filename, Image.FromFile(m_apppath & "Lib\Materials\Images\notfound.bmp"))
+                imglist.Images.Add(curlibpage.Filename, Image.FromFile((m_apppath & "Lib\Materials\Images\notfound.bmp").Replace("\", IO.Path.DirectorySeparatorChar)))
             End If
         Next
 
@@ -1076,7 +1076,7 @@ Public Class UCCreatePage
             ' mobile both theme lists stay empty.
             For i = 0 To catThemesColorFix.ListObjects.Count - 1
                 Dim currTheme As LibTheme = catThemesColorFix.ListObjects(i + 1)
-                imglist.Images.Add(currTheme.Thumbnail, Image.FromFile(currTheme.Thumbnail))
+                imglist.Images.Add(currTheme.Thumbnail, Image.FromFile(currTheme.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
             Next
 
             ListViewThemeColorFix.BeginUpdate()
@@ -1099,7 +1099,7 @@ Public Class UCCreatePage
             imglist.ColorDepth = ColorDepth.Depth24Bit
             For i = 0 To catThemesAbstract.ListObjects.Count - 1
                 Dim currTheme As LibTheme = catThemesAbstract.ListObjects(i + 1)
-                imglist.Images.Add(currTheme.Thumbnail, Image.FromFile(currTheme.Thumbnail))
+                imglist.Images.Add(currTheme.Thumbnail, Image.FromFile(currTheme.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
             Next
 
             ListViewThemeAbstract.BeginUpdate()
@@ -1126,12 +1126,12 @@ Public Class UCCreatePage
         imglistempty.ColorDepth = ColorDepth.Depth24Bit
         Dim curlibpage As LibPage = pag(1)
         If System.IO.File.Exists(curlibpage.Thumbnail) Then
-            imglistempty.Images.Add(curlibpage.Filename, Image.FromFile(curlibpage.Thumbnail))
+            imglistempty.Images.Add(curlibpage.Filename, Image.FromFile(curlibpage.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         Else
             ' The notfound.bmp fallback is found only when the missing thumbnail is named
             ' ~tn_Empty.gif. Any other name reaches Image.FromFile unchanged.
             Dim strnotfound As String = curlibpage.Thumbnail.Replace("~tn_Empty.gif", "notfound.bmp")
-            imglistempty.Images.Add(curlibpage.Filename, Image.FromFile(strnotfound))
+            imglistempty.Images.Add(curlibpage.Filename, Image.FromFile(strnotfound.Replace("\", IO.Path.DirectorySeparatorChar)))
         End If
 
         ListViewThemeEmpty.View = View.LargeIcon

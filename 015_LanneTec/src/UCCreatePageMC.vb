@@ -512,13 +512,13 @@ Public Class UCCreatePageMC
         ' Thumbnails are keyed by the template file name. Styles sharing a template share a key,
         ' and IndexOfKey returns the first one. A missing thumbnail file throws out of this
         ' method.
-        il.Images.Add(libstyle.Filename, Bitmap.FromFile(libstyle.Thumbnail))
+        il.Images.Add(libstyle.Filename, Bitmap.FromFile(libstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         Dim i As Integer
         For i = 1 To catStyles.ListObjects.Count - 1
             libstyle = catStyles.ListObjects(i + 1)
             Dim info As System.IO.FileInfo
             info = New System.IO.FileInfo(libstyle.LibFilename)
-            il.Images.Add(libstyle.Filename, Bitmap.FromFile(libstyle.Thumbnail))
+            il.Images.Add(libstyle.Filename, Bitmap.FromFile(libstyle.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
         Next
 
         ListViewStyleV1.BeginUpdate()
@@ -561,12 +561,12 @@ Public Class UCCreatePageMC
         For i = 0 To listpage.Count - 1
             Dim libpage As LibPage = listpage(i + 1)
             If System.IO.File.Exists(libpage.Thumbnail) Then
-                il.Images.Add(libpage.Filename, Bitmap.FromFile(libpage.Thumbnail))
+                il.Images.Add(libpage.Filename, Bitmap.FromFile(libpage.Thumbnail.Replace("\", IO.Path.DirectorySeparatorChar)))
             Else
                 ' The substitute applies only when the thumbnail path names ~tn_Empty.gif, e.g.
                 ' "...\~tn_Empty.gif" becomes "...\notfound.bmp". Any other missing path throws.
                 Dim path As String = libpage.Thumbnail.Replace("~tn_Empty.gif", "notfound.bmp")
-                il.Images.Add(libpage.Filename, Bitmap.FromFile(path))
+                il.Images.Add(libpage.Filename, Bitmap.FromFile(path.Replace("\", IO.Path.DirectorySeparatorChar)))
             End If
         Next
 

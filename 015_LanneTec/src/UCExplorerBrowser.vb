@@ -212,21 +212,17 @@ Public Class UCExplorerBrowser
         Dim sfi As SHFILEINFO
         sfi = New SHFILEINFO()
 
-        SetLastError(0)
-
-        Dim item As Integer
-        SHGetSpecialFolderLocation(Me.Handle.ToInt32, clsid, item)
+        ' The shell's special folder through the framework (the CSIDL numbers are SpecialFolder's);
+        ' the computer has no folder and shows the file system's root.
+        Dim folder As String = Environment.GetFolderPath(CType(clsid, Environment.SpecialFolder))
 
         'Captures Desktop icon and displayname and adds them to the treeview...
-        SetLastError(0)
-        ' SHGFI_PIDL makes the shell read the first argument as an item ID list, which is why the
-        ' Integer overload is used.
-        SHGetFileInfo(item, 0, sfi, Marshal.SizeOf(sfi), SHGFI_ICON Or SHGFI_SMALLICON Or SHGFI_PIDL Or SHGFI_DISPLAYNAME)
+        sfi.szDisplayName = If(folder = "", IO.Path.GetPathRoot(Application.ExecutablePath), IO.Path.GetFileName(folder))
 
         displayName = sfi.szDisplayName
         Dim largeIcon As Icon = Nothing
         Try
-            largeIcon = System.Drawing.Icon.FromHandle(sfi.hIcon)
+            largeIcon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
             imgSmallIcons.Images.Add(largeIcon)
         Catch
             Dim assemblyFileInfo As FileInfo = New FileInfo(Application.ExecutablePath)
@@ -235,10 +231,6 @@ Public Class UCExplorerBrowser
 
             imgSmallIcons.Images.Add(largeIcon)
         End Try
-        ' The icon handle and the item ID list from the shell are released once the image is
-        ' added.
-        DestroyIcon(sfi.hIcon)
-        CoTaskMemFree(item)
         Return imgSmallIcons.Images.Count - 1
     End Function
 
@@ -251,15 +243,11 @@ Public Class UCExplorerBrowser
         Dim sfi As SHFILEINFO
         sfi = New SHFILEINFO()
 
-        Try
-            SHGetFileInfo(item, 0, sfi, Marshal.SizeOf(sfi), SHGFI_ICON Or SHGFI_SMALLICON Or SHGFI_DISPLAYNAME)
-
-        Catch
-        End Try
+        ' The folder's own name (a drive's root keeps its path), and the program's icon.
+        sfi.szDisplayName = If(IO.Path.GetFileName(item.TrimEnd("\"c, "/"c)) = "", item, IO.Path.GetFileName(item.TrimEnd("\"c, "/"c)))
         displayName = sfi.szDisplayName
-        someIcon = Icon.FromHandle(sfi.hIcon)
+        someIcon = Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         imgSmallIcons.Images.Add(someIcon)
-        DestroyIcon(sfi.hIcon)
         Return imgSmallIcons.Images.Count - 1
     End Function
 
@@ -340,7 +328,7 @@ Public Class UCExplorerBrowser
         End If
         Try
             ' The all-users desktop folders are listed under the same Desktop node.
-            currentdir = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", False).GetValue("Common Desktop") + "\")
+            currentdir = Environment.GetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory) & "\"
         Catch
             MsgBox("TODO")
         End Try
@@ -672,7 +660,8 @@ Public Class UCExplorerBrowser
             pt.X = MousePosition.X
             pt.Y = MousePosition.Y
 
-            ScreenToClient(Me.TreeView1.Handle, pt)
+            pt.X = TreeView1.PointToClient(MousePosition).X
+            pt.Y = TreeView1.PointToClient(MousePosition).Y
             Dim p As Point = New Point(pt.X, pt.Y)
 
             Dim hitNode As LMTreeNode = TreeView1.GetNodeAt(p.X, p.Y)
@@ -702,7 +691,8 @@ Public Class UCExplorerBrowser
             pt.X = MousePosition.X
             pt.Y = MousePosition.Y
 
-            ScreenToClient(Me.TreeView1.Handle, pt)
+            pt.X = TreeView1.PointToClient(MousePosition).X
+            pt.Y = TreeView1.PointToClient(MousePosition).Y
             Dim p As Point = New Point(pt.X, pt.Y)
 
             Dim hitNode As LMTreeNode = CType(TreeView1.GetNodeAt(p.X, p.Y), LMTreeNode)

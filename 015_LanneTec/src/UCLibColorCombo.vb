@@ -339,7 +339,9 @@ Public Class UCLibColorCombo
         pos.Y = Me.panColor.Top - 2
 
 
-        ClientToScreen(Me.panColor.Handle.ToInt32(), pos)
+        Dim screenPos As Point = Me.panColor.PointToScreen(New Point(pos.X, pos.Y))
+        pos.X = screenPos.X
+        pos.Y = screenPos.Y
 
         Dim area As Rectangle
 

@@ -118,8 +118,8 @@ Public Class UCManageNameAndAlt
                 Else
                     ' The undo step is pushed before the rename so it records the old name.
                     m_kernel.PushUndoModifyObject(m_objet, False)
-                    m_objet.objectname = txtName.Text
                     m_kernel.NotifyObjectNameChanged(m_objet.objectname, txtName.Text)
+                    m_objet.objectname = txtName.Text
                 End If
             End If
         End If

@@ -110,7 +110,7 @@ Public Class UCPageSelection
         If Not Context.AppCtx.Kernel Is Nothing Then
             Dim fiExe As FileInfo = New FileInfo(Application.ExecutablePath)
             Dim strAppPath As String = fiExe.Directory.FullName & "\"
-            Dim cbmpURL As New Context.Pages.CBmp(strAppPath & "Lib\Materials\Pages\notfound.bmp")
+            Dim cbmpURL As New Context.Pages.CBmp((strAppPath & "Lib\Materials\Pages\notfound.bmp").Replace("\", IO.Path.DirectorySeparatorChar))
             Dim strFiles() As String
             Dim fiFile As FileInfo
             Dim lvwItem As ListViewItem
@@ -158,7 +158,7 @@ Public Class UCPageSelection
                 End If
                 If strFiles.Count <= 100 Then
                     If File.Exists(strThumbail) Then
-                        Using cbmp As New Context.Pages.CBmp(strThumbail)
+                        Using cbmp As New Context.Pages.CBmp(strThumbail.Replace("\", IO.Path.DirectorySeparatorChar))
                             Try
                                 ImageList.Images.Add(cbmp.GetCopyBitmap)
                             Catch

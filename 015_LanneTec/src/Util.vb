@@ -193,12 +193,22 @@ Public Class Util
         Dim fromAttr As Integer = GetPathAttribute(fromPath)
         Dim toAttr As Integer = GetPathAttribute(toPath)
 
-        ' PathRelativePathTo writes up to MAX_PATH characters into this buffer.
-        Dim path As New StringBuilder(260) ' MAX_PATH
-        ' Zero means no relative path exists, for example when the paths are on different drives.
-        If PathRelativePathTo(path, fromPath, fromAttr, toPath, toAttr) = 0 Then
+        ' A file is measured from its folder; the parts are compared as Windows does, ignoring case.
+        If fromAttr <> FILE_ATTRIBUTE_DIRECTORY Then fromPath = IO.Path.GetDirectoryName(fromPath)
+        Dim fromParts() As String = fromPath.TrimEnd("\"c, "/"c).Split("\"c, "/"c)
+        Dim toParts() As String = toPath.TrimEnd("\"c, "/"c).Split("\"c, "/"c)
+        Dim common As Integer = 0
+        While common < fromParts.Length AndAlso common < toParts.Length AndAlso String.Equals(fromParts(common), toParts(common), StringComparison.OrdinalIgnoreCase)
+            common += 1
+        End While
+        ' No common part means no relative path exists, for example when the paths are on different drives.
+        If common = 0 Then
             Throw New ArgumentException("Paths must have a common prefix")
         End If
+        Dim path As New StringBuilder(If(common = fromParts.Length, ".", String.Join("\", Enumerable.Repeat("..", fromParts.Length - common))))
+        For i As Integer = common To toParts.Length - 1
+            path.Append("\").Append(toParts(i))
+        Next
         Return path.ToString()
     End Function
 

@@ -110,14 +110,14 @@ Imports System.Text
 
     End Function
 
-    Public Function ChooseFont(ByVal kernel As CLMKernel, ByVal logfontstr As String) As Boolean
+    Public Function ChooseFont(ByVal kernel As CLMKernel, ByRef logfontstr As String) As Boolean
         Dim FormChooseFont As New FormChooseFont(kernel)
-        FormChooseFont.ChooseFontStr(logfontstr)
+        Return FormChooseFont.ChooseFontStr(logfontstr)
     End Function
 
     Public Function ChooseFontNoColor(ByVal kernel As CLMKernel, ByRef logfontstr As String) As Boolean
         Dim FormChooseFont As New FormChooseFont(kernel)
-        FormChooseFont.ChooseFontNoColorStr(logfontstr)
+        Return FormChooseFont.ChooseFontNoColorStr(logfontstr)
     End Function
 
     Public Shared Function ConvertColorName(ByVal name As String) As String

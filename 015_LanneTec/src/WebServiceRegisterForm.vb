@@ -57,7 +57,7 @@ Public Partial Class WebServiceRegisterForm
 
         ' The locale is applied last, to the URL that already carries any serial and key.
         registerUrl = webServicesManager.InjectLocale(registerUrl)
-        Me.WebBrowser.Navigate(registerUrl)
+        Me.WebBrowser.Navigate(WebRequestHelper.ResolveUrl(registerUrl))
     End Sub
 
 End Class

@@ -276,8 +276,8 @@ namespace LMHypKernelWrp11
             return true;
         }
 
-        /// <summary>The host's "page saved" event: the page file is written.</summary>
-        public void SendEventSave(string pagename) => SavePage(pagename);
+        /// <summary>The host's "page saved" event: a page file of the project was written (the editor redraws).</summary>
+        public void SendEventSave(string pagename) => RaiseChanged();
 
         public void SetupjQTempDir() => Directory.CreateDirectory(ScnPath + "temp");
     }

@@ -68,6 +68,8 @@ namespace LMHypKernelWrp11
             manage.Init(obj);
             int w = 100, h = 100;
             manage.GetDefaultWH(ref w, ref h);
+            // A full-width object that gives no width of its own spans the page.
+            if (w <= 0 && obj.IsFullWidth != 0) w = PageObject.w - obj.x;
             obj.w = w;
             obj.h = h;
             Objects.Add(obj);
@@ -147,6 +149,7 @@ namespace LMHypKernelWrp11
                 fio.Close();
             }
             PageFilename = path;
+            PaletteFilename = Path.ChangeExtension(path, ".LMPAL");
             return failed;
         }
 

@@ -34,8 +34,34 @@ namespace LMHypKernelWrp11
             new PaletteColor { Name = "Color10", R = 255, G = 255, B = 153 },
         };
 
-        /// <summary>The palette file (.LMPAL) the page's colours come from.</summary>
-        public string PaletteFilename { get; set; } = "";
+        private string m_paletteFilename = "";
+
+        /// <summary>The palette file (.LMPAL) the page's colours come from: choosing one takes its colours.</summary>
+        public string PaletteFilename
+        {
+            get => m_paletteFilename;
+            set
+            {
+                m_paletteFilename = value ?? "";
+                if (File.Exists(m_paletteFilename)) LoadTemplateColors(m_paletteFilename);
+            }
+        }
+
+        /// <summary>Reads the "name opacity r g b" lines that SaveTemplateColors writes.</summary>
+        private void LoadTemplateColors(string filename)
+        {
+            var colours = new List<PaletteColor>();
+            foreach (string line in File.ReadAllLines(filename))
+            {
+                string[] p = line.Trim().Split(' ');
+                if (p.Length == 5 && int.TryParse(p[1], out int opacity) && int.TryParse(p[2], out int r) && int.TryParse(p[3], out int g) && int.TryParse(p[4], out int b))
+                    colours.Add(new PaletteColor { Name = p[0], Transp = 100 - opacity, R = r, G = g, B = b });
+            }
+            if (colours.Count == 0) return;
+            m_palette.Clear();
+            m_palette.AddRange(colours);
+            RaiseChanged();
+        }
 
         public int GetNMaskColor() => m_palette.Count;
 
@@ -66,7 +92,7 @@ namespace LMHypKernelWrp11
                 sb.Append(c.Name).Append(' ').Append(100 - c.Transp).Append(' ').Append(c.R).Append(' ').Append(c.G).Append(' ').Append(c.B).Append("\r\n");
             sb.Append("}\r\n");
             File.WriteAllText(filename, sb.ToString(), Encoding.UTF8);
-            PaletteFilename = filename;
+            m_paletteFilename = filename;
         }
 
         /// <summary>

@@ -12,8 +12,8 @@ Public Class FormMenuName
         ResMan = New Resources.ResourceManager("LanneTec.strings", Me.GetType().Assembly)
         InitializeComponent()
         m_pagePath = pagePath
-        ' Filename appends the typed name directly, so the folder needs its trailing backslash.
-        If Not m_pagePath.EndsWith("\") Then m_pagePath &= "\"
+        ' Filename appends the typed name directly, so the folder needs its trailing separator.
+        If Not m_pagePath.EndsWith("\") AndAlso Not m_pagePath.EndsWith(IO.Path.DirectorySeparatorChar) Then m_pagePath &= "\"
         Label2.Text = ResMan.GetString("RES_MENU_NAME")
         VBHelpers.LMInitControls(Me.Controls)
     End Sub

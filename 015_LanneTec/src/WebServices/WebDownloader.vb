@@ -42,6 +42,6 @@ Public Class WebDownloader
                 If result.Error Is Nothing AndAlso Not result.Cancelled AndAlso finish IsNot Nothing Then finish()
             End Sub
 
-        client.DownloadFileAsync(New Uri(url), archive)
+        client.DownloadFileAsync(New Uri(WebRequestHelper.ResolveUrl(url)), archive)
     End Sub
 End Class

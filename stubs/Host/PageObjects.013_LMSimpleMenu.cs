@@ -1,0 +1,7 @@
+namespace Host
+{
+    public static partial class PageObjects
+    {
+        private static readonly Entry s_simpleMenu = Register("Menu", "LMSimpleMenu.DLL", () => new LMSimpleMenu.OBJSimpleMenu());
+    }
+}
