@@ -85,4 +85,17 @@ Public Class CLogFontTests
         Assert.True(copy.CreateFont().Bold)
     End Sub
 
+    <Fact>
+    Public Sub ReadsTheLogFontStringsTheFontDialogsWrite()
+        Dim f As New CLogFont("", 0, 0)
+        f.fontcolorStr = "-21,0,0,0,400,0,0,0,0,3,2,0,34,10,20,30,Comic~Sans"
+        Assert.Equal(-21, f.lfHeight)
+        Assert.Equal(400, f.lfWeight)
+        Assert.Equal("Comic~Sans", f.lfFaceName)
+        Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), f.col.ToArgb())
+        Assert.Equal("-21,0,0,0,400,0,0,0,0,3,2,0,34,Comic~Sans", f.fontStr)
+        f.fontStr = "-13,0,0,0,700,1,0,0,0,3,2,0,34,Arial"
+        Assert.Equal("-13,0,0,0,700,1,0,0,0,3,2,0,34,10,20,30,Arial", f.fontcolorStr)
+    End Sub
+
 End Class

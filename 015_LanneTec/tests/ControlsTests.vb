@@ -96,7 +96,7 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub ChooseFontHandsTheDialogsFontBackToTheCaller()
-        Dim font As String = "Arial -16 400 0 0 0 0 0"
+        Dim font As String = "-16,0,0,0,400,0,0,0,0,3,2,0,34,0,0,0,Arial"
         Dim helpers As New VBHelpers()
         Using owner As New Form(), timer As New Timer With {.Interval = 100}
             owner.Show()
@@ -115,7 +115,7 @@ Public Class ControlsTests
             dpi = CInt(g.DpiY)
         End Using
         ' The face is what the machine's font list holds; height, weight and the black colour follow it.
-        Assert.EndsWith(" " & CInt(-24 * dpi / 72) & " 700 0 0 0 0 0", font)
+        Assert.StartsWith(CInt(-24 * dpi / 72) & ",0,0,0,700,0,0,0,0,3,2,0,34,0,0,0,", font)
     End Sub
 
     <Fact>
