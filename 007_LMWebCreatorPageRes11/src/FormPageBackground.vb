@@ -59,10 +59,6 @@ Public Class FormPageBackground
             UcLibColorCombo1.Init(AppCtx.Kernel)
             UcLibColorCombo2.Init(AppCtx.Kernel)
 
-            ' This runs before the page's masks are read below, so it sees an empty list and hides
-            ' both mask combos.
-            UpdateMaskColors()
-
             UcLibBGColor.Couleur = m_page.BGColor
 
             m_BackgroundFile = m_page.BackgroundFile
@@ -78,6 +74,7 @@ Public Class FormPageBackground
             Next
 
             m_page.GetMaskSource(m_masks.filename_src)
+            UpdateMaskColors()
             Dim blnM As Boolean = False
             ' nb is an Int32 and the comparison a Boolean, so Or works bitwise with True as -1:
             ' nb=2 and no file gives 2, nb=0 with a file gives -1, both nonzero and so True.
@@ -129,6 +126,8 @@ Public Class FormPageBackground
         If RadioBkFilename.Checked Then
 
             m_page.BackgroundFile = LmBackgroundFile.Text
+            ' The masks below replace the page's own.
+            m_page.ClearMasks()
             AppCtx.Kernel.RegenerateObjects()
         End If
 

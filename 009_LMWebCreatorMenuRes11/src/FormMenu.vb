@@ -40,9 +40,8 @@ Public Class FormMenu
 #End Region
 
     ''' <summary>
-    ''' lang must contain a hyphen, such as "en-US". With no hyphen, tablang(1) raises
-    ''' IndexOutOfRangeException. The culture is set on the calling thread, and it stays set after
-    ''' the dialog closes.
+    ''' lang is a culture name such as "en-US"; with no hyphen ("en") the sub-language is empty.
+    ''' The culture is set on the calling thread, and it stays set after the dialog closes.
     ''' </summary>
     Sub New(ByRef menu As CLMMenu, ByVal lang As String)
         MyBase.New()
@@ -61,7 +60,7 @@ Public Class FormMenu
         Dim tablang As String()
         tablang = lang.Split("-"c)
         Me.lang = tablang(0)
-        Me.slang = tablang(1)
+        Me.slang = If(tablang.Length > 1, tablang(1), "")
         LanneTec.VBHelpers.LMInitControls(Me.Controls)
     End Sub
 

@@ -54,9 +54,9 @@ Partial Public Class NETComClass
     Partial Public Class CMenuProps
         Inherits GlobalizedObject
 
-        Private m_netclass As Object
-        Private m_menu As LMHYPMENUWRP11.CLMMenu
-        Private m_kernel As LMHypKernelWrp11.CLMKernel
+        Friend m_netclass As Object
+        Friend m_menu As LMHYPMENUWRP11.CLMMenu
+        Friend m_kernel As LMHypKernelWrp11.CLMKernel
 
         ''' <summary>
         ''' References are stored as given without a check; the item's rules read the menu
@@ -262,14 +262,14 @@ Partial Public Class NETComClass
     ''' VB bounds are inclusive: (1) holds two entries and (2) holds three, matching the number
     ''' of strings the constructor assigns.
     ''' </summary>
-    Private m_OrientationChoice(1) As String
-    Private m_MenuStyleChoice(1) As String
-    Private m_FrameChoice(2) As String
-    Private m_DimensionItemsRootChoice(2) As String
-    Private m_DimensionSubItemsChoice(1) As String
+    Friend m_OrientationChoice(1) As String
+    Friend m_MenuStyleChoice(1) As String
+    Friend m_FrameChoice(2) As String
+    Friend m_DimensionItemsRootChoice(2) As String
+    Friend m_DimensionSubItemsChoice(1) As String
 
     '---- Item properties declarations
-    Private m_StyleChoice(2) As String
+    Friend m_StyleChoice(2) As String
 
     ''' <summary>
     ''' Hidden from the grid; it stays public for COM callers.
@@ -342,6 +342,7 @@ Partial Public Class NETComClass
         ' The object passed in is handed to the base class, which keeps the reference used to
         ' build the property descriptors.
         MyBase.SetObjectBase(obj)
+        Return m_object IsNot Nothing
     End Function
 
     '**********************************************************************************************
@@ -483,7 +484,7 @@ End Class
 Partial Public Class NETComClassMenuItem
     Inherits LanneTec.GlobalizedObject
 
-    Public Class CPropsOver
+    Partial Public Class CPropsOver
         Inherits NETComClassMenuItem.CMenuProps
 
         Public Class CPropsOverPropertyDescriptor

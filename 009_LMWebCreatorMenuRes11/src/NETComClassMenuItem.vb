@@ -12,7 +12,7 @@ Imports LMScriptParserPrj11
 ''' Property-grid wrapper around one menu item. Init must run before any property is read, since
 ''' every accessor dereferences the menu, the item or the kernel.
 ''' </summary>
-Public Class NETComClassMenuItem
+Partial Public Class NETComClassMenuItem
     Inherits GlobalizedObject
 
     Public m_kernel As CLMKernel
@@ -175,11 +175,11 @@ Public Class NETComClassMenuItem
     , GlobalizedCategoryAttribute("CAT_LINKSACTIONS")> _
     Public Overloads Property Link As CLink
         Get
-            ' Backed by the base class field that the constructor fills with a new CLink.
-            Return MyBase.m_link
+            ' Backed by the field that the constructor fills with a new CLink.
+            Return Me.m_link
         End Get
         Set(ByVal value As CLink)
-            MyBase.m_link = value
+            Me.m_link = value
         End Set
     End Property
     '-------------------------------------------------------------------------------------------

@@ -17,6 +17,9 @@ Public Class TabMenu
         m_menu.GetKernel(kernel)
         Dim lang As String
         kernel.GetAppliactionLanguage(lang)
+        If lang = "cht-TW" Then
+            lang = "zh-TW"
+        End If
 
         ' Record the menu's state before the dialog edits it, so that cancelling can roll every
         ' change back with one undo.

@@ -79,6 +79,14 @@ namespace Host
 
         private void PaintPage(object sender, PaintEventArgs e)
         {
+            var page = m_kernel.PageObject;
+            m_kernel.FindColorInPalette(page.BGColor, out double _, out int r, out int g, out int b, out int _, -1);
+            using (var brush = new SolidBrush(Color.FromArgb(r, g, b)))
+                e.Graphics.FillRectangle(brush, 0, 0, page.w, page.h);
+            string bgFile = page.BackgroundFile.Replace('\\', System.IO.Path.DirectorySeparatorChar);
+            if (bgFile != "" && System.IO.File.Exists(bgFile))
+                using (var img = Image.FromFile(bgFile))
+                    e.Graphics.DrawImage(img, 0, 0, img.Width, img.Height);
             foreach (var obj in m_kernel.Objects)
             {
                 obj.ManageObject.Draw(e.Graphics, obj.x, obj.y, obj.w, obj.h);

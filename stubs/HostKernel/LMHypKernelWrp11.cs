@@ -32,6 +32,15 @@ namespace LMHypKernelWrp11
         /// <summary>Creates the plug-in for a dllname; the host program registers its page objects here.</summary>
         public static Func<string, CLMManageObject> ObjectFactory = dll => null;
 
+        /// <summary>The kernel's own wrapper for a dllname that has one (the host's menus, three items to start); null gives a plain object.</summary>
+        public static Func<CLMKernel, string, string, CLMObject> WrapperFactory = (kernel, dll, name) =>
+        {
+            if (dll != "LMMENU.DLL") return null;
+            var menu = new LMHYPMENUWRP11.CLMMenu(kernel, name);
+            for (int i = 1; i <= 3; i++) menu.AddMenuItem("Item " + i);
+            return menu;
+        };
+
         public readonly List<CLMObject> Objects = new List<CLMObject>();
         private readonly Dictionary<string, string> m_appData = new Dictionary<string, string>();
 
@@ -64,7 +73,10 @@ namespace LMHypKernelWrp11
             int n = 1;
             string prefix = Path.GetFileNameWithoutExtension(dllname);
             while (Objects.Any(o => o.objectname == prefix + n)) n++;
-            var obj = new CLMObject(this, dllname, prefix + n) { x = x, y = y, ManageObject = manage };
+            var obj = WrapperFactory(this, dllname, prefix + n) ?? new CLMObject(this, dllname, prefix + n);
+            obj.x = x;
+            obj.y = y;
+            obj.ManageObject = manage;
             manage.Init(obj);
             int w = 100, h = 100;
             manage.GetDefaultWH(ref w, ref h);
@@ -80,7 +92,7 @@ namespace LMHypKernelWrp11
         /// <summary>
         /// Page file: a header, then for each object its dllname, name, geometry, the count of the
         /// records that follow, the object's page marker tag and the records its Save wrote; then
-        /// the page script.
+        /// the page script and the page's background colour and image.
         /// </summary>
         public void SavePage(string path)
         {
@@ -103,6 +115,8 @@ namespace LMHypKernelWrp11
                 for (int i = 0; i < lines.Length - 1; i++) fio.WriteRecordLine(lines[i]);
             }
             fio.WriteString(LMScript);
+            fio.WriteString(PageObject.BGColor);
+            fio.WriteString(PageObject.BackgroundFile);
             fio.Close();
             PageFilename = path;
         }
@@ -132,7 +146,9 @@ namespace LMHypKernelWrp11
                     var g = geom.Split(' ').Select(int.Parse).ToArray();
                     var manage = ObjectFactory(dll);
                     if (manage == null) { failed.Add(name); continue; }
-                    var obj = new CLMObject(this, dll, name) { x = g[0], y = g[1], w = g[2], h = g[3], ManageObject = manage };
+                    var obj = WrapperFactory(this, dll, name) ?? new CLMObject(this, dll, name);
+                    obj.x = g[0]; obj.y = g[1]; obj.w = g[2]; obj.h = g[3];
+                    obj.ManageObject = manage;
                     manage.Init(obj);
                     var objFio = KernFileIO.KernFileIO.FromRecords(records.ToString());
                     string tag = null;
@@ -141,8 +157,10 @@ namespace LMHypKernelWrp11
                     Objects.Add(obj);
                     manage.ReGenerate();
                 }
-                string script = null;
+                string script = null, bgColor = null, bgFile = null;
                 LMScript = fio.LoadStringW(ref script) ? script : "";
+                if (fio.LoadStringW(ref bgColor)) PageObject.BGColor = bgColor;
+                if (fio.LoadStringW(ref bgFile)) PageObject.BackgroundFile = bgFile;
             }
             finally
             {
@@ -192,6 +210,8 @@ namespace LMHypKernelWrp11
                 m.ExportDHTMLOtherScriptNext(nextFio, zindex, jsFio);
                 zindex++;
             }
+            FindColorInPalette(PageObject.BGColor, out double _, out int br, out int bg, out int bb, out int _, -1);
+            css.Insert(0, "body {background-color:rgb(" + br + "," + bg + "," + bb + ");" + PageBackgroundImageCSS() + "}\n");
             string html = "<!DOCTYPE html>\n<html>\n<head>\n<meta charset=\"utf-8\">\n<title>" + Path.GetFileNameWithoutExtension(htmlName) + "</title>\n"
                 + "<style>\n" + css + "</style>\n" + pre + "</head>\n<body>\n" + body
                 + "<script>\nvar LMObjects = []; var objindex = 0;\n"
@@ -206,6 +226,19 @@ namespace LMHypKernelWrp11
             File.WriteAllText(htmlName, html);
             if (js.Length > 0) File.WriteAllText(Path.ChangeExtension(htmlName, ".js"), js.ToString());
             return htmlName;
+        }
+    }
+
+    public partial class CLMKernel
+    {
+        /// <summary>The page's background image copied into the web folder's images, as CSS.</summary>
+        private string PageBackgroundImageCSS()
+        {
+            string file = PageObject.BackgroundFile.Replace('\\', Path.DirectorySeparatorChar);
+            if (file == "" || !File.Exists(file)) return "";
+            Directory.CreateDirectory(WebPath + "images");
+            File.Copy(file, WebPath + "images" + Path.DirectorySeparatorChar + Path.GetFileName(file), true);
+            return "background-image:url('images/" + Path.GetFileName(file) + "');";
         }
     }
 
