@@ -4,6 +4,8 @@
 ''' </summary>
 Public Class FormPropertyClass : Inherits LanneTec.ClassBasePropertiesObject
 
+  Private m_Form As KernelManageObject.CLMManageObject
+
   Public Sub New(ByVal objet As LMHypKernelWrp11.CLMObject, ByVal manobjet As KernelManageObject.CLMManageObject)
     MyBase.SetObjectBase(objet)
     m_Form = manobjet

@@ -44,7 +44,7 @@ Public Module Helpers
   ''' </summary>
   Public Function CLMBranchToJsonData(branch As CLMBranch) As JsonData
     Dim result As New JsonData
-    result.InitObject()
+    result.SetJsonType(JsonType.Object)
     result("LinkTo") = branch.LinkTo
     result("GadgetID") = branch.GadgetID
     result("Parameter") = branch.Parameter

@@ -30,9 +30,9 @@ Public Class OBJSimpleForm
         ReDim Preserve _eventsDescription(nCountEvents + 1)
 
         _events(nCountEvents) = "OnSubmit"
-        _eventsDescription(nCountEvents) = m_ResMan.GetString("RES_EVENT_ONSUBMIT")
+        _eventsDescription(nCountEvents) = m_ResMan.GetString("RES_EVENT_SUBMIT")
         _events(nCountEvents + 1) = "OnReset"
-        _eventsDescription(nCountEvents + 1) = m_ResMan.GetString("RES_EVENT_ONRESET")
+        _eventsDescription(nCountEvents + 1) = m_ResMan.GetString("RES_EVENT_RESET")
 
         m_objectwrp.SetEventsNameDescription(_events, _eventsDescription)
 
@@ -106,7 +106,7 @@ Public Class OBJSimpleForm
         m_content("config")("from") = "DATAFORM@formmail.example"
 
         m_content("elements") = New JsonData
-        m_content("elements").InitArray()
+        m_content("elements").SetJsonType(JsonType.Array)
 
         SetSerialAndActivation()
 
@@ -137,7 +137,7 @@ Public Class OBJSimpleForm
                 element("caption") = variableName
                 element("defaultValue") = ""
                 element("choices") = New JsonData
-                element("choices").InitArray()
+                element("choices").SetJsonType(JsonType.Array)
                 element("choices").Add("Option 1")
                 element("choices").Add("Option 2")
                 element("choices").Add("Option 3")
@@ -147,7 +147,7 @@ Public Class OBJSimpleForm
                 element("caption") = variableName
                 element("defaultValue") = ""
                 element("choices") = New JsonData
-                element("choices").InitArray()
+                element("choices").SetJsonType(JsonType.Array)
                 element("choices").Add("Option 1")
                 element("choices").Add("Option 2")
                 element("choices").Add("Option 3")
@@ -156,9 +156,9 @@ Public Class OBJSimpleForm
                 element("type") = CheckboxType
                 element("caption") = variableName
                 element("defaultValue") = New JsonData
-                element("defaultValue").InitArray()
+                element("defaultValue").SetJsonType(JsonType.Array)
                 element("choices") = New JsonData
-                element("choices").InitArray()
+                element("choices").SetJsonType(JsonType.Array)
                 element("choices").Add("Option 1")
                 element("choices").Add("Option 2")
                 element("choices").Add("Option 3")
@@ -170,7 +170,7 @@ Public Class OBJSimpleForm
             Case AgreeboxRGPDType
                 element("type") = AgreeboxRGPDType
                 element("choices") = New JsonData
-                element("choices").InitArray()
+                element("choices").SetJsonType(JsonType.Array)
                 element("choices").Add(m_ResMan.GetString("RES_ITEM_LABEL_RGPD"))
             Case SwitchType
                 element("type") = SwitchType
@@ -324,9 +324,9 @@ Public Class OBJSimpleForm
             Case Else
                 AddFormElement(TextType)
                 AddFormElement(AgreeboxRGPDType)
-                m_content("elements")(2)("variableName") = m_ResMan.GetString("RES_FFIELDNAME_RGDP")
+                m_content("elements")(1)("variableName") = m_ResMan.GetString("RES_FFIELDNAME_RGDP")
                 AddFormElement(PrivacyPolicyLinkType)
-                m_content("elements")(3)("variableName") = m_ResMan.GetString("RES_FFIELDNAME_PRIVACY_POLICY")
+                m_content("elements")(2)("variableName") = m_ResMan.GetString("RES_FFIELDNAME_PRIVACY_POLICY")
                 AddFormElement(SubmitType)
         End Select
     End Sub
@@ -387,10 +387,10 @@ Public Class OBJSimpleForm
             Try
                 SetSerialAndActivation()
 
-                If (Not m_content("config").Contains("textfontcolorStr")) Then
+                If (Not m_content("config").ContainsKey("textfontcolorStr")) Then
                     m_content("config")("textfontcolorStr") = New CLogFont("Arial", -11, 400).fontcolorStr
                 End If
-                If (Not m_content("config").Contains("submitfontcolorStr")) Then
+                If (Not m_content("config").ContainsKey("submitfontcolorStr")) Then
                     m_content("config")("submitfontcolorStr") = New CLogFont("Arial", -11, 400).fontcolorStr
                 End If
 
@@ -411,7 +411,11 @@ Public Class OBJSimpleForm
         m_content("config")("validation").Remove("serialNumber")
         m_content("config")("validation").Remove("activationKey")
 
-        Dim _str As String = JsonMapper.ToJson(m_content)
+        ' Written through a writer of its own: LitJson's JsonMapper.ToJson gives the text cached
+        ' before the elements or the config were edited.
+        Dim _writer As New JsonWriter()
+        m_content.ToJson(_writer)
+        Dim _str As String = _writer.ToString()
 
         WriteString(fio, _str)
 
@@ -564,9 +568,9 @@ Public Class OBJSimpleForm
                     extraClass += " form-element text-multiline-element"
                     'RGPD + agreebox
                     text += "<div style='margin-left: 25%; overflow: auto;'><label class='form-other-text' style=''>" & EscapeHtml(element("caption").ToString)
-                    Dim policybranch As JsonData = If(element.Contains("privacy-policy-branch"), element("privacy-policy-branch"), Nothing)
+                    Dim policybranch As JsonData = If(element.ContainsKey("privacy-policy-branch"), element("privacy-policy-branch"), Nothing)
                     Dim branch As CLMBranch = If(policybranch Is Nothing, New CLMBranch(), Helpers.JsonDataToCLMBranch(policybranch, m_kernel))
-                    Dim policytitle As String = If(element.Contains("privacy-policy-title"), element("privacy-policy-title").ToString(), "")
+                    Dim policytitle As String = If(element.ContainsKey("privacy-policy-title"), element("privacy-policy-title").ToString(), "")
 
                     If (branch.LinkTo.Length > 0 And policytitle.Length > 0) Then
                         Dim _branchAsDHTML As String = branch.ExportToDHTML()
@@ -632,7 +636,7 @@ Public Class OBJSimpleForm
         Dim result As String = ""
         Dim _a As Double
         Dim _r, _g, _b, _l As Integer
-        If m_content("config").Contains("fontcolor") AndAlso Not IsNothing(m_content("config")("fontcolor")) Then
+        If m_content("config").ContainsKey("fontcolor") AndAlso Not IsNothing(m_content("config")("fontcolor")) Then
             m_kernel.FindColorInPalette(m_content("config")("fontcolor").ToString, _a, _r, _g, _b, _l, -1)
             Dim textfontcolor As New LMUtilRes11.CLogFont("", 0, 0)
             textfontcolor.fontcolorStr = m_content("config")("textfontcolorStr").ToString
@@ -641,7 +645,7 @@ Public Class OBJSimpleForm
             m_content("config").Remove("fontcolor")
         End If
 
-        If m_content("config").Contains("submitfontcolor") AndAlso Not IsNothing(m_content("config")("submitfontcolor")) Then
+        If m_content("config").ContainsKey("submitfontcolor") AndAlso Not IsNothing(m_content("config")("submitfontcolor")) Then
             m_kernel.FindColorInPalette(m_content("config")("submitfontcolor").ToString, _a, _r, _g, _b, _l, -1)
             Dim submitfontcolor As New LMUtilRes11.CLogFont("", 0, 0)
             submitfontcolor.fontcolorStr = m_content("config")("submitfontcolorStr").ToString
@@ -863,6 +867,7 @@ Public Class OBJSimpleForm
 
         strCSSObj = MyBase.updateStrCSSObj(strCSSObj, cssParams, Nothing)
         fio.WriteString(strCSSObj & BuildCSSString())
+        Return True
     End Function
 
     Public Overrides Function ExportHTMLLayoutObjectPre(ByVal fio As KernFileIO.KernFileIO, ByVal strFrameStart As String, ByVal strFrameEnd As String, ByVal alt As String, ByVal userid As String, ByRef tab As Integer) As Boolean
@@ -911,8 +916,8 @@ Public Class OBJSimpleForm
                         fio.WriteString("LMObjects[objindex++] = LMInputSimpleField('" & ObjectName & "_" & sname & "-0','" & formName & "',1,0,0,null,0,null,false,false,false,true);")
                     Case PrivacyPolicyLinkType
                         Dim rgpdId As String = ObjectName & "_RGPD_" & _i.ToString
-                        Dim policybranch As JsonData = If(element.Contains("privacy-policy-branch"), element("privacy-policy-branch"), Nothing)
-                        Dim policytitle As String = If(element.Contains("privacy-policy-title"), element("privacy-policy-title").ToString(), "")
+                        Dim policybranch As JsonData = If(element.ContainsKey("privacy-policy-branch"), element("privacy-policy-branch"), Nothing)
+                        Dim policytitle As String = If(element.ContainsKey("privacy-policy-title"), element("privacy-policy-title").ToString(), "")
 
                         If (policybranch IsNot Nothing) And (policytitle.Length > 0) Then
                             fio.WriteString("LMPrivacyPolicyLink('" & rgpdId & "');")
@@ -945,16 +950,16 @@ Public Class OBJSimpleForm
     End Function
 
     Public Sub SetSerialAndActivation()
-        If Not m_content("config").Contains("validation") Then
+        If Not m_content("config").ContainsKey("validation") Then
             m_content("config")("validation") = New JsonData
         End If
 
-        If Not m_content("config")("validation").Contains(TechnologyEmail) Then
+        If Not m_content("config")("validation").ContainsKey(TechnologyEmail) Then
             m_content("config")("validation")(TechnologyEmail) = ""
         End If
 
         If Context.CoreCtx.LicenseIsValid Then
-            Dim _serialNumber As String = If(m_content("config")("validation").Contains("serialNumber"), m_content("config")("validation")("serialNumber").ToString, "")
+            Dim _serialNumber As String = If(m_content("config")("validation").ContainsKey("serialNumber"), m_content("config")("validation")("serialNumber").ToString, "")
             'first time, set serial and activation
             If _serialNumber = "" Then
                 m_content("config")("validation")("serialNumber") = Context.CoreCtx.SerialNumber
@@ -989,7 +994,9 @@ Public Class OBJSimpleForm
     Public Overrides Sub CopyFrom(obj As CLMManageObject)
         Dim objform As OBJSimpleForm = CType(obj, OBJSimpleForm)
 
-        Dim resultString As String = LitJson.JsonMapper.ToJson(objform.m_content)
+        Dim writer As New JsonWriter()
+        objform.m_content.ToJson(writer)
+        Dim resultString As String = writer.ToString()
         m_content = JsonMapper.ToObject(resultString)
     End Sub
 
@@ -1037,10 +1044,10 @@ Public Class OBJSimpleForm
     Protected Overrides Sub ApplyPropertyBagToObject(ByRef jsonDataContent As LitJson.JsonData)
         MyBase.ApplyPropertyBagToObject(jsonDataContent)
         Try
-            If jsonDataContent.Contains("PrimaryColor") AndAlso CStr(jsonDataContent("PrimaryColor")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("PrimaryColor") AndAlso CStr(jsonDataContent("PrimaryColor")) <> "NULL" Then
                 m_content("config")("color") = "PrimaryColor"
             End If
-            If jsonDataContent.Contains("BackgroundColor") AndAlso CStr(jsonDataContent("BackgroundColor")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("BackgroundColor") AndAlso CStr(jsonDataContent("BackgroundColor")) <> "NULL" Then
                 m_content("config")("backgroundcolor") = "BackgroundColor"
             End If
         Catch

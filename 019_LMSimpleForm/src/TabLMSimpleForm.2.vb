@@ -375,7 +375,7 @@ Partial Public Class TabLMSimpleForm
 
                 ' With no stored branch, a new link is created that opens in "_blank". m_branch
                 ' keeps whichever one is used for later editing of this element.
-                obj = If(data.Contains("privacy-policy-branch"), data("privacy-policy-branch"), Nothing)
+                obj = If(data.ContainsKey("privacy-policy-branch"), data("privacy-policy-branch"), Nothing)
                 If obj Is Nothing Then
                     m_branch = New LMHypKernelWrp11.CLMBranch
                     m_branch.BrowserWindowName = "_blank"
@@ -383,7 +383,7 @@ Partial Public Class TabLMSimpleForm
                     m_branch = JsonDataToCLMBranch(obj, m_kernel)
                 End If
                 agreeboxRGPDText.Text = data("caption").ToString
-                agreeboxRGPDPrivacyPolicyTitleText.Text = If(data.Contains("privacy-policy-title"), data("privacy-policy-title").ToString, "")
+                agreeboxRGPDPrivacyPolicyTitleText.Text = If(data.ContainsKey("privacy-policy-title"), data("privacy-policy-title").ToString, "")
                 agreeboxRGPDPrivacyPolicyLinkText.Text = m_branch.RelatifLinkTo
             Case "agreeboxRGPD"
                 submitButtonText.Text = data("choices")(0).ToString
@@ -534,9 +534,9 @@ Partial Public Class TabLMSimpleForm
         Dim index As Integer = ElementsListbox.SelectedIndex
         Dim i As Integer = 0
         Dim newlist As JsonData = New JsonData
-        ' InitArray keeps "elements" a JSON array even when the only element is deleted. An empty
+        ' SetJsonType(Array) keeps "elements" a JSON array even when the only element is deleted. An empty
         ' JsonData that never receives an Add is not typed as an array.
-        newlist.InitArray()
+        newlist.SetJsonType(JsonType.Array)
         For i = 0 To m_form.m_content("elements").Count - 1
             If Not (i = index) Then
                 newlist.Add(m_form.m_content("elements")(i))

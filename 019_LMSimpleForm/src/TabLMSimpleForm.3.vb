@@ -283,7 +283,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         ' The array is rebuilt without the selected entry.
         If i <> EditSelectChoices.SelectedIndex Then
@@ -316,7 +316,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         ' Matches the slot just above the selection. The Up button is enabled only when the
         ' selection is past index 0, so this never matches -1.
@@ -358,7 +358,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         ' Reading (i + 1) assumes the selection is not the last item, which the Down button's
         ' enable rule guarantees. With [A,B,C] and A selected, the result is [B,A,C] and the
@@ -506,7 +506,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         If i = EditRadioChoices.SelectedIndex - 1 Then
           ' Same swap as the select list. The written partner is skipped by the i += 1 below.
@@ -542,7 +542,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         ' (i + 1) exists because the Down button is disabled on the last item.
         If i = EditRadioChoices.SelectedIndex Then
@@ -578,7 +578,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         If i <> EditRadioChoices.SelectedIndex Then
           NewData.Add(m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices")(i))
@@ -678,7 +678,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         If i = EditCheckboxChoices.SelectedIndex - 1 Then
           ' Same swap as the select list. [A,B,C] with C selected becomes [A,C,B].
@@ -714,7 +714,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         ' (i + 1) exists because the Down button is disabled on the last item.
         If i = EditCheckboxChoices.SelectedIndex Then
@@ -749,7 +749,7 @@ Partial Public Class TabLMSimpleForm
       'because I simply got no answer trying to do remove in JsonData
       'I rewrite a new variable
       NewData = New JsonData
-      NewData.InitArray()
+      NewData.SetJsonType(JsonType.Array)
       For i = 0 To m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Count - 1
         If i <> EditCheckboxChoices.SelectedIndex Then
           NewData.Add(m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices")(i))
@@ -793,7 +793,7 @@ Partial Public Class TabLMSimpleForm
     ' The checkbox default is replaced by a new one-element array. This keeps the array shape that
     ' FillCheckboxDefaultChoiceComboBox iterates over.
     m_form.m_content("elements")(ElementsListbox.SelectedIndex)("defaultValue") = New JsonData
-    m_form.m_content("elements")(ElementsListbox.SelectedIndex)("defaultValue").InitArray()
+    m_form.m_content("elements")(ElementsListbox.SelectedIndex)("defaultValue").SetJsonType(JsonType.Array)
     m_form.m_content("elements")(ElementsListbox.SelectedIndex)("defaultValue").Add(EditCheckboxDefaultChoice.Text)
     RedrawObject()
   End Sub

@@ -57,7 +57,7 @@ Partial Public Class TabLMSimpleForm
         Dim ob As JsonData = m_form.m_content("elements")(ElementsListbox.SelectedIndex)
         PushUndo()
         ' An element may have no caption yet; OrElse reads ob("caption") only when the key exists.
-        If (Not ob.Contains("caption")) OrElse Not ob("caption").ToString() = agreeboxRGPDText.Text Then
+        If (Not ob.ContainsKey("caption")) OrElse Not ob("caption").ToString() = agreeboxRGPDText.Text Then
             ob("caption") = agreeboxRGPDText.Text
             changedSomething = True
         End If
@@ -81,7 +81,7 @@ Partial Public Class TabLMSimpleForm
 
         Dim ob As JsonData = m_form.m_content("elements")(ElementsListbox.SelectedIndex)
         PushUndo()
-        If (Not ob.Contains("privacy-policy-title")) OrElse Not ob("privacy-policy-title").ToString() = agreeboxRGPDPrivacyPolicyTitleText.Text Then
+        If (Not ob.ContainsKey("privacy-policy-title")) OrElse Not ob("privacy-policy-title").ToString() = agreeboxRGPDPrivacyPolicyTitleText.Text Then
             ob("privacy-policy-title") = agreeboxRGPDPrivacyPolicyTitleText.Text
             changedSomething = True
         End If
@@ -109,7 +109,7 @@ Partial Public Class TabLMSimpleForm
                 hadPPLinkType = True
                 ' A missing key gives Nothing here, so the element is never indexed by a key it
                 ' lacks.
-                Dim dt As JsonData = If(ob.Contains("privacy-policy-branch"), ob("privacy-policy-branch"), Nothing)
+                Dim dt As JsonData = If(ob.ContainsKey("privacy-policy-branch"), ob("privacy-policy-branch"), Nothing)
                 If dt Is Nothing Then
                     allhadBranch = False
                 End If
@@ -153,7 +153,7 @@ Partial Public Class TabLMSimpleForm
         ' current m_branch is kept.
         For Each ob As JsonData In m_form.m_content("elements")
             If ob("type").ToString() = "privacyPolicyLinkType" Then
-                Dim dt As JsonData = If(ob.Contains("privacy-policy-branch"), ob("privacy-policy-branch"), Nothing)
+                Dim dt As JsonData = If(ob.ContainsKey("privacy-policy-branch"), ob("privacy-policy-branch"), Nothing)
                 If dt IsNot Nothing Then
                     m_branch = Helpers.JsonDataToCLMBranch(dt, m_kernel)
                     Exit For

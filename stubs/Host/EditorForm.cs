@@ -63,7 +63,13 @@ namespace Host
             m_position.SetKernel(m_kernel);
             m_actions.SetKernel(m_kernel);
             m_rollOver.SetKernel(m_kernel);
-            m_kernel.Changed += (s, e) => { m_page.Invalidate(); m_grid.Refresh(); };
+            // A preview finished on a worker thread reports its change there: redraw on the window's thread.
+            m_kernel.Changed += (s, e) =>
+            {
+                if (InvokeRequired) { if (IsHandleCreated) BeginInvoke((Action)(() => { m_page.Invalidate(); m_grid.Refresh(); })); return; }
+                m_page.Invalidate();
+                m_grid.Refresh();
+            };
             m_tabs.Deselected += (s, e) => CommitTabs();
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);

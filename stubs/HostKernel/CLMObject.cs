@@ -107,13 +107,13 @@ namespace LMHypKernelWrp11
             eh = fh - margin_top - margin_bottom;
         }
 
-        /// <summary>The script events and actions an object offers; a page object has the mouse and load events.</summary>
+        /// <summary>The script events and actions an object offers: its own when it sets them (SetEventsNameDescription), else the mouse and load events.</summary>
         private static readonly string[] s_events = { "OnClick", "OnMouseOver", "OnMouseOut", "OnLoad" };
         private static readonly string[] s_actions = { "Show();", "Hide();" };
-        public void GetEventsName(out string[] names) => names = (string[])s_events.Clone();
-        public void GetEventsDescription(out string[] names) => names = new[] { "Click", "Mouse over", "Mouse out", "Page loaded" };
-        public void GetActionsName(out string[] names) => names = (string[])s_actions.Clone();
-        public void GetActionsDescription(out string[] names) => names = new[] { "Show", "Hide" };
+        public void GetEventsName(out string[] names) => names = (string[])(EventsName ?? s_events).Clone();
+        public void GetEventsDescription(out string[] names) => names = (string[])(EventsDescription ?? new[] { "Click", "Mouse over", "Mouse out", "Page loaded" }).Clone();
+        public void GetActionsName(out string[] names) => names = (string[])(ActionsName ?? s_actions).Clone();
+        public void GetActionsDescription(out string[] names) => names = (string[])(ActionsDescription ?? new[] { "Show", "Hide" }).Clone();
 
         /// <summary>No native bitmap handle is made here: 0, and the lists show the name alone.</summary>
         public int GetThumnail(int tw, int th) => 0;
