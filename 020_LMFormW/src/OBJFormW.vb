@@ -26,7 +26,7 @@ Public Class OBJFormW
 
     Public Const VALIDATION_UNDEFINED As String = "0"
 
-    Private m_content As JsonData
+    Public m_content As JsonData
     Dim m_bitmap As Bitmap = Nothing
 
     Dim m_ResMan As System.Resources.ResourceManager
@@ -108,7 +108,7 @@ Public Class OBJFormW
         m_content("config")("from") = "DATAFORM@forms.example"
 
         m_content("elements") = New JsonData()
-        m_content("elements").InitArray()
+        m_content("elements").SetJsonType(JsonType.Array)
 
         If LMWebCreatorCommon.Context.CoreCtx.LicenseIsValid Then
             m_content("config")("validation")("serialNumber") = LMWebCreatorCommon.Context.CoreCtx.SerialNumber
@@ -136,7 +136,7 @@ Public Class OBJFormW
                 newelement("caption") = variablename
                 newelement("defaultValue") = ""
                 newelement("choices") = New JsonData()
-                newelement("choices").InitArray()
+                newelement("choices").SetJsonType(JsonType.Array)
                 newelement("choices").Add("Option 1")
                 newelement("choices").Add("Option 2")
                 newelement("choices").Add("Option 3")
@@ -147,7 +147,7 @@ Public Class OBJFormW
                 newelement("caption") = variablename
                 newelement("defaultValue") = ""
                 newelement("choices") = New JsonData()
-                newelement("choices").InitArray()
+                newelement("choices").SetJsonType(JsonType.Array)
                 newelement("choices").Add("Option 1")
                 newelement("choices").Add("Option 2")
                 newelement("choices").Add("Option 3")
@@ -157,9 +157,9 @@ Public Class OBJFormW
                 newelement("type") = CheckboxType
                 newelement("caption") = variablename
                 newelement("defaultValue") = New JsonData()
-                newelement("defaultValue").InitArray()
+                newelement("defaultValue").SetJsonType(JsonType.Array)
                 newelement("choices") = New JsonData()
-                newelement("choices").InitArray()
+                newelement("choices").SetJsonType(JsonType.Array)
                 newelement("choices").Add("Option 1")
                 newelement("choices").Add("Option 2")
                 newelement("choices").Add("Option 3")
@@ -173,7 +173,7 @@ Public Class OBJFormW
             Case AgreeboxRGPDType
                 newelement("type") = AgreeboxRGPDType
                 newelement("choices") = New JsonData()
-                newelement("choices").InitArray()
+                newelement("choices").SetJsonType(JsonType.Array)
                 newelement("choices").Add(m_ResMan.GetString("RES_ITEM_LABEL_RGPD"))
 
             Case SwitchType
@@ -381,7 +381,11 @@ Public Class OBJFormW
 
     Public Overrides Function Save(ByVal fio As KernFileIO.KernFileIO) As Boolean
 
-        Dim buffer As String = JsonMapper.ToJson(Me.m_content)
+        ' Written through a writer of its own: JsonMapper.ToJson gives the text LitJson cached at
+        ' the last call, which misses the changes made since inside the elements or the config.
+        Dim writer As New JsonWriter()
+        Me.m_content.ToJson(writer)
+        Dim buffer As String = writer.ToString()
         fio.WriteString(buffer)
 
         Return True
@@ -390,6 +394,9 @@ Public Class OBJFormW
     Protected Overrides Function BuildHTMLString(Optional ByVal rgbString As String = "") As String
 
         Dim RetStr As String = ""
+        If rgbString <> "" Then
+            RetStr = RetStr & "<div style='" & rgbString & "'>"
+        End If
         RetStr = RetStr & "<div id='" & Me.ObjectName & "_Container' class='element-container'><div class='subcontainer'>"
         If Me.m_content("elements").Count = 0 Then
             RetStr = "<p>Your form will appear here after you have added some elements to it.</p>"
@@ -505,11 +512,11 @@ Public Class OBJFormW
                     Dim showRGPDId As String = ObjectName & "_RGPD_" & i.ToString()
 
                     objclasses &= " form-element text-multiline-element"
-                    RetStr = RetStr & "<div overflow: auto;'>" &
+                    RetStr = RetStr & "<div style='overflow: auto;'>" &
                         "<label class='form-other-text' style=''>" + EscapeHtml(currentobject("caption").ToString())
-                    Dim linkToAsJsonData As JsonData = If(currentobject.Contains("privacy-policy-branch"), currentobject("privacy-policy-branch"), Nothing)
+                    Dim linkToAsJsonData As JsonData = If(currentobject.ContainsKey("privacy-policy-branch"), currentobject("privacy-policy-branch"), Nothing)
                     Dim linkto As LMHypKernelWrp11.CLMBranch = If(linkToAsJsonData Is Nothing, New LMHypKernelWrp11.CLMBranch(), Helpers.JsonDataToCLMBranch(linkToAsJsonData, m_kernel))
-                    Dim privacyPolicyTitle As String = If(currentobject.Contains("privacy-policy-title"), currentobject("privacy-policy-title").ToString(), "")
+                    Dim privacyPolicyTitle As String = If(currentobject.ContainsKey("privacy-policy-title"), currentobject("privacy-policy-title").ToString(), "")
                     If linkto.LinkTo.Length > 0 And privacyPolicyTitle.Length > 0 Then
                         RetStr &= String.Format(" <a id='{0}' class='agreebox-link' title='{3}' href='{2}' target='_blank'>{1}</a>", showRGPDId, privacyPolicyTitle, linkto.GetLinkToForjQuery(), linkto.Title) & vbLf
                     ElseIf privacyPolicyTitle.Length > 0 Then
@@ -739,6 +746,7 @@ Public Class OBJFormW
 
         fio.WriteString(strCSSObj & Me.BuildCSSString() & "#" + Me.ObjectName + "_Container .subcontainer{margin-right: 2%; margin-left: 2%; position: relative;}" & vbLf)
 
+        Return True
     End Function
 
     Public Overrides Function ExportHTMLLayoutObjectPre(ByVal fio As KernFileIO.KernFileIO, ByVal strFrameStart As String, ByVal strFrameEnd As String, ByVal alt As String, ByVal userid As String, ByRef tab As Integer) As Boolean
@@ -760,8 +768,8 @@ Public Class OBJFormW
             Select Case currentobject("type").ToString
                 Case PrivacyPolicyLinkType
                     Dim showRGPDId As String = ObjectName & "_RGPD_" & i.ToString()
-                    Dim linkToAsJsonData As JsonData = If(currentobject.Contains("privacy-policy-branch"), currentobject("privacy-policy-branch"), Nothing)
-                    Dim privacyPolicyTitle As String = If(currentobject.Contains("privacy-policy-title"), currentobject("privacy-policy-title").ToString(), "")
+                    Dim linkToAsJsonData As JsonData = If(currentobject.ContainsKey("privacy-policy-branch"), currentobject("privacy-policy-branch"), Nothing)
+                    Dim privacyPolicyTitle As String = If(currentobject.ContainsKey("privacy-policy-title"), currentobject("privacy-policy-title").ToString(), "")
                     If linkToAsJsonData IsNot Nothing And privacyPolicyTitle.Length > 0 Then
                         fio.WriteString("LMPrivacyPolicyLink('" & showRGPDId & "');")
                     End If
@@ -813,7 +821,9 @@ Public Class OBJFormW
         Dim j As OBJFormW = obj
         Dim jsonString As String
 
-        jsonString = JsonMapper.ToJson(j.m_content)
+        Dim writer As New JsonWriter()
+        j.m_content.ToJson(writer)
+        jsonString = writer.ToString()
         Me.m_content = JsonMapper.ToObject(jsonString)
     End Sub
 

@@ -146,6 +146,7 @@ namespace Host
                 copy.y = m_copied.y + 10;
                 copy.w = m_copied.w;
                 copy.h = m_copied.h;
+                m_kernel.ReflectPropertyChange(copy.objectname);
                 Select(copy);
             });
         }
