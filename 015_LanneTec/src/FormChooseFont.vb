@@ -70,7 +70,7 @@ Public Class FormChooseFont
         ComboTextColor.Items.Add(New TextColor(CByte(128), CByte(128), CByte(128), m_ResMan.GetString("COLDARKGREY")))
 
         ' This entry must stay last, at index 16, because the selection handlers test for 16 and
-        ' the preset search covers only 0 to 15. It is white until a colour is picked.
+        ' the preset search covers only 0 to 15. ChooseFontStr loads the stored colour into it.
         ComboTextColor.Items.Add(New TextColor(CByte(255), CByte(255), CByte(255), m_ResMan.GetString("COLCUSTOM")))
 
     End Sub
@@ -166,8 +166,10 @@ Public Class FormChooseFont
         chkItalic.Checked = (logfont.lfItalic <> 0)
         chkUnderline.Checked = (logfont.lfUnderline <> 0)
 
-        ' The selection starts on the custom entry and moves to the first preset whose RGB equals
-        ' the stored colour; alpha is ignored.
+        ' The selection starts on the custom entry, holding the stored colour, and moves to the
+        ' first preset whose RGB equals the stored colour; alpha is ignored.
+        col = DirectCast(ComboTextColor.Items(16), TextColor)
+        col.r = logfont.col.R : col.g = logfont.col.G : col.b = logfont.col.B
         ComboTextColor.SelectedIndex = 16
         Dim i As Integer
         For i = 0 To 15

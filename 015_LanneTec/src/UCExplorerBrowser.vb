@@ -88,7 +88,8 @@ Public Class UCExplorerBrowser
         Try
             ' For an empty string, Mid$ gets a start of 0 and throws. The catch returns ""
             ' unchanged.
-            lAddBackSlash = (Mid$(directory, Len(directory), 1) <> "\")
+            ' A path already ending in the platform's separator keeps it ("/" must not become "/\").
+            lAddBackSlash = (Mid$(directory, Len(directory), 1) <> "\") AndAlso Not directory.EndsWith(IO.Path.DirectorySeparatorChar)
             If lAddBackSlash Then
                 directory = directory & "\"
             End If

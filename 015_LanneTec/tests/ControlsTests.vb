@@ -268,4 +268,193 @@ Public Class ControlsTests
         Assert.Throws(Of FileNotFoundException)(Sub() Util.GetRelativePath(m_dir & "a", m_dir & "none.txt"))
     End Sub
 
+    ''' <summary>Every control of a type under c, the dialogs of the framework (colour, file) included.</summary>
+    Private Shared Function AllOf(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
+        Dim found As New List(Of T)
+        For Each child As Control In c.Controls
+            If TypeOf child Is T Then found.Add(CType(child, T))
+            found.AddRange(AllOf(Of T)(child))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>Runs show while a timer answers the dialogs it opens: the pipette tip, then the colour dialog by its button.</summary>
+    Private Shared Function AnsweringColourDialog(Of TResult)(ByVal button As String, ByVal show As Func(Of TResult)) As TResult
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If TypeOf f Is FormDYK_Pipette Then
+                                               f.DialogResult = DialogResult.OK
+                                           ElseIf f.GetType().Namespace = "System.Windows.Forms" AndAlso f.Visible Then
+                                               AllOf(Of Button)(f).First(Function(b) b.Text = button).PerformClick()
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            Return show()
+        End Using
+    End Function
+
+    Private Class ColourEditor
+        Inherits CColorEditor
+        Public Kernel As CLMKernel
+        Public Written As String
+        Public Overrides Function GetKernel(o As Object) As Object
+            Return Kernel
+        End Function
+        Public Overrides Sub SetValue(o As Object, s As String)
+            Written = s
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ColourEditorOpensThePickerOnTheValueAndWritesItBackWithTheCustomColours()
+        Dim custom = Enumerable.Range(1, 16).Select(Function(i) ColorTranslator.ToWin32(Color.FromArgb(i, 2 * i, 3 * i))).ToArray()
+        m_kernel.SetCustomColors(custom)
+        Dim editor As New ColourEditor With {.Kernel = m_kernel}
+        Dim service As New EditorService With {.Instance = Props()}
+        Assert.Equal("10, 20, 30", AnsweringColourDialog("OK", Function() editor.EditValue(service, service, "10,20,30")))
+        Assert.Equal("10, 20, 30", editor.Written)
+        Dim kept As Integer() = Nothing
+        m_kernel.GetCustomColors(kept)
+        Assert.Equal(custom, kept)
+    End Sub
+
+    <Fact>
+    Public Sub ChooseColourCancelledKeepsTheCallersColour()
+        Dim r = 51, g = 102, b = 153
+        Assert.False(AnsweringColourDialog("Cancel", Function() New ComChooseColor().Execute(m_kernel, r, g, b)))
+        Assert.Equal({51, 102, 153}, {r, g, b})
+    End Sub
+
+    <Fact>
+    Public Sub ChooseFontKeepsTheFontsCustomColour()
+        Dim font As String = "-16,0,0,0,400,0,0,0,0,3,2,0,34,10,20,30,Arial"
+        Dim selected As Integer = -1
+        Using owner As New Form(), timer As New Timer With {.Interval = 100}
+            owner.Show()
+            AddHandler timer.Tick, Sub()
+                                       For Each f In Application.OpenForms.OfType(Of FormChooseFont)().ToList()
+                                           selected = Find(Of ComboBox)(f, "ComboTextColor").SelectedIndex
+                                           f.DialogResult = DialogResult.OK
+                                       Next
+                                   End Sub
+            timer.Start()
+            Assert.True(New FormChooseFont(m_kernel).ChooseFontStr(font))
+        End Using
+        Assert.Equal(16, selected)
+        Assert.Contains(",34,10,20,30,", font)
+    End Sub
+
+    Private Class ImageEditor
+        Inherits COpenImageFileEditor
+        Public Kernel As CLMKernel
+        Public Props As ClassBasePropertiesObject
+        Public Written As String
+        Public Overrides Function GetKernel(o As Object) As Object
+            Return Kernel
+        End Function
+        Public Overrides Function GetClassBasePropertiesObject(o As Object) As ClassBasePropertiesObject
+            Return Props
+        End Function
+        Public Overrides Sub SetValue(o As Object, s As String)
+            Written = s
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ImageFileEditorWritesTheChosenFileAndRemembersItsFolder()
+        Dim image = m_dir & "pic.png"
+        Using bmp As New Bitmap(4, 4)
+            bmp.Save(image)
+        End Using
+        ' The dialog opens in the folder the kernel remembers for images.
+        m_kernel.SetOpenFileInitialDirectory("Path_Images", image)
+        Dim p = Props()
+        Dim editor As New ImageEditor With {.Kernel = m_kernel, .Props = p}
+        Dim service As New EditorService With {.Instance = p}
+        Dim typed As Boolean = False
+        Using timer As New Timer With {.Interval = 300}
+            ' The file name is typed on one tick and Open pressed on the next, as a user would.
+            AddHandler timer.Tick, Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Namespace = "System.Windows.Forms" AndAlso x.Visible).ToList()
+                                           If Not typed Then
+                                               AllOf(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = "pic.png"
+                                           Else
+                                               AllOf(Of Button)(f).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                           End If
+                                           typed = True
+                                       Next
+                                   End Sub
+            timer.Start()
+            Assert.Equal(image, editor.EditValue(service, service, ""))
+        End Using
+        Assert.Equal(image, editor.Written)
+        Dim folder As String = Nothing
+        m_kernel.GetOpenFileInitialDirectory("Path_Images", folder)
+        Assert.Equal(m_dir.TrimEnd(Path.DirectorySeparatorChar), folder)
+    End Sub
+
+    <Fact>
+    Public Sub PaletteAppliesTheChosenStyleWithUndoAndAddsACustomColour()
+        ' UCPalette reads Lib\Palettes.lml from the program folder, which under xunit is the runner's.
+        Dim bin = Path.GetDirectoryName(GetType(ControlsTests).Assembly.Location)
+        Dim libDir = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Lib")
+        Directory.CreateDirectory(libDir)
+        File.Copy(Path.Combine(bin, "Lib", "Palettes.lml"), Path.Combine(libDir, "Palettes.lml"), True)
+        Dim r, g, b, t As Integer, name As String = Nothing
+        m_kernel.GetMaskColorAt(0, r, g, b, t, name)
+        Dim before = {r, g, b}
+        Using palette As New UCPalette()
+            palette.Init(m_kernel)
+            Dim styles = Find(Of ComboBox)(palette, "cboStyles")
+            Assert.Equal({"Ocean", "Forest"}, styles.Items.Cast(Of Object).Take(2).Select(Function(o) o.ToString()))
+            styles.SelectedIndex = 1
+            m_kernel.GetMaskColorAt(0, r, g, b, t, name)
+            Assert.Equal({34, 85, 34}, {r, g, b})
+            Assert.Equal("GlobalColor1", name)
+            Dim count = m_kernel.GetNMaskColor()
+            Find(Of Button)(palette, "butAddColor").PerformClick()
+            Assert.Equal(count + 1, m_kernel.GetNMaskColor())
+            m_kernel.Undo()
+            m_kernel.Undo()
+            m_kernel.GetMaskColorAt(0, r, g, b, t, name)
+            Assert.Equal(before, {r, g, b})
+            Assert.Equal(count, m_kernel.GetNMaskColor())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MetaTagsEditorTakesTheGeneratorsTags()
+        Dim service As New EditorService()
+        Using editor As New UCMetatagsEditor With {.m_service = service, .EditText = "old"}
+            Using timer As New Timer With {.Interval = 100}
+                AddHandler timer.Tick, Sub()
+                                           For Each f In Application.OpenForms.OfType(Of FormMetaGenerator)().ToList()
+                                               Find(Of TextBox)(f, "txtDescription").Text = "Cakes & bread"
+                                               Find(Of Button)(f, "butOK").PerformClick()
+                                           Next
+                                       End Sub
+                timer.Start()
+                Raise(editor, "ButMetaGenerator_Click", EventArgs.Empty)
+            End Using
+            Assert.StartsWith("<meta name=""description"" content=""Cakes &amp; bread"">", editor.EditText)
+            Assert.Contains("<meta name=""robots""", editor.EditText)
+            Raise(editor, "butOK_Click", EventArgs.Empty)
+            Assert.Equal(DialogResult.OK, editor.DialogResult)
+            Assert.True(service.Closed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MessageSpeedCancelClosesTheDropDownWithCancel()
+        Dim service As New EditorService()
+        Using speed As New UCMsgSpeed With {.m_service = service}
+            Assert.Equal(50, speed.TrackBarSpeed.Value)
+            Raise(speed, "butCancel_Click", EventArgs.Empty)
+            Assert.Equal(DialogResult.Cancel, speed.DialogResult)
+            Assert.True(service.Closed)
+        End Using
+    End Sub
+
 End Class

@@ -205,7 +205,7 @@ Public Class WizardsTests
             Dim node As New UCExplorerBrowser.LMTreeNode("tmp", 0, UCExplorerBrowser.LM_ENTRY_LEVEL.FOLDER, m_dir)
             tree.Nodes.Add(node)
             tree.SelectedNode = node
-            Assert.Equal(m_dir & "\", selected)
+            Assert.Equal(m_dir, selected)
             Assert.Equal({m_dir & "top.lwc", m_dir & "site" & Path.DirectorySeparatorChar & "site.lwc"}, browser.GetProjects().Select(Function(p) p.Replace("\", "").Replace("//", "/")))
         End Using
     End Sub
@@ -322,5 +322,17 @@ Public Class WizardsTests
                                                    End Sub, Function() New ComBranch().Execute(param, "en-US"))
         Assert.True(ok)
         Assert.NotNull(hosted)
+    End Sub
+
+    <Fact>
+    Public Sub ExplorerBrowserOpensTheFileSystemsRoot()
+        ' The root "/" was made "/\", which the file system takes for a network path: it never opened.
+        Using browser As New UCExplorerBrowser()
+            Dim computer = Find(Of TreeView)(browser, "TreeView1").Nodes.Cast(Of UCExplorerBrowser.LMTreeNode).Last()
+            Dim root = computer.Nodes.Cast(Of UCExplorerBrowser.LMTreeNode).First(Function(n) n.m_fullPath = Path.GetPathRoot(m_dir))
+            Assert.True(root.m_canExpand)
+            root.RefreshNode(browser)
+            Assert.Contains(m_dir.Split(Path.DirectorySeparatorChar)(1), root.Nodes.Cast(Of UCExplorerBrowser.LMTreeNode).Select(Function(n) n.m_text))
+        End Using
     End Sub
 End Class
