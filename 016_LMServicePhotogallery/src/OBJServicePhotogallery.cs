@@ -319,7 +319,7 @@ namespace LMServicePhotogallery
                 // The placeholder is rendered off-screen at the object's own size through Draw, so
                 // the exported image looks like the editor's placeholder.
                 this.Draw(g, 0, 0, w, h);
-                bmp.Export(path2, ImageFormat.Png);
+                bmp.Export(path2.Replace('\\', Path.DirectorySeparatorChar), ImageFormat.Png);
                 bmp.Clear();
                 bmp = null;
 
@@ -626,14 +626,14 @@ namespace LMServicePhotogallery
             {
                 // Errors are swallowed. When CurrentPhotogallery or SelectedAlbum is null, the
                 // assignments throw and the rest of the bag is skipped.
-                if (jsonDataContent["PhotoGalleryId"] != null)
+                if (jsonDataContent.ContainsKey("PhotoGalleryId"))
                 {
-                    CurrentPhotogallery.id = Convert.ToInt32(jsonDataContent["PhotoGalleryId"]);
+                    CurrentPhotogallery.id = Convert.ToInt32(jsonDataContent["PhotoGalleryId"].ToString());
                 }
 
-                if (jsonDataContent["PhotoGalleryAlbumId"] != null)
+                if (jsonDataContent.ContainsKey("PhotoGalleryAlbumId"))
                 {
-                    CurrentPhotogallery.SelectedAlbum.id = Convert.ToInt32(jsonDataContent["PhotoGalleryAlbumId"]);
+                    CurrentPhotogallery.SelectedAlbum.id = Convert.ToInt32(jsonDataContent["PhotoGalleryAlbumId"].ToString());
                 }
                 else
                 {

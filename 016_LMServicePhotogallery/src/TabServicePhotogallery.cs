@@ -60,6 +60,7 @@ namespace LMServicePhotogallery
         private CheckBox AlbumButtonVisibleCheckBox;
         internal LMUtilRes11.LMShadowLine LmShadowLine1;
         private UCWebServicesConnectionState webServicesConnectionState;
+        internal UCManageNameAndAlt UcManageNameAndAlt1;
         private IContainer components;
 
         #region "Constructeur"
@@ -376,8 +377,11 @@ namespace LMServicePhotogallery
             if (m_blnInitDone && m_instancesListIsReady)
             {
                 // The albums are refilled before the undo push, while CurrentPhotogallery still
-                // holds the old gallery, so that call changes no data.
+                // holds the old gallery; the flag is cleared meanwhile so the album list's own
+                // selection event changes no data.
+                m_instancesListIsReady = false;
                 fillCbxAlbums();
+                m_instancesListIsReady = true;
                 object objtmp = m_objwrp;
                 // The undo snapshot is taken before the object changes so undo restores the
                 // previous gallery.

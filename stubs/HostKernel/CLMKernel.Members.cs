@@ -68,19 +68,29 @@ namespace LMHypKernelWrp11
         public string GetCurrentTitlePage() => PageObject.Title;
 
         // Host notifications: the editor redraws the page.
-        /// <summary>The object is drawn anew after a change of its size or properties (once: a redraw that reports its own change stops here).</summary>
-        public void ReflectSizeChange(string name)
+        /// <summary>
+        /// The object is drawn anew after a change of its properties, or of its size when its size
+        /// differs from the one it was last drawn at (once: a redraw that reports its own change
+        /// stops here).
+        /// </summary>
+        public void ReflectSizeChange(string name) => Reflect(name, false);
+        public void ReflectPropertyChange(string name) => Reflect(name, true);
+
+        private void Reflect(string name, bool always)
         {
             var obj = Objects.FirstOrDefault(o => o.objectname == name);
-            if (obj?.ManageObject != null && m_regenerating.Add(name))
+            var size = obj == null ? Size.Empty : new Size(obj.w, obj.h);
+            bool sized = obj != null && m_regeneratedSize.TryGetValue(name, out Size last) && last == size;
+            if (obj?.ManageObject != null && (always || !sized) && m_regenerating.Add(name))
             {
+                m_regeneratedSize[name] = size;
                 try { obj.ManageObject.ReGenerate(); }
                 finally { m_regenerating.Remove(name); }
             }
             RaiseChanged();
         }
         private readonly HashSet<string> m_regenerating = new HashSet<string>();
-        public void ReflectPropertyChange(string name) => ReflectSizeChange(name);
+        private readonly Dictionary<string, Size> m_regeneratedSize = new Dictionary<string, Size>();
         public void PlaceFloatingBoxs() => RaiseChanged();
         public void ForceEventObjectModified() => RaiseChanged();
         public void RegenerateObjects()

@@ -16,7 +16,7 @@ using Newtonsoft.Json.Linq;
 
 namespace WebServices
 {
-    public class StandIn : IDisposable
+    public partial class StandIn : IDisposable
     {
         private readonly HttpListener m_listener = new HttpListener();
         private readonly Dictionary<string, string> m_accounts = new Dictionary<string, string> { ["demo@example.com"] = "demo" };
@@ -91,10 +91,12 @@ namespace WebServices
                 var login = JObject.Parse(body);
                 string email = (string)login["email"] ?? "", password = (string)login["password"] ?? "";
                 bool ok = m_accounts.TryGetValue(email, out string known) && known == password;
-                var answer = ok ? new JObject { ["success"] = true, ["accessToken"] = Guid.NewGuid().ToString("N") }
+                var answer = ok ? new JObject { ["success"] = true, ["accessToken"] = IssueToken(email) }
                                 : new JObject { ["success"] = false, ["message"] = "Invalid e-mail or password." };
                 Send(ctx, 200, "application/json", answer.ToString(Formatting.None));
             }
+            else if (IsPhotogallery(path))
+                AnswerPhotogallery(ctx, path);
             else if (path.StartsWith("/api/services/"))
                 Send(ctx, 404, "application/json", "{\"message\":\"Unknown service\"}");
             else if (path == "/register/webcreator")

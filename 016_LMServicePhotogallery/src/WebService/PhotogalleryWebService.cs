@@ -12,6 +12,10 @@ namespace LMServicePhotogallery.WebService
     /// </summary>
     public class PhotogalleryWebService : WebServicesManager
     {
+        public PhotogalleryWebService(ref LMHypKernelWrp11.CLMKernel kernel) : base(ref kernel)
+        {
+        }
+
         /// <summary>
         /// Récupère la liste des photogalleries
         /// </summary>
