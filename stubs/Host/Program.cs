@@ -41,6 +41,7 @@ namespace Host
                 ScnPath = Path.GetFullPath(project) + Path.DirectorySeparatorChar,
                 PageFilename = Path.Combine(Path.GetFullPath(project), "index.pag"),
             };
+            kernel.SetupjQTempDir();
             AppCtx.Kernel = kernel;
             AppCtx.BidonKernel = new CLMKernel();
 

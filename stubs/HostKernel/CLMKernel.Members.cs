@@ -289,6 +289,28 @@ namespace LMHypKernelWrp11
         /// <summary>The host's "page saved" event: a page file of the project was written (the editor redraws).</summary>
         public void SendEventSave(string pagename) => RaiseChanged();
 
-        public void SetupjQTempDir() => Directory.CreateDirectory(ScnPath + "temp");
+        /// <summary>
+        /// The project's temp folder, where the preview pages are written, with the script and style
+        /// folders of the program (wc-jquery, wc-jquerymobile) that they include.
+        /// </summary>
+        public void SetupjQTempDir()
+        {
+            Directory.CreateDirectory(ScnPath + "temp");
+            foreach (string folder in new[] { "wc-jquery", "wc-jquerymobile" })
+                CopyProgramFolder(folder, ScnPath + "temp" + Path.DirectorySeparatorChar + folder);
+        }
+
+        /// <summary>Copies a folder that ships beside the program, if there is one.</summary>
+        internal static void CopyProgramFolder(string folder, string destination)
+        {
+            string source = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, folder);
+            if (!Directory.Exists(source)) return;
+            foreach (string file in Directory.GetFiles(source, "*", SearchOption.AllDirectories))
+            {
+                string target = Path.Combine(destination, file.Substring(source.Length + 1));
+                Directory.CreateDirectory(Path.GetDirectoryName(target));
+                File.Copy(file, target, true);
+            }
+        }
     }
 }

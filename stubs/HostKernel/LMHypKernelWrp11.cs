@@ -210,6 +210,12 @@ namespace LMHypKernelWrp11
                 m.ExportDHTMLOtherScriptNext(nextFio, zindex, jsFio);
                 zindex++;
             }
+            // The program's script and style list (wc-jquery\include.txt), copied beside the page.
+            CopyProgramFolder("wc-jquery", WebPath + "wc-jquery");
+            string include = WebPath + "wc-jquery" + Path.DirectorySeparatorChar + "include.txt";
+            if (File.Exists(include))
+                foreach (string line in File.ReadAllLines(include).Where(l => l.Trim() != ""))
+                    pre.Insert(0, line.EndsWith(".css") ? "<link rel='stylesheet' href='wc-jquery/" + line.Trim() + "'>\n" : "<script src='wc-jquery/" + line.Trim() + "'></script>\n");
             FindColorInPalette(PageObject.BGColor, out double _, out int br, out int bg, out int bb, out int _, -1);
             css.Insert(0, "body {background-color:rgb(" + br + "," + bg + "," + bb + ");" + PageBackgroundImageCSS() + "}\n");
             string html = "<!DOCTYPE html>\n<html>\n<head>\n<meta charset=\"utf-8\">\n<title>" + Path.GetFileNameWithoutExtension(htmlName) + "</title>\n"
