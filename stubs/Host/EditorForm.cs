@@ -64,11 +64,11 @@ namespace Host
             m_actions.SetKernel(m_kernel);
             m_rollOver.SetKernel(m_kernel);
             // A preview finished on a worker thread reports its change there: redraw on the window's thread.
+            Action redraw = () => { m_page.Invalidate(); m_grid.Refresh(); };
             m_kernel.Changed += (s, e) =>
             {
-                if (InvokeRequired) { if (IsHandleCreated) BeginInvoke((Action)(() => { m_page.Invalidate(); m_grid.Refresh(); })); return; }
-                m_page.Invalidate();
-                m_grid.Refresh();
+                if (!InvokeRequired) redraw();
+                else if (IsHandleCreated) BeginInvoke(redraw);
             };
             m_tabs.Deselected += (s, e) => CommitTabs();
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };

@@ -240,7 +240,7 @@ namespace LMHypKernelWrp11
         /// <summary>The page's background image copied into the web folder's images, as CSS.</summary>
         private string PageBackgroundImageCSS()
         {
-            string file = PageObject.BackgroundFile.Replace('\\', Path.DirectorySeparatorChar);
+            string file = Local(PageObject.BackgroundFile);
             if (file == "" || !File.Exists(file)) return "";
             Directory.CreateDirectory(WebPath + "images");
             File.Copy(file, WebPath + "images" + Path.DirectorySeparatorChar + Path.GetFileName(file), true);
