@@ -179,11 +179,6 @@ Public Class NavbarTests
 
     <Fact>
     Public Sub DrawSnapsThePreviewAndTakesItsHeight()
-        Dim programDir = Path.GetDirectoryName(Application.ExecutablePath)
-        For Each folder In {"wc-jquery", "wc-jquerymobile"}
-            Directory.CreateDirectory(Path.Combine(programDir, folder))
-            If Not File.Exists(Path.Combine(programDir, folder, "include.txt")) Then File.WriteAllText(Path.Combine(programDir, folder, "include.txt"), "")
-        Next
         CoreCtx.IsHeadLess = False
         CoreCtx.ExecutablePath = Application.ExecutablePath
         Dim bar = ThreeItems()

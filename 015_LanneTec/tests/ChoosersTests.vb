@@ -6,17 +6,6 @@ Imports LMHypKernelWrp11
 Public Class ChoosersTests
     Inherits PageFixture
 
-    Public Sub New()
-        ' The libraries are read from the program folder: under xunit, the runner's.
-        Dim programDir = Path.GetDirectoryName(Application.ExecutablePath)
-        Dim shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Lib")
-        For Each f In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
-            Dim dest = Path.Combine(programDir, "Lib", f.Substring(shipped.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(dest))
-            If Not File.Exists(dest) Then File.Copy(f, dest)
-        Next
-    End Sub
-
     ''' <summary>Shows the form as the host does and runs its first activation.</summary>
     Private Shared Function Opened(Of T As Form)(ByVal form As T) As T
         form.Show()

@@ -397,11 +397,6 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub PaletteAppliesTheChosenStyleWithUndoAndAddsACustomColour()
-        ' UCPalette reads Lib\Palettes.lml from the program folder, which under xunit is the runner's.
-        Dim bin = Path.GetDirectoryName(GetType(ControlsTests).Assembly.Location)
-        Dim libDir = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Lib")
-        Directory.CreateDirectory(libDir)
-        File.Copy(Path.Combine(bin, "Lib", "Palettes.lml"), Path.Combine(libDir, "Palettes.lml"), True)
         Dim r, g, b, t As Integer, name As String = Nothing
         m_kernel.GetMaskColorAt(0, r, g, b, t, name)
         Dim before = {r, g, b}

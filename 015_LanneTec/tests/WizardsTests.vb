@@ -7,16 +7,7 @@ Imports LMWebCreatorCommon.Context
 Public Class WizardsTests
     Inherits PageFixture
 
-    Private ReadOnly m_programDir As String = Path.GetDirectoryName(Application.ExecutablePath)
-
     Public Sub New()
-        ' The wizards read their libraries from the program folder, which under xunit is the runner's.
-        Dim bin = Path.GetDirectoryName(GetType(WizardsTests).Assembly.Location)
-        For Each file In Directory.GetFiles(Path.Combine(bin, "Lib"), "*", SearchOption.AllDirectories).Concat({Path.Combine(bin, "mobile.ico")})
-            Dim target = Path.Combine(m_programDir, file.Substring(bin.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(target))
-            IO.File.Copy(file, target, True)
-        Next
         m_kernel.SetOpenFileInitialDirectory("Path_Projects", Path.Combine(m_dir, "projects", "_", "x"))
         CoreCtx.LicenseIsValid = False
     End Sub

@@ -188,6 +188,7 @@ Public Class FormFLVConverterTests
     Public Sub TheLanguageComesFromFlashVideoIni()
         Dim ini = Path.Combine(Application.StartupPath, "FlashVideo.ini")
         Dim culture = Thread.CurrentThread.CurrentUICulture
+        Dim shipped = File.ReadAllText(ini)
         Try
             File.WriteAllText(ini, "[FlashVideo]" & vbCrLf & "lang=fr-CA" & vbCrLf)
             Using New FormFLVConverter
@@ -198,7 +199,7 @@ Public Class FormFLVConverterTests
                 Assert.Equal("en-CA", Thread.CurrentThread.CurrentUICulture.Name)
             End Using
         Finally
-            File.Delete(ini)
+            File.WriteAllText(ini, shipped)
             Thread.CurrentThread.CurrentUICulture = culture
             Thread.CurrentThread.CurrentCulture = culture
         End Try

@@ -212,12 +212,6 @@ Public Class FormWTests
 
     <Fact>
     Public Sub DrawShowsTheSnapshotOfTheForm()
-        ' The preview page includes the script lists that ship beside the program.
-        Dim programDir = Path.GetDirectoryName(Application.ExecutablePath)
-        For Each folder In {"wc-jquery", "wc-jquerymobile"}
-            Directory.CreateDirectory(Path.Combine(programDir, folder))
-            If Not File.Exists(Path.Combine(programDir, folder, "include.txt")) Then File.WriteAllText(Path.Combine(programDir, folder, "include.txt"), "")
-        Next
         CoreCtx.IsHeadLess = False
         CoreCtx.ExecutablePath = Application.ExecutablePath
         InsertForm()
