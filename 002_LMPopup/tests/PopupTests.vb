@@ -219,6 +219,51 @@ Public Class PopupTests
         Assert.Equal("Fade", combo.Items(6).ToString())
     End Sub
 
+    <Fact>
+    Public Sub GeneralTabSettings_SurviveSaveAndOpen_AndReachTheExport()
+        Dim popup As OBJPopup = Insert()
+        Dim general As New LanneTec.LMTabGeneral()
+        general.SetKernel(m_kernel)
+        popup.SetTabOptions(general)
+        Find(Of CheckBox)(general, "chkDisplayAppear").Checked = False
+        Dim alternate = Find(Of TextBox)(general, "txtAlternate")
+        alternate.Text = "A window"
+        GetType(Control).GetMethod("OnLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(alternate, {EventArgs.Empty})
+        m_kernel.SavePage(m_kernel.PageFilename)
+
+        Assert.Empty(m_kernel.LoadPage(m_kernel.PageFilename))
+        m_kernel.Objects(0).ManageObject.SetTabOptions(general)
+        Assert.False(Find(Of CheckBox)(general, "chkDisplayAppear").Checked)
+        Assert.Equal("A window", alternate.Text)
+        Assert.Contains("autoOpen: false", File.ReadAllText(m_kernel.ExportPage()))
+    End Sub
+
+    <Fact>
+    Public Sub RollOver_OpensThePopupThroughItsOwnShow()
+        Insert().m_objectwrp.IsInitialyVisible = False
+        Insert()
+        ' What the roll-over tab writes for LMPopup2 showing LMPopup1.
+        m_kernel.LMScript = "function LMPopup2_OnMouseEnter()" & vbLf & "{" & vbLf & "  LMRollOver('LMPopup1', -1);" & vbLf & "}" & vbLf
+        Using browser As New CefSharp.OffScreen.ChromiumWebBrowser(New Uri(m_kernel.ExportPage()).AbsoluteUri) With {.Size = New Size(800, 600)}
+            ' The popup's Show, as its script sets it once the dialog is made, is the one called.
+            Dim shown = browser.EvaluateScriptAsync("var p = document.getElementById('LMPopup1'), shown = false; p.Show = function () { shown = true; };" &
+                                                    "document.getElementById('LMPopup2').onmouseenter(); shown").Result
+            Assert.True(shown.Success)
+            Assert.Equal("true", shown.Result)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageLoadedHandler_RunsWhenThePageHasLoaded()
+        Insert()
+        m_kernel.LMScript = "function LMPopup1_OnLoad()" & vbLf & "{" & vbLf & "  window.loadedTimes = (window.loadedTimes || 0) + 1;" & vbLf & "}" & vbLf
+        Using browser As New CefSharp.OffScreen.ChromiumWebBrowser(New Uri(m_kernel.ExportPage()).AbsoluteUri) With {.Size = New Size(800, 600)}
+            Dim loaded = browser.EvaluateScriptAsync("window.loadedTimes").Result
+            Assert.True(loaded.Success)
+            Assert.Equal(1, loaded.Result)
+        End Using
+    End Sub
+
     ''' <summary>Every setting field of the two popups is equal.</summary>
     Private Shared Sub AssertSame(a As OBJPopup, b As OBJPopup)
         For Each f As FieldInfo In GetType(OBJPopup).GetFields(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)

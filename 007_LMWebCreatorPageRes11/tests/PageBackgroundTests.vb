@@ -93,4 +93,42 @@ Public Class PageBackgroundTests
         Assert.Equal("", m_kernel.PageObject.BackgroundFile)
         Assert.Equal(0, m_kernel.UndoCount)
     End Sub
+
+    <Fact>
+    Public Sub MasksSurviveSaveAndOpen_AndTheExportPaintsThemInTheirColours()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "pagebg-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(dir)
+        Try
+            m_kernel.ScnPath = dir
+            m_kernel.WebPath = dir & "web" & IO.Path.DirectorySeparatorChar
+            ' A red image; the mask is painted black on its left half, white (not painted) elsewhere.
+            Using bg As New Bitmap(4, 2), mask As New Bitmap(4, 2), g = Graphics.FromImage(bg), gm = Graphics.FromImage(mask)
+                g.Clear(Color.Red)
+                gm.Clear(Color.White)
+                gm.FillRectangle(Brushes.Black, 0, 0, 2, 2)
+                bg.Save(dir & "bg.png")
+                mask.Save(dir & "m1.png")
+            End Using
+            m_kernel.PageObject.BackgroundFile = dir & "bg.png"
+            m_kernel.PageObject.AddMask(dir & "m1.png", "GlobalColor2")
+            Click(Open(), "ButOk_Click")
+            m_kernel.SavePage(dir & "index.pag")
+            m_kernel.PageObject.ClearMasks()
+
+            m_kernel.LoadPage(dir & "index.pag")
+            Dim n As Integer
+            m_kernel.PageObject.GetNMasks(n)
+            Assert.Equal(1, n)
+            Dim html = IO.File.ReadAllText(m_kernel.ExportPage())
+            Assert.Contains("background-image:url('images/bg.png')", html)
+            Dim r, g2, b, lum As Integer, alpha As Double
+            m_kernel.FindColorInPalette("GlobalColor2", alpha, r, g2, b, lum, -1)
+            Using exported As New Bitmap(dir & "web" & IO.Path.DirectorySeparatorChar & "images" & IO.Path.DirectorySeparatorChar & "bg.png")
+                Assert.Equal(Color.FromArgb(r, g2, b).ToArgb(), exported.GetPixel(1, 1).ToArgb())
+                Assert.Equal(Color.Red.ToArgb(), exported.GetPixel(3, 1).ToArgb())
+            End Using
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class

@@ -244,7 +244,7 @@ Public Class NavbarTests
         Assert.Contains("<li><a href=""my page.html"" data-transition=""slide"" data-icon=""home"" data-theme=""NorlaBex1"">Home</a></li>", html)
         Assert.Contains("<li><a href=""#"" data-theme=""NorlaBex1"">&nbsp;</a></li>", html)
         Assert.Contains("<li><a href=""#"" data-theme=""NorlaBex1"" class=""ui-btn-active"">Contact us</a></li>", html)
-        Assert.Contains("#NorlaBex1 {position:absolute;left:10px;top:10px;width:790px;z-index:1;}", html)
+        Assert.Contains("#NorlaBex1 {position:relative;margin:3px 0px 3px 0px;width:790px;z-index:1;}", html)
         ' Normal (255, 153, 0) and active (x 0.75) backgrounds.
         Assert.Contains(".ui-btn-up-NorlaBex1, .ui-btn-down-NorlaBex1, .ui-btn-hover-NorlaBex1 { background-color: rgb(255, 153, 0);", html)
         Assert.Contains(".ui-btn-active.ui-btn-up-NorlaBex1, ", html)

@@ -265,7 +265,7 @@ Public Class FormWTests
     Public Sub ExportWritesTheCssTheFormAndTheScripts()
         InsertForm()
         Dim html = ExportedHtml()
-        Assert.Contains("#LMFormW1 {position:absolute;left:10px;top:10px;width:790px;z-index:1;height:auto;}", html)
+        Assert.Contains("#LMFormW1 {position:relative;margin:3px 0px 3px 0px;width:790px;z-index:1;height:auto;}", html)
         Assert.Contains("#LMFormW1 .form-text-label{color: rgb(255, 153, 0); font-weight: bold;}", html)
         Assert.Contains("<input class='form-element text-singleline-element validation-5' data-theme='LMFormW1' type='text' name='E-mail' value='' />", html)
         Assert.Contains("<input required data-theme='LMFormW1' type=""checkbox"" name=""Consent[]"" class='agreeRGPD'", html)

@@ -181,7 +181,9 @@ namespace Host
             using (var dlg = new FolderBrowserDialog())
             {
                 if (dlg.ShowDialog(this) != DialogResult.OK) return;
-                m_kernel.WebPath = dlg.SelectedPath.TrimEnd('/', '\\') + System.IO.Path.DirectorySeparatorChar;
+                // With no folder picked, OK takes the dialog's first entry: its root folder.
+                string folder = dlg.SelectedPath != "" ? dlg.SelectedPath : Environment.GetFolderPath(dlg.RootFolder);
+                m_kernel.WebPath = folder.TrimEnd('/', '\\') + System.IO.Path.DirectorySeparatorChar;
                 Run(() => MessageBox.Show(this, "Exported " + m_kernel.ExportPage()));
             }
         }

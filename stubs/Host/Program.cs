@@ -14,6 +14,9 @@ using System.Windows.Forms;
 using LMHypKernelWrp11;
 using LMWebCreatorCommon.Context;
 
+// The host's one version: its assembly's, which the screens send (the template creator's "vers"), and CoreCtx.ProductVersion.
+[assembly: System.Reflection.AssemblyVersion("1.0.0.0")]
+
 namespace Host
 {
     public static class Program
@@ -31,7 +34,7 @@ namespace Host
             CoreCtx.IsMobile = Has("--mobile");
             CoreCtx.IsHeadLess = Has("--exit");
             CoreCtx.ExecutablePath = AppDomain.CurrentDomain.BaseDirectory;
-            CoreCtx.ProductVersion = "1.0.0.0";
+            CoreCtx.ProductVersion = typeof(Program).Assembly.GetName().Version.ToString();
             CLMKernel.ObjectFactory = PageObjects.Create;
 
             string project = Arg("--project") ?? Path.Combine(Path.GetTempPath(), "host-project");

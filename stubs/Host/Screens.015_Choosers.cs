@@ -29,18 +29,18 @@ namespace Host
                     Report(owner, "Image library", Describe(form.m_ImageSelect));
         });
 
-        // The library functions own their dialog to the first open form: the editor's menu only.
-        private static readonly Entry s_tileLibrary = Register("Tile library...", "tile-library", (kernel, owner) =>
+        // The library functions own their dialog to the first open form.
+        private static readonly Entry s_tileLibrary = Register("Tile library...", "tile-library", (kernel, owner) => WithOpenForm(() =>
         {
             FormSelectImage.LibImage image = null;
             if (new Util().GetImageTileFromLibrairie(null, ref image)) Report(owner, "Tile library", Describe(image));
-        });
+        }));
 
-        private static readonly Entry s_soundLibrary = Register("Sound library...", "sound-library", (kernel, owner) =>
+        private static readonly Entry s_soundLibrary = Register("Sound library...", "sound-library", (kernel, owner) => WithOpenForm(() =>
         {
             string sound = null;
             if (new Util().GetSoundFromLibrairie(null, ref sound)) Report(owner, "Sound library", sound);
-        });
+        }));
 
         private static readonly Entry s_pageChooser = Register("Page chooser...", "page-chooser", (kernel, owner) =>
         {

@@ -2,7 +2,9 @@
 // as the host's kernel keeps them, with the members the parts call.
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
+using System.Reflection;
 
 namespace LMHypKernelWrp11
 {
@@ -72,7 +74,12 @@ namespace LMHypKernelWrp11
         }
 
         private readonly CLMToolTip m_toolTip = new CLMToolTip();
-        public void GetToolTip(out CLMToolTip tip) => tip = m_toolTip;
+        /// <summary>The tooltip shows the object's alternate text.</summary>
+        public void GetToolTip(out CLMToolTip tip)
+        {
+            m_toolTip.Message = TextToolTip;
+            tip = m_toolTip;
+        }
 
         public string Info() => dllname + " " + objectname + " (" + x + ", " + y + ", " + w + " x " + h + ")";
 
@@ -126,6 +133,40 @@ namespace LMHypKernelWrp11
         }
 
         internal CLMObject Snapshot() => (CLMObject)MemberwiseClone();
+
+        /// <summary>The object's settings that the shared tabs edit (not its name, type or geometry), as the page file keeps them.</summary>
+        private static IEnumerable<PropertyInfo> SavedFields() => typeof(CLMObject).GetProperties().Where(p => p.CanWrite && p.CanRead
+            && new[] { typeof(bool), typeof(int), typeof(double), typeof(string) }.Contains(p.PropertyType)
+            && !new[] { "dllname", "objectname", "x", "y", "w", "h", "IsSelected" }.Contains(p.Name));
+
+        /// <summary>A count, then one "name=value" record a field.</summary>
+        internal void SaveFields(KernFileIO.KernFileIO fio)
+        {
+            var fields = SavedFields().ToList();
+            fio.WriteString(fields.Count.ToString());
+            foreach (var p in fields) fio.WriteString(p.Name + "=" + Convert.ToString(p.GetValue(this), CultureInfo.InvariantCulture));
+        }
+
+        /// <summary>Reads the records that SaveFields wrote.</summary>
+        internal static List<string> ReadFields(KernFileIO.KernFileIO fio)
+        {
+            string s = null;
+            fio.LoadStringW(ref s);
+            var records = new List<string>();
+            for (int n = int.Parse(s); n > 0 && fio.LoadStringW(ref s); n--) records.Add(s);
+            return records;
+        }
+
+        /// <summary>Sets the fields that ReadFields read; a field this object no longer has is skipped.</summary>
+        internal void ApplyFields(List<string> records)
+        {
+            foreach (string s in records)
+            {
+                int eq = s.IndexOf('=');
+                var p = SavedFields().FirstOrDefault(f => f.Name == s.Substring(0, eq));
+                p?.SetValue(this, Convert.ChangeType(s.Substring(eq + 1), p.PropertyType, CultureInfo.InvariantCulture));
+            }
+        }
 
         internal void RestoreFrom(CLMObject s)
         {

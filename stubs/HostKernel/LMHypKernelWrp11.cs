@@ -90,14 +90,16 @@ namespace LMHypKernelWrp11
         }
 
         /// <summary>
-        /// Page file: a header, then for each object its dllname, name, geometry, the count of the
-        /// records that follow, the object's page marker tag and the records its Save wrote; then
-        /// the page script and the page's background colour and image.
+        /// Page file: a header, then for each object its dllname, name, geometry, its settings
+        /// (CLMObject.SaveFields), the count of the records that follow, the object's page marker
+        /// tag and the records its Save wrote; then the page script, the page's background colour
+        /// and image, the image its masks recolour and the masks (file and colour). A "PAGE 1"
+        /// file has no settings and no masks.
         /// </summary>
         public void SavePage(string path)
         {
             var fio = KernFileIO.KernFileIO.Create(path);
-            fio.WriteString("PAGE 1");
+            fio.WriteString("PAGE 2");
             fio.WriteString(Objects.Count.ToString());
             foreach (var obj in Objects)
             {
@@ -111,12 +113,20 @@ namespace LMHypKernelWrp11
                 fio.WriteString(obj.dllname);
                 fio.WriteString(obj.objectname);
                 fio.WriteString(obj.x + " " + obj.y + " " + obj.w + " " + obj.h);
+                obj.SaveFields(fio);
                 fio.WriteString((lines.Length - 1).ToString());
                 for (int i = 0; i < lines.Length - 1; i++) fio.WriteRecordLine(lines[i]);
             }
             fio.WriteString(LMScript);
             fio.WriteString(PageObject.BGColor);
             fio.WriteString(PageObject.BackgroundFile);
+            fio.WriteString(PageObject.m_maskSource);
+            fio.WriteString(PageObject.m_masks.Count.ToString());
+            foreach (var mask in PageObject.m_masks)
+            {
+                fio.WriteString(mask.Key);
+                fio.WriteString(mask.Value);
+            }
             fio.Close();
             PageFilename = path;
         }
@@ -130,7 +140,8 @@ namespace LMHypKernelWrp11
             {
                 string s = null;
                 fio.LoadStringW(ref s);
-                if (s != "PAGE 1") throw new InvalidDataException("not a page file: " + path);
+                if (s != "PAGE 1" && s != "PAGE 2") throw new InvalidDataException("not a page file: " + path);
+                bool fields = s == "PAGE 2";
                 Objects.Clear();
                 fio.LoadStringW(ref s);
                 int count = int.Parse(s);
@@ -140,6 +151,7 @@ namespace LMHypKernelWrp11
                     fio.LoadStringW(ref dll);
                     fio.LoadStringW(ref name);
                     fio.LoadStringW(ref geom);
+                    var settings = fields ? CLMObject.ReadFields(fio) : new List<string>();
                     fio.LoadStringW(ref nrec);
                     var records = new StringBuilder();
                     for (int r = int.Parse(nrec); r > 0; r--) records.Append(fio.ReadRecordLine()).Append('\n');
@@ -150,6 +162,7 @@ namespace LMHypKernelWrp11
                     obj.x = g[0]; obj.y = g[1]; obj.w = g[2]; obj.h = g[3];
                     obj.ManageObject = manage;
                     manage.Init(obj);
+                    obj.ApplyFields(settings);
                     var objFio = KernFileIO.KernFileIO.FromRecords(records.ToString());
                     string tag = null;
                     objFio.LoadStringW(ref tag);
@@ -161,6 +174,20 @@ namespace LMHypKernelWrp11
                 LMScript = fio.LoadStringW(ref script) ? script : "";
                 if (fio.LoadStringW(ref bgColor)) PageObject.BGColor = bgColor;
                 if (fio.LoadStringW(ref bgFile)) PageObject.BackgroundFile = bgFile;
+                PageObject.ClearMasks();
+                PageObject.SetMaskSource("");
+                if (fields && fio.LoadStringW(ref s))
+                {
+                    PageObject.SetMaskSource(s);
+                    fio.LoadStringW(ref s);
+                    for (int n = int.Parse(s); n > 0; n--)
+                    {
+                        string file = null, color = null;
+                        fio.LoadStringW(ref file);
+                        fio.LoadStringW(ref color);
+                        PageObject.AddMask(file, color);
+                    }
+                }
             }
             finally
             {
@@ -201,10 +228,12 @@ namespace LMHypKernelWrp11
             {
                 var m = obj.ManageObject;
                 string id = obj.objectname;
-                string cssObj = "#" + id + " {position:absolute;left:" + obj.x + "px;top:" + obj.y + "px;width:" + obj.w + "px;height:" + obj.h + "px;z-index:" + zindex + ";}";
+                // A floating (mobile) object takes its place in the page's flow, with its margins.
+                string cssObj = "#" + id + " {" + (obj.floating != 0 ? "position:relative;margin:" + obj.margin_top + "px " + obj.margin_right + "px " + obj.margin_bottom + "px " + obj.margin_left + "px;"
+                    : "position:absolute;left:" + obj.x + "px;top:" + obj.y + "px;") + "width:" + obj.w + "px;height:" + obj.h + "px;z-index:" + zindex + ";}";
                 m.ExportCSSObject(cssFio, cssObj, "", id, zindex, obj.IsInitialyVisible, obj.x, obj.y, obj.w, obj.h);
                 int tab = 1;
-                m.ExportHTMLLayoutObjectPre(bodyFio, "", "", obj.objectname, id, ref tab);
+                m.ExportHTMLLayoutObjectPre(bodyFio, "", "", obj.TextToolTip, id, ref tab);
                 m.ExportToDHTML(scriptFio, id, "'" + id + "'");
                 m.ExportDHTMLOtherScriptPre(preFio, zindex, jsFio);
                 m.ExportDHTMLOtherScriptNext(nextFio, zindex, jsFio);
@@ -222,11 +251,13 @@ namespace LMHypKernelWrp11
                 + "<style>\n" + css + "</style>\n" + pre + "</head>\n<body>\n" + body
                 + "<script>\nvar LMObjects = []; var objindex = 0;\n"
                 + "function LMDiv(id) { var e = document.getElementById(id); if (e) { e.Show = function () { e.style.visibility = 'visible'; }; e.Hide = function () { e.style.visibility = 'hidden'; }; } return e; }\n"
-                + "function LMRollOver(id, visible) { var e = LMDiv(id); if (e) { if (visible) e.Show(); else e.Hide(); } }\n"
+                + "function LMRollOver(id, visible) { var e = document.getElementById(id); if (e) { if (visible) e.Show(); else e.Hide(); } }\n"
                 + script + LMScript
                 + string.Concat(Objects.Select(o => "LMDiv('" + o.objectname + "');\n"))
                 + string.Concat(Objects.SelectMany(o => new[] { "OnClick", "OnMouseEnter", "OnMouseLeave", "OnMouseOver", "OnMouseOut" }.Select(ev =>
                     "if (typeof " + o.objectname + "_" + ev + " === 'function') document.getElementById('" + o.objectname + "')." + ev.ToLowerInvariant() + " = " + o.objectname + "_" + ev + ";\n")))
+                // "Page loaded": the handler runs when the page has loaded.
+                + string.Concat(Objects.Select(o => "if (typeof " + o.objectname + "_OnLoad === 'function') window.addEventListener('load', " + o.objectname + "_OnLoad);\n"))
                 + "</script>\n"
                 + next + "</body>\n</html>\n";
             File.WriteAllText(htmlName, html);
@@ -237,14 +268,44 @@ namespace LMHypKernelWrp11
 
     public partial class CLMKernel
     {
-        /// <summary>The page's background image copied into the web folder's images, as CSS.</summary>
+        /// <summary>
+        /// The page's background image in the web folder's images, as CSS: the image as it is, or,
+        /// when the page has masks, the image the masks recolour (its mask source, else the
+        /// background image) with each mask's palette colour where that mask is painted.
+        /// </summary>
         private string PageBackgroundImageCSS()
         {
-            string file = Local(PageObject.BackgroundFile);
+            string file = Local(FileToAbsolutePath(PageObject.m_maskSource != "" && PageObject.m_masks.Count > 0 ? PageObject.m_maskSource : PageObject.BackgroundFile));
             if (file == "" || !File.Exists(file)) return "";
             Directory.CreateDirectory(WebPath + "images");
-            File.Copy(file, WebPath + "images" + Path.DirectorySeparatorChar + Path.GetFileName(file), true);
-            return "background-image:url('images/" + Path.GetFileName(file) + "');";
+            string name = PageObject.m_masks.Count > 0 ? Path.GetFileNameWithoutExtension(file) + ".png" : Path.GetFileName(file);
+            string target = WebPath + "images" + Path.DirectorySeparatorChar + name;
+            if (PageObject.m_masks.Count == 0) File.Copy(file, target, true);
+            else using (var bmp = MaskedImage(file)) bmp.Save(target, System.Drawing.Imaging.ImageFormat.Png);
+            return "background-image:url('images/" + name + "');";
+        }
+
+        /// <summary>A mask is painted where its pixel is neither transparent nor white; it is stretched to the image's size.</summary>
+        private System.Drawing.Bitmap MaskedImage(string file)
+        {
+            System.Drawing.Bitmap bmp;
+            using (var img = System.Drawing.Image.FromFile(file)) bmp = new System.Drawing.Bitmap(img);
+            foreach (var mask in PageObject.m_masks)
+            {
+                string maskFile = Local(FileToAbsolutePath(mask.Key));
+                if (!File.Exists(maskFile)) continue;
+                FindColorInPalette(mask.Value, out double _, out int r, out int g, out int b, out int _, -1);
+                using (var img = System.Drawing.Image.FromFile(maskFile))
+                using (var painted = new System.Drawing.Bitmap(img, bmp.Width, bmp.Height))
+                    for (int y = 0; y < bmp.Height; y++)
+                        for (int x = 0; x < bmp.Width; x++)
+                        {
+                            var p = painted.GetPixel(x, y);
+                            if (p.A > 0 && (p.R & p.G & p.B) != 255)
+                                bmp.SetPixel(x, y, System.Drawing.Color.FromArgb(bmp.GetPixel(x, y).A, r, g, b));
+                        }
+            }
+            return bmp;
         }
     }
 

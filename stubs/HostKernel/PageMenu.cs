@@ -474,7 +474,11 @@ namespace LMHYPMENUWRP11
             {
                 var props = GetItemProps(item, false);
                 Size text;
-                using (var font = props.GetFont()) text = TextRenderer.MeasureText(item.CaptionNormal ?? "", font);
+                // Measured on a bitmap, not the display: an unattended run has none.
+                using (var font = props.GetFont())
+                using (var bmp = new Bitmap(1, 1))
+                using (var g = Graphics.FromImage(bmp))
+                    text = Size.Ceiling(g.MeasureString(item.CaptionNormal ?? "", font));
                 if (Style == 1 && File.Exists(props.BmpFilename))
                     using (var img = Image.FromFile(props.BmpFilename)) text = img.Size;
                 sizes.Add(new Size(text.Width + 12, text.Height + 8));
