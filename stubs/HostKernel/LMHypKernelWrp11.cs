@@ -275,7 +275,8 @@ namespace LMHypKernelWrp11
         /// </summary>
         private string PageBackgroundImageCSS()
         {
-            string file = Local(FileToAbsolutePath(PageObject.m_maskSource != "" && PageObject.m_masks.Count > 0 ? PageObject.m_maskSource : PageObject.BackgroundFile));
+            string file = Local(FileToAbsolutePath(PageObject.m_maskSource));
+            if (PageObject.m_masks.Count == 0 || !File.Exists(file)) file = Local(FileToAbsolutePath(PageObject.BackgroundFile));
             if (file == "" || !File.Exists(file)) return "";
             Directory.CreateDirectory(WebPath + "images");
             string name = PageObject.m_masks.Count > 0 ? Path.GetFileNameWithoutExtension(file) + ".png" : Path.GetFileName(file);
@@ -285,7 +286,7 @@ namespace LMHypKernelWrp11
             return "background-image:url('images/" + name + "');";
         }
 
-        /// <summary>A mask is painted where its pixel is neither transparent nor white; it is stretched to the image's size.</summary>
+        /// <summary>A mask image is painted where its pixel is neither transparent nor white; it is stretched to the image's size. A grey-value mask ("Value:N") is not drawn.</summary>
         private System.Drawing.Bitmap MaskedImage(string file)
         {
             System.Drawing.Bitmap bmp;
