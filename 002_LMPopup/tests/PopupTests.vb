@@ -255,12 +255,11 @@ Public Class PopupTests
 
     <Fact>
     Public Sub PageLoadedHandler_RunsWhenThePageHasLoaded()
-        Insert()
-        m_kernel.LMScript = "function LMPopup1_OnLoad()" & vbLf & "{" & vbLf & "  window.loadedTimes = (window.loadedTimes || 0) + 1;" & vbLf & "}" & vbLf
-        Using browser As New CefSharp.OffScreen.ChromiumWebBrowser(New Uri(m_kernel.ExportPage()).AbsoluteUri) With {.Size = New Size(800, 600)}
-            Dim loaded = browser.EvaluateScriptAsync("window.loadedTimes").Result
-            Assert.True(loaded.Success)
-            Assert.Equal(1, loaded.Result)
+        Insert().m_objectwrp.IsInitialyVisible = False
+        m_kernel.LMScript = "function LMPopup1_OnLoad()" & vbLf & "{" & vbLf & "  document.body.style.background = 'rgb(0, 255, 0)';" & vbLf & "}" & vbLf
+        Using browser As New CefSharp.OffScreen.ChromiumWebBrowser(New Uri(m_kernel.ExportPage()).AbsoluteUri) With {.Size = New Size(200, 200)},
+              shot As New Bitmap(New MemoryStream(browser.CaptureScreenshotAsync().Result))
+            Assert.Equal(Color.Lime.ToArgb(), shot.GetPixel(190, 190).ToArgb())
         End Using
     End Sub
 

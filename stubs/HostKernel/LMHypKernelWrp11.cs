@@ -256,8 +256,8 @@ namespace LMHypKernelWrp11
                 + string.Concat(Objects.Select(o => "LMDiv('" + o.objectname + "');\n"))
                 + string.Concat(Objects.SelectMany(o => new[] { "OnClick", "OnMouseEnter", "OnMouseLeave", "OnMouseOver", "OnMouseOut" }.Select(ev =>
                     "if (typeof " + o.objectname + "_" + ev + " === 'function') document.getElementById('" + o.objectname + "')." + ev.ToLowerInvariant() + " = " + o.objectname + "_" + ev + ";\n")))
-                // "Page loaded": the handler runs when the page has loaded.
-                + string.Concat(Objects.Select(o => "if (typeof " + o.objectname + "_OnLoad === 'function') window.addEventListener('load', " + o.objectname + "_OnLoad);\n"))
+                // "Page loaded": the handler runs when the page has loaded, after the objects' own ready scripts.
+                + string.Concat(Objects.Select(o => "if (typeof " + o.objectname + "_OnLoad === 'function') window.addEventListener('load', function () { setTimeout(" + o.objectname + "_OnLoad, 0); });\n"))
                 + "</script>\n"
                 + next + "</body>\n</html>\n";
             File.WriteAllText(htmlName, html);
