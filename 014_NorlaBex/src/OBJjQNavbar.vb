@@ -205,6 +205,8 @@ Public Class OBJjQNavbar
 
 		If (isActive) Then
 			class_activeAdds = ".ui-btn-active"
+			color_state = m_ColorActive
+			font_theme = m_textFontActive
 			alpha_color_state = 0.75
 		End If
 

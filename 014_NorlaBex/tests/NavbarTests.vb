@@ -252,6 +252,17 @@ Public Class NavbarTests
     End Sub
 
     <Fact>
+    Public Sub ExportWritesTheActiveStateInTheActiveColourAndFont()
+        Dim bar = ThreeItems()
+        bar.m_ColorActive = "ARGB:FF0000C8"
+        bar.m_textFontActive = New LMUtilRes11.CLogFont("Courier", -20, 400)
+        Dim html = File.ReadAllText(m_kernel.ExportPage())
+        Dim active = html.Substring(html.IndexOf(".ui-btn-active.ui-btn-up-NorlaBex1, "))
+        Assert.Contains("{ background-color: rgb(0, 0, 200);", active)
+        Assert.Contains("font-family: ""Courier"";", active)
+    End Sub
+
+    <Fact>
     Public Sub IconsOnlyExportNoCaptionsAndAnEmptyBarNothing()
         Dim bar = ThreeItems()
         bar.m_iconpos = "notext"
