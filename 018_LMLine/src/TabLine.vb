@@ -80,6 +80,7 @@ Public Class TabLine
         ' A shadow counts as on when any of angle, elevation or blur is non-zero. All three at
         ' zero is the only way "no shadow" is stored.
         CheckBoxEnableShadow.Checked = m_line.m_LightAngle <> 0 Or m_line.m_Elevation <> 0 Or m_line.m_ShadowBlur <> 0
+        PanelShadowSettings.Visible = CheckBoxEnableShadow.Checked
     End Sub
 
     Private Sub txtThickness_ValueChanged(sender As Object, e As EventArgs) Handles txtThickness.ValueChanged

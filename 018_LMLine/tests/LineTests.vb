@@ -16,6 +16,7 @@ Public Class LineTests
         AppCtx.Kernel = m_kernel
         AppCtx.BidonKernel = New CLMKernel()
         CLMKernel.ObjectFactory = AddressOf Host.PageObjects.Create
+        KernelManageObject.CLMManageObject.m_tabelems.Clear()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -62,6 +63,21 @@ Public Class LineTests
         Assert.Equal(7, line.m_Thickness)
         Assert.True(m_kernel.Undo())
         Assert.Equal(2, line.m_Thickness)
+    End Sub
+
+    <Fact>
+    Public Sub UndoingTheShadowUntickShowsItsSettingsAgain()
+        Dim line = CType(InsertLine().ManageObject, OBJLine)
+        Dim page As New TabPage()
+        line.ShowTabElement(page)
+        Dim tab = CType(page.Controls(0), TabLine)
+        Dim shadow = CType(tab.Controls.Find("CheckBoxEnableShadow", True)(0), CheckBox)
+        shadow.Checked = False
+        Assert.True(m_kernel.Undo())
+        ' Edit > Undo shows the object's tab again, as the host does.
+        line.ShowTabElement(page)
+        Assert.True(shadow.Checked)
+        Assert.True(tab.Controls.Find("PanelShadowSettings", True)(0).Visible)
     End Sub
 
     <Fact>
