@@ -395,7 +395,6 @@ namespace SolviZa
 		public void Show( forms.IWin32Window owner, bool withoutActivation )
 		{
 			Point at = PlacementOffset.IsEmpty ? location : new Point( PlacementOffset );
-			ShowPopup( owner );
 			Rectangle bounds = new Rectangle( at, PreferredSize );
 			// A tip must not sit under the pointer: its window would take the pointer from the
 			// control it describes, which then closes it.
@@ -404,6 +403,7 @@ namespace SolviZa
 				bounds.Y = pointer.Y + forms.Cursor.Current.Size.Height / 2 + 4;
 			Bounds = bounds;
 			Child.Bounds = new Rectangle( Point.Empty, bounds.Size );
+			ShowPopup( owner );
 		}
 
 		sealed class TipLabel : Control
