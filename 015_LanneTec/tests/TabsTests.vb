@@ -1,4 +1,6 @@
 Imports System.ComponentModel
+Imports System.IO
+Imports System.Reflection
 Imports LMHypKernelWrp11
 
 Public Class TabsTests
@@ -64,6 +66,39 @@ Public Class TabsTests
         Assert.Contains("function LMLINE1_OnMouseEnter()" & vbLf & "{" & vbLf & "  LMRollOver('LMLINE2', -1);", m_kernel.LMScript)
         Assert.Contains("function LMLINE1_OnMouseLeave()" & vbLf & "{" & vbLf & "  LMRollOver('LMLINE2', 0);", m_kernel.LMScript)
         Assert.False(m_line2.IsInitialyVisible)
+    End Sub
+
+    ''' <summary>Adds "event : LMLINE2.action" in a shared tab as a user would.</summary>
+    Private Shared Sub AddAction(ByVal tab As Control, ByVal eventIndex As Integer, ByVal actionIndex As Integer)
+        Dim ea As UCEventAction2 = Find(Of UCEventAction2)(tab, "UcEventAction21")
+        Dim elements = Find(Of LMCheckedListBox)(ea, "lbElements")
+        For i = 0 To elements.Items.Count - 1
+            If elements.GetNameItem(i) = "LMLINE2" Then elements.SetItemChecked(i, True)
+        Next
+        Find(Of ComboBox)(ea, "cbEAEvents").SelectedIndex = eventIndex
+        Find(Of ListBox)(ea, "lbEAActions").SelectedIndex = actionIndex
+        Raise(ea, "ButAddAction_Click", EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub EditorKeepsTheHandlersOfTheEventsAndActionsTabsOnSave()
+        Using editor As New Host.EditorForm(m_kernel)
+            editor.Show()
+            Dim tabs = CType(GetType(Host.EditorForm).GetField("m_tabs", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor), TabControl)
+            GetType(Host.EditorForm).GetMethod("Select", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(CLMObject)}, Nothing).Invoke(editor, {m_line1})
+            Dim events = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Events")
+            tabs.SelectedTab = events
+            Assert.Equal("Title roll o ver: LMLINE1", Find(Of Label)(events, "lblTitreRollOVer").Text)
+            AddAction(events, 0, 0)
+            Dim actions = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Actions")
+            tabs.SelectedTab = actions
+            AddAction(actions, 2, 1)
+            tabs.SelectedTab = events
+            CType(editor.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems(1).PerformClick()
+        End Using
+        Dim page = File.ReadAllText(m_kernel.PageFilename)
+        Assert.Contains("function LMLINE1_OnClick()\n{\n  LMLINE2.Show();\n}", page)
+        Assert.Contains("function LMLINE1_OnMouseOut()\n{\n  LMLINE2.Hide();\n}", page)
     End Sub
 
 End Class

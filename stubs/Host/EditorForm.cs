@@ -70,7 +70,8 @@ namespace Host
                 if (!InvokeRequired) redraw();
                 else if (IsHandleCreated) BeginInvoke(redraw);
             };
-            m_tabs.Deselected += (s, e) => CommitTabs();
+            m_tabs.Deselected += (s, e) => CommitTab(e.TabPage);
+            m_tabs.Selected += (s, e) => ShowTab(e.TabPage);
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);
             side.Controls.Add(m_grid);
@@ -101,13 +102,33 @@ namespace Host
             }
         }
 
-        /// <summary>The action and roll-over tabs write their lists into the page script when left.</summary>
-        private void CommitTabs()
+        /// <summary>
+        /// The actions, roll-over and events tabs share the page script: a tab is filled from it and
+        /// activated when shown, and only the shown tab writes its lists back, when left.
+        /// </summary>
+        private void CommitTabs() => CommitTab(m_tabs.SelectedTab);
+
+        private void CommitTab(TabPage page)
         {
-            if (m_selected == null) return;
-            m_actions.OK();
-            m_rollOver.OK();
-            m_events.OK();
+            if (m_selected == null || page == null) return;
+            if (page.Contains(m_actions)) m_actions.OK();
+            else if (page.Contains(m_rollOver)) m_rollOver.OK();
+            else if (page.Contains(m_events)) m_events.OK();
+        }
+
+        private void ShowTab(TabPage page)
+        {
+            if (m_selected == null || page == null) return;
+            if (page.Contains(m_actions)) m_selected.ManageObject.SetTabActions(m_actions);
+            else if (page.Contains(m_rollOver)) m_selected.ManageObject.SetTabRollOver(m_rollOver);
+            else if (page.Contains(m_events))
+            {
+                m_selected.GetEventsName(out string[] events);
+                m_selected.GetEventsDescription(out string[] descriptions);
+                m_events.SetTabActionData("en", "en", m_kernel, m_selected, "", true, true, events, descriptions);
+                m_events.m_blnInitDone = false;
+                m_events.ActivateForm();
+            }
         }
 
         /// <summary>Shows the object's own tab and its property class.</summary>
@@ -125,9 +146,7 @@ namespace Host
                 m.SetTabPosition(m_position);
                 m.SetTabActions(m_actions);
                 m.SetTabRollOver(m_rollOver);
-                obj.GetEventsName(out string[] events);
-                obj.GetEventsDescription(out string[] descriptions);
-                m_events.SetTabActionData("en", "en", m_kernel, obj, "", true, true, events, descriptions);
+                if (m_tabs.SelectedTab.Contains(m_events)) ShowTab(m_tabs.SelectedTab);
                 var props = m.GetPropertyClass();
                 (props as LanneTec.ClassBasePropertiesObject)?.Init(m_kernel, m_grid);
                 m_grid.SelectedObject = props;
