@@ -13,12 +13,13 @@ namespace Host
         private readonly CLMKernel m_kernel;
         private readonly Panel m_page = new DoubleBufferedPanel { Dock = DockStyle.Fill, BackColor = Color.White, AutoScroll = true };
         private readonly TabControl m_tabs = new TabControl { Dock = DockStyle.Fill };
-        private readonly TabPage m_objectTab = new TabPage("Object");
-        private readonly LanneTec.LMTabGeneral m_general = new LanneTec.LMTabGeneral { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabPosition m_position = new LanneTec.LMTabPosition { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabActionOnly m_actions = new LanneTec.LMTabActionOnly { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabRollOver m_rollOver = new LanneTec.LMTabRollOver { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabAction m_events = new LanneTec.LMTabAction { Dock = DockStyle.Fill };
+        // The tabs keep their own height on pages that scroll, so each is usable in the default window size.
+        private readonly TabPage m_objectTab = new TabPage("Object") { AutoScroll = true };
+        private readonly LanneTec.LMTabGeneral m_general = new LanneTec.LMTabGeneral { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabPosition m_position = new LanneTec.LMTabPosition { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabActionOnly m_actions = new LanneTec.LMTabActionOnly { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabRollOver m_rollOver = new LanneTec.LMTabRollOver { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabAction m_events = new LanneTec.LMTabAction { Dock = DockStyle.Top };
         private readonly PropertyGrid m_grid = new PropertyGrid { Dock = DockStyle.Bottom, Height = 260 };
         private CLMObject m_selected;
         private CLMObject m_copied;
@@ -55,7 +56,7 @@ namespace Host
             m_tabs.TabPages.Add(m_objectTab);
             foreach (var (text, tab) in new (string, Control)[] { ("General", m_general), ("Position", m_position), ("Actions", m_actions), ("Roll-over", m_rollOver), ("Events", m_events) })
             {
-                var page = new TabPage(text);
+                var page = new TabPage(text) { AutoScroll = true };
                 page.Controls.Add(tab);
                 m_tabs.TabPages.Add(page);
             }
@@ -71,7 +72,8 @@ namespace Host
                 else if (IsHandleCreated) BeginInvoke(redraw);
             };
             m_tabs.Deselected += (s, e) => CommitTab(e.TabPage);
-            m_tabs.Selected += (s, e) => ShowTab(e.TabPage);
+            // Mono drops a scrolled page's scroll bar when the page is hidden: it is laid out again when shown.
+            m_tabs.Selected += (s, e) => { e.TabPage.PerformLayout(); ShowTab(e.TabPage); };
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);
             side.Controls.Add(m_grid);
