@@ -318,6 +318,8 @@ Public Class LMTabAction
         Dim i As Integer
         Dim eventname As String
 
+        ' Check changes made while ActivateForm fills the list from the script are ignored.
+        If Not m_blnInitDone Then Exit Sub
         ' The undo mark and script snapshot are taken before the script is rewritten, so one check
         ' change is undone as a single step.
         m_kernel.UndoPropertyMarkBegin(False)

@@ -68,6 +68,21 @@ Public Class TabsTests
         Assert.False(m_line2.IsInitialyVisible)
     End Sub
 
+    ''' <summary>The host's editor, shown with LMLINE1 selected (its object tab built anew: the cache holds the last editor's).</summary>
+    Private Function OpenEditor(ByRef tabs As TabControl) As Host.EditorForm
+        KernelManageObject.CLMManageObject.m_tabelems.Clear()
+        Dim editor As New Host.EditorForm(m_kernel)
+        editor.Show()
+        tabs = CType(GetType(Host.EditorForm).GetField("m_tabs", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor), TabControl)
+        GetType(Host.EditorForm).GetMethod("Select", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(CLMObject)}, Nothing).Invoke(editor, {m_line1})
+        Return editor
+    End Function
+
+    Private Shared Function Show(ByVal tabs As TabControl, ByVal text As String) As TabPage
+        tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = text)
+        Return tabs.SelectedTab
+    End Function
+
     ''' <summary>Adds "event : LMLINE2.action" in a shared tab as a user would.</summary>
     Private Shared Sub AddAction(ByVal tab As Control, ByVal eventIndex As Integer, ByVal actionIndex As Integer)
         Dim ea As UCEventAction2 = Find(Of UCEventAction2)(tab, "UcEventAction21")
@@ -82,23 +97,32 @@ Public Class TabsTests
 
     <Fact>
     Public Sub EditorKeepsTheHandlersOfTheEventsAndActionsTabsOnSave()
-        Using editor As New Host.EditorForm(m_kernel)
-            editor.Show()
-            Dim tabs = CType(GetType(Host.EditorForm).GetField("m_tabs", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor), TabControl)
-            GetType(Host.EditorForm).GetMethod("Select", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(CLMObject)}, Nothing).Invoke(editor, {m_line1})
-            Dim events = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Events")
-            tabs.SelectedTab = events
+        Dim tabs As TabControl = Nothing
+        Using editor = OpenEditor(tabs)
+            Dim events = Show(tabs, "Events")
             Assert.Equal("Title roll o ver: LMLINE1", Find(Of Label)(events, "lblTitreRollOVer").Text)
             AddAction(events, 0, 0)
-            Dim actions = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Actions")
-            tabs.SelectedTab = actions
-            AddAction(actions, 2, 1)
-            tabs.SelectedTab = events
+            AddAction(Show(tabs, "Actions"), 2, 1)
+            Show(tabs, "Events")
             CType(editor.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems(1).PerformClick()
         End Using
         Dim page = File.ReadAllText(m_kernel.PageFilename)
         Assert.Contains("function LMLINE1_OnClick()\n{\n  LMLINE2.Show();\n}", page)
         Assert.Contains("function LMLINE1_OnMouseOut()\n{\n  LMLINE2.Hide();\n}", page)
+    End Sub
+
+    <Fact>
+    Public Sub EditorUndoesARollOverCheckedBeforeTheEventsTabIsShown()
+        Dim tabs As TabControl = Nothing
+        Using editor = OpenEditor(tabs)
+            Dim list = Find(Of LMCheckedListBox)(Show(tabs, "Roll-over"), "lbRollOver")
+            For i = 0 To list.Items.Count - 1
+                If list.GetNameItem(i) = "LMLINE2" Then list.SetItemChecked(i, True)
+            Next
+            Show(tabs, "Events")
+            CType(editor.MainMenuStrip.Items(1), ToolStripMenuItem).DropDownItems(0).PerformClick()
+        End Using
+        Assert.DoesNotContain("LMRollOver('LMLINE2'", m_kernel.LMScript)
     End Sub
 
 End Class
