@@ -13,12 +13,13 @@ namespace Host
         private readonly CLMKernel m_kernel;
         private readonly Panel m_page = new DoubleBufferedPanel { Dock = DockStyle.Fill, BackColor = Color.White, AutoScroll = true };
         private readonly TabControl m_tabs = new TabControl { Dock = DockStyle.Fill };
-        private readonly TabPage m_objectTab = new TabPage("Object");
-        private readonly LanneTec.LMTabGeneral m_general = new LanneTec.LMTabGeneral { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabPosition m_position = new LanneTec.LMTabPosition { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabActionOnly m_actions = new LanneTec.LMTabActionOnly { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabRollOver m_rollOver = new LanneTec.LMTabRollOver { Dock = DockStyle.Fill };
-        private readonly LanneTec.LMTabAction m_events = new LanneTec.LMTabAction { Dock = DockStyle.Fill };
+        // The tabs keep their own height on pages that scroll, so each is usable in the default window size.
+        private readonly TabPage m_objectTab = new TabPage("Object") { AutoScroll = true };
+        private readonly LanneTec.LMTabGeneral m_general = new LanneTec.LMTabGeneral { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabPosition m_position = new LanneTec.LMTabPosition { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabActionOnly m_actions = new LanneTec.LMTabActionOnly { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabRollOver m_rollOver = new LanneTec.LMTabRollOver { Dock = DockStyle.Top };
+        private readonly LanneTec.LMTabAction m_events = new LanneTec.LMTabAction { Dock = DockStyle.Top };
         private readonly PropertyGrid m_grid = new PropertyGrid { Dock = DockStyle.Bottom, Height = 260 };
         private CLMObject m_selected;
         private CLMObject m_copied;
@@ -55,7 +56,7 @@ namespace Host
             m_tabs.TabPages.Add(m_objectTab);
             foreach (var (text, tab) in new (string, Control)[] { ("General", m_general), ("Position", m_position), ("Actions", m_actions), ("Roll-over", m_rollOver), ("Events", m_events) })
             {
-                var page = new TabPage(text);
+                var page = new TabPage(text) { AutoScroll = true };
                 page.Controls.Add(tab);
                 m_tabs.TabPages.Add(page);
             }
@@ -70,7 +71,9 @@ namespace Host
                 if (!InvokeRequired) redraw();
                 else if (IsHandleCreated) BeginInvoke(redraw);
             };
-            m_tabs.Deselected += (s, e) => CommitTabs();
+            m_tabs.Deselected += (s, e) => CommitTab(e.TabPage);
+            // Mono drops a scrolled page's scroll bar when the page is hidden: it is laid out again when shown.
+            m_tabs.Selected += (s, e) => { e.TabPage.PerformLayout(); ShowTab(e.TabPage); };
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);
             side.Controls.Add(m_grid);
@@ -101,13 +104,33 @@ namespace Host
             }
         }
 
-        /// <summary>The action and roll-over tabs write their lists into the page script when left.</summary>
-        private void CommitTabs()
+        /// <summary>
+        /// The actions, roll-over and events tabs share the page script: a tab is filled from it and
+        /// activated when shown, and only the shown tab writes its lists back, when left.
+        /// </summary>
+        private void CommitTabs() => CommitTab(m_tabs.SelectedTab);
+
+        private void CommitTab(TabPage page)
         {
-            if (m_selected == null) return;
-            m_actions.OK();
-            m_rollOver.OK();
-            m_events.OK();
+            if (m_selected == null || page == null) return;
+            if (page.Contains(m_actions)) m_actions.OK();
+            else if (page.Contains(m_rollOver)) m_rollOver.OK();
+            else if (page.Contains(m_events)) m_events.OK();
+        }
+
+        private void ShowTab(TabPage page)
+        {
+            if (m_selected == null || page == null) return;
+            if (page.Contains(m_actions)) m_selected.ManageObject.SetTabActions(m_actions);
+            else if (page.Contains(m_rollOver)) m_selected.ManageObject.SetTabRollOver(m_rollOver);
+            else if (page.Contains(m_events))
+            {
+                m_selected.GetEventsName(out string[] events);
+                m_selected.GetEventsDescription(out string[] descriptions);
+                m_events.SetTabActionData("en", "en", m_kernel, m_selected, "", true, true, events, descriptions);
+                m_events.m_blnInitDone = false;
+                m_events.ActivateForm();
+            }
         }
 
         /// <summary>Shows the object's own tab and its property class.</summary>
@@ -125,9 +148,7 @@ namespace Host
                 m.SetTabPosition(m_position);
                 m.SetTabActions(m_actions);
                 m.SetTabRollOver(m_rollOver);
-                obj.GetEventsName(out string[] events);
-                obj.GetEventsDescription(out string[] descriptions);
-                m_events.SetTabActionData("en", "en", m_kernel, obj, "", true, true, events, descriptions);
+                if (m_tabs.SelectedTab.Contains(m_events)) ShowTab(m_tabs.SelectedTab);
                 var props = m.GetPropertyClass();
                 (props as LanneTec.ClassBasePropertiesObject)?.Init(m_kernel, m_grid);
                 m_grid.SelectedObject = props;
