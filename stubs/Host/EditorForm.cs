@@ -179,10 +179,12 @@ namespace Host
                 if (dlg.ShowDialog(this) != DialogResult.OK) return;
                 Run(() =>
                 {
+                    // The shown tab writes into the page it was filled from, before the other page comes.
+                    Select(null);
                     var failed = m_kernel.LoadPage(dlg.FileName);
                     if (failed.Count > 0) MessageBox.Show(this, "Not loaded: " + string.Join(", ", failed));
                     Text = "Page editor - " + m_kernel.PageFilename;
-                    Select(null);
+                    m_page.Invalidate();
                 });
             }
         }
