@@ -40,6 +40,7 @@ namespace Host
             {
                 ScnPath = Path.GetFullPath(project) + Path.DirectorySeparatorChar,
                 PageFilename = Path.Combine(Path.GetFullPath(project), "index.pag"),
+                Mobile = CoreCtx.IsMobile,
             };
             kernel.SetupjQTempDir();
             AppCtx.Kernel = kernel;

@@ -258,10 +258,14 @@ namespace LMHypKernelWrp11
             return path.StartsWith(web, StringComparison.OrdinalIgnoreCase) ? path.Substring(web.Length).Replace('\\', '/') : path;
         }
 
+        /// <summary>Whether the page is a mobile (jQuery Mobile) page: its export links wc-jquerymobile.</summary>
+        public bool Mobile { get; set; }
+
         // ---- Other kernels and pages.
         public void Initialise(IntPtr handle, string a, string b, string exePath, string c, string d, string e, int f, int mobile, object versionTag, int g)
         {
             ScnPath = Path.GetDirectoryName(exePath) + Path.DirectorySeparatorChar;
+            Mobile = mobile != 0;
         }
 
         public void LoadFile(string path) => LoadPage(path);

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Text.RegularExpressions;
 using KernelManageObject;
 
 namespace LMHypKernelWrp11
@@ -210,12 +211,27 @@ namespace LMHypKernelWrp11
                 m.ExportDHTMLOtherScriptNext(nextFio, zindex, jsFio);
                 zindex++;
             }
-            // The program's script and style list (wc-jquery\include.txt), copied beside the page.
-            CopyProgramFolder("wc-jquery", WebPath + "wc-jquery");
-            string include = WebPath + "wc-jquery" + Path.DirectorySeparatorChar + "include.txt";
+            // The program's script and style list (wc-jquery\include.txt, wc-jquerymobile\include.txt
+            // for a mobile page), copied beside the page and linked in its order.
+            string folder = Mobile ? "wc-jquerymobile" : "wc-jquery";
+            CopyProgramFolder(folder, WebPath + folder);
+            string include = WebPath + folder + Path.DirectorySeparatorChar + "include.txt";
+            var links = new StringBuilder();
             if (File.Exists(include))
                 foreach (string line in File.ReadAllLines(include).Where(l => l.Trim() != ""))
-                    pre.Insert(0, line.EndsWith(".css") ? "<link rel='stylesheet' href='wc-jquery/" + line.Trim() + "'>\n" : "<script src='wc-jquery/" + line.Trim() + "'></script>\n");
+                    links.Append(line.EndsWith(".css") ? "<link rel='stylesheet' href='" + folder + "/" + line.Trim() + "'>\n" : "<script src='" + folder + "/" + line.Trim() + "'></script>\n");
+            // jQuery with jQuery UI (in the program's wc-jquery) on a desktop page whose scripts use
+            // "$" and do not include it, and the page script library when they call one of its functions.
+            string used = body.ToString() + script + js + LMScript;
+            if (!Mobile && Regex.IsMatch(used, @"\$[(.]") && !pre.ToString().Contains("jquery.min.js"))
+                links.Append("<script src='wc-jquery/jquery.min.js'></script>\n<script src='wc-jquery/jquery-ui.min.js'></script>\n");
+            string library = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "lmpagescripts.js");
+            if (File.Exists(library) && Regex.Matches(File.ReadAllText(library), @"^function (\w+)\(", RegexOptions.Multiline).Cast<Match>().Any(f => Regex.IsMatch(used, @"\b" + f.Groups[1].Value + @"\(")))
+            {
+                File.Copy(library, WebPath + "lmpagescripts.js", true);
+                links.Append("<script src='lmpagescripts.js'></script>\n");
+            }
+            pre.Insert(0, links.ToString());
             FindColorInPalette(PageObject.BGColor, out double _, out int br, out int bg, out int bb, out int _, -1);
             css.Insert(0, "body {background-color:rgb(" + br + "," + bg + "," + bb + ");" + PageBackgroundImageCSS() + "}\n");
             string html = "<!DOCTYPE html>\n<html>\n<head>\n<meta charset=\"utf-8\">\n<title>" + Path.GetFileNameWithoutExtension(htmlName) + "</title>\n"
@@ -228,6 +244,7 @@ namespace LMHypKernelWrp11
                 + string.Concat(Objects.SelectMany(o => new[] { "OnClick", "OnMouseEnter", "OnMouseLeave", "OnMouseOver", "OnMouseOut" }.Select(ev =>
                     "if (typeof " + o.objectname + "_" + ev + " === 'function') document.getElementById('" + o.objectname + "')." + ev.ToLowerInvariant() + " = " + o.objectname + "_" + ev + ";\n")))
                 + "</script>\n"
+                + (js.Length > 0 ? "<script src='" + Path.GetFileNameWithoutExtension(htmlName) + ".js'></script>\n" : "")
                 + next + "</body>\n</html>\n";
             File.WriteAllText(htmlName, html);
             if (js.Length > 0) File.WriteAllText(Path.ChangeExtension(htmlName, ".js"), js.ToString());
