@@ -14,7 +14,7 @@ Public Class NavbarTests
         Directory.CreateDirectory(m_dir)
         CoreCtx.IsMobile = True
         CoreCtx.IsHeadLess = True
-        m_kernel = New CLMKernel With {.ScnPath = m_dir, .PageFilename = m_dir & "index.pag", .WebPath = m_dir & "web" & Path.DirectorySeparatorChar}
+        m_kernel = New CLMKernel With {.ScnPath = m_dir, .PageFilename = m_dir & "index.pag", .WebPath = m_dir & "web" & Path.DirectorySeparatorChar, .Mobile = True}
         AppCtx.Kernel = m_kernel
         AppCtx.BidonKernel = New CLMKernel()
         CLMKernel.ObjectFactory = AddressOf Host.PageObjects.Create
@@ -249,6 +249,17 @@ Public Class NavbarTests
         Assert.Contains(".ui-btn-up-NorlaBex1, .ui-btn-down-NorlaBex1, .ui-btn-hover-NorlaBex1 { background-color: rgb(255, 153, 0);", html)
         Assert.Contains(".ui-btn-active.ui-btn-up-NorlaBex1, ", html)
         Assert.True(bar.ExportCSSObject(KernFileIO.KernFileIO.ToText(New Text.StringBuilder()), "#NorlaBex1 {height:5px;}", "", "NorlaBex1", 1, True, 0, 0, 0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub ExportLinksjQueryMobileAfterjQueryAndNoScriptLibrary()
+        ThreeItems()
+        Dim html = File.ReadAllText(m_kernel.ExportPage())
+        Dim jquery = html.IndexOf("<script src='wc-jquerymobile/jquery.min.js'></script>")
+        Assert.InRange(jquery, 0, html.IndexOf("<script src='wc-jquerymobile/jquery.mobile-1.4.1.min.js'></script>"))
+        Assert.Contains("<link rel='stylesheet' href='wc-jquerymobile/jquery.mobile-1.4.1.min.css'>", html)
+        Assert.True(File.Exists(Path.Combine(m_kernel.WebPath, "wc-jquerymobile", "jquery.mobile-1.4.1.min.js")))
+        Assert.DoesNotContain("lmpagescripts.js", html)
     End Sub
 
     <Fact>

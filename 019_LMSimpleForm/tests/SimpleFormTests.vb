@@ -382,6 +382,18 @@ Public Class SimpleFormTests
     End Sub
 
     <Fact>
+    Public Sub ExportLinksTheScriptLibraryjQueryAndTheValidationScript()
+        InsertForm()
+        Dim html = File.ReadAllText(m_kernel.ExportPage())
+        For Each script In {"wc-jquery/jquery.min.js", "wc-jquery/jquery-ui.min.js", "lmpagescripts.js"}
+            Assert.Contains("<script src='" & script & "'></script>", html)
+            Assert.True(File.Exists(Path.Combine(m_kernel.WebPath, script)), script)
+        Next
+        ' index.js initialises the fields that the page script registered.
+        Assert.InRange(html.IndexOf("LMInputSimpleField("), 0, html.IndexOf("<script src='index.js'></script>"))
+    End Sub
+
+    <Fact>
     Public Sub ExportCssReportsSuccess()
         Dim form = InsertForm()
         Dim fio = KernFileIO.KernFileIO.ToText(New Text.StringBuilder())

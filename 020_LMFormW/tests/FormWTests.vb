@@ -16,7 +16,7 @@ Public Class FormWTests
         Directory.CreateDirectory(m_dir)
         CoreCtx.IsMobile = True
         CoreCtx.IsHeadLess = True
-        m_kernel = New CLMKernel With {.ScnPath = m_dir, .PageFilename = m_dir & "index.pag", .WebPath = m_dir & "web" & Path.DirectorySeparatorChar}
+        m_kernel = New CLMKernel With {.ScnPath = m_dir, .PageFilename = m_dir & "index.pag", .WebPath = m_dir & "web" & Path.DirectorySeparatorChar, .Mobile = True}
         AppCtx.Kernel = m_kernel
         AppCtx.BidonKernel = New CLMKernel()
         CLMKernel.ObjectFactory = AddressOf Host.PageObjects.Create
@@ -276,6 +276,16 @@ Public Class FormWTests
         Dim js = File.ReadAllText(m_kernel.WebPath & "index.js")
         Assert.Contains("var LMFormW1v1=""""", js)
         Assert.Contains("var LMFormW1v4=""""", js)
+    End Sub
+
+    <Fact>
+    Public Sub ExportLinksTheScriptLibraryAndNoDesktopjQuery()
+        InsertForm()
+        Dim html = ExportedHtml()
+        Assert.Contains("<script src='lmpagescripts.js'></script>", html)
+        Assert.True(File.Exists(m_kernel.WebPath & "lmpagescripts.js"))
+        Assert.DoesNotContain("wc-jquery/", html)
+        Assert.InRange(html.IndexOf("validatejQueryMobileForm("), 0, html.IndexOf("<script src='index.js'></script>"))
     End Sub
 
     <Fact>
