@@ -135,16 +135,15 @@ namespace LMHypKernelWrp11
         internal CLMObject Snapshot() => (CLMObject)MemberwiseClone();
 
         /// <summary>The object's settings that the shared tabs edit (not its name, type or geometry), as the page file keeps them.</summary>
-        private static IEnumerable<PropertyInfo> SavedFields() => typeof(CLMObject).GetProperties().Where(p => p.CanWrite && p.CanRead
+        private static readonly Dictionary<string, PropertyInfo> s_savedFields = typeof(CLMObject).GetProperties().Where(p => p.CanWrite && p.CanRead
             && new[] { typeof(bool), typeof(int), typeof(double), typeof(string) }.Contains(p.PropertyType)
-            && !new[] { "dllname", "objectname", "x", "y", "w", "h", "IsSelected" }.Contains(p.Name));
+            && !new[] { "dllname", "objectname", "x", "y", "w", "h", "IsSelected" }.Contains(p.Name)).ToDictionary(p => p.Name);
 
         /// <summary>A count, then one "name=value" record a field.</summary>
         internal void SaveFields(KernFileIO.KernFileIO fio)
         {
-            var fields = SavedFields().ToList();
-            fio.WriteString(fields.Count.ToString());
-            foreach (var p in fields) fio.WriteString(p.Name + "=" + Convert.ToString(p.GetValue(this), CultureInfo.InvariantCulture));
+            fio.WriteString(s_savedFields.Count.ToString());
+            foreach (var p in s_savedFields.Values) fio.WriteString(p.Name + "=" + Convert.ToString(p.GetValue(this), CultureInfo.InvariantCulture));
         }
 
         /// <summary>Reads the records that SaveFields wrote.</summary>
@@ -163,8 +162,8 @@ namespace LMHypKernelWrp11
             foreach (string s in records)
             {
                 int eq = s.IndexOf('=');
-                var p = SavedFields().FirstOrDefault(f => f.Name == s.Substring(0, eq));
-                p?.SetValue(this, Convert.ChangeType(s.Substring(eq + 1), p.PropertyType, CultureInfo.InvariantCulture));
+                if (s_savedFields.TryGetValue(s.Substring(0, eq), out PropertyInfo p))
+                    p.SetValue(this, Convert.ChangeType(s.Substring(eq + 1), p.PropertyType, CultureInfo.InvariantCulture));
             }
         }
 
