@@ -174,11 +174,11 @@ Public Class LMTabAction
 
                 If ObjectUseRollOver Is Nothing = False Then
                     For i = 0 To UBound(ObjectUseRollOver)
-                        For j = 1 To UBound(ListOfObjectsNames)
-                            If ObjectUseRollOver(i) = ListOfObjectsNames(j) Then
-                                ' Items were added from the highest name index down, so name j is
-                                ' matched to list position UBound - j when restoring the checks.
-                                lbRollOver.SetItemChecked(UBound(ListOfObjectsNames) - j, True)
+                        For j = 0 To lbRollOver.Items.Count - 1
+                            ' The check goes to the listed item of that name: the selected object
+                            ' and objects without Show/Hide have no item.
+                            If ObjectUseRollOver(i) = lbRollOver.GetNameItem(j) Then
+                                lbRollOver.SetItemChecked(j, True)
                             End If
                         Next
                     Next

@@ -74,9 +74,13 @@ Public Class TabsTests
         Dim editor As New Host.EditorForm(m_kernel)
         editor.Show()
         tabs = CType(GetType(Host.EditorForm).GetField("m_tabs", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor), TabControl)
-        GetType(Host.EditorForm).GetMethod("Select", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(CLMObject)}, Nothing).Invoke(editor, {m_line1})
+        SelectObject(editor, m_line1)
         Return editor
     End Function
+
+    Private Shared Sub SelectObject(ByVal editor As Host.EditorForm, ByVal obj As CLMObject)
+        GetType(Host.EditorForm).GetMethod("Select", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(CLMObject)}, Nothing).Invoke(editor, {obj})
+    End Sub
 
     Private Shared Function Show(ByVal tabs As TabControl, ByVal text As String) As TabPage
         tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = text)
@@ -109,6 +113,20 @@ Public Class TabsTests
         Dim page = File.ReadAllText(m_kernel.PageFilename)
         Assert.Contains("function LMLINE1_OnClick()\n{\n  LMLINE2.Show();\n}", page)
         Assert.Contains("function LMLINE1_OnMouseOut()\n{\n  LMLINE2.Hide();\n}", page)
+    End Sub
+
+    <Fact>
+    Public Sub EventsTabTicksTheRollOverObjectOfThatName()
+        Dim tabs As TabControl = Nothing
+        Using editor = OpenEditor(tabs)
+            SelectObject(editor, m_line2)
+            Dim list = Find(Of LMCheckedListBox)(Show(tabs, "Roll-over"), "lbRollOver")
+            list.SetItemChecked(0, True)
+            Assert.Equal("LMLINE1", list.GetCheckedItem(0))
+            Dim events = Find(Of LMCheckedListBox)(Show(tabs, "Events"), "lbRollOver")
+            Assert.Equal(1, events.CheckedItemsCount())
+            Assert.Equal("LMLINE1", events.GetCheckedItem(0))
+        End Using
     End Sub
 
     <Fact>

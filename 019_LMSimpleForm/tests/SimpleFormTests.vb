@@ -456,4 +456,27 @@ Public Class SimpleFormTests
         Assert.Equal("Submit2", form.GetNewVariableNameFor("submit"))
     End Sub
 
+    <Fact>
+    Public Sub PageScriptWithoutAFinalLineBreakStillRuns()
+        InsertPostedForm()
+        m_kernel.LMScript = "window.PS = 'ok'"
+        Using browser As New CefSharp.OffScreen.ChromiumWebBrowser(New Uri(m_kernel.ExportPage()).AbsoluteUri)
+            Assert.Equal("ok", browser.EvaluateScriptAsync("window.PS").Result.Result)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DateFieldOnAMobilePageOpensItsPicker()
+        CoreCtx.IsMobile = True
+        m_kernel.Mobile = True
+        Dim t = Tab(InsertPostedForm())
+        Find(Of ComboBox)(t, "ElementTypeComboBox").SelectedIndex = 6
+        Find(Of Button)(t, "AddButton").PerformClick()
+        Using browser As New CefSharp.OffScreen.ChromiumWebBrowser(New Uri(m_kernel.ExportPage()).AbsoluteUri) With {.Size = New Size(800, 600)}
+            Dim shown = browser.EvaluateScriptAsync("$('#LMSimpleForm1 .datepicker').datepicker('show'); $('#ui-datepicker-div').is(':visible')").Result
+            Assert.True(shown.Success)
+            Assert.Equal("true", shown.Result)
+        End Using
+    End Sub
+
 End Class

@@ -73,7 +73,8 @@ namespace Host
             };
             m_tabs.Deselected += (s, e) => CommitTab(e.TabPage);
             // Mono drops a scrolled page's scroll bar when the page is hidden: it is laid out again when shown.
-            m_tabs.Selected += (s, e) => { e.TabPage.PerformLayout(); ShowTab(e.TabPage); };
+            // The page is filled once it is visible (Mono raises Selected before), so its tab's own Visible reads true.
+            m_tabs.SelectedIndexChanged += (s, e) => { m_tabs.SelectedTab?.PerformLayout(); ShowTab(m_tabs.SelectedTab); };
             var side = new Panel { Dock = DockStyle.Right, Width = 420 };
             side.Controls.Add(m_tabs);
             side.Controls.Add(m_grid);
@@ -106,23 +107,24 @@ namespace Host
 
         /// <summary>
         /// The actions, roll-over and events tabs share the page script: a tab is filled from it and
-        /// activated when shown, and only the shown tab writes its lists back, when left.
+        /// activated when shown, and only the shown tab writes its lists back, when left. The actions
+        /// and roll-over tabs are hidden before the object fills them: one it left hidden is skipped.
         /// </summary>
         private void CommitTabs() => CommitTab(m_tabs.SelectedTab);
 
         private void CommitTab(TabPage page)
         {
             if (m_selected == null || page == null) return;
-            if (page.Contains(m_actions)) m_actions.OK();
-            else if (page.Contains(m_rollOver)) m_rollOver.OK();
+            if (page.Contains(m_actions)) { if (m_actions.Visible) m_actions.OK(); }
+            else if (page.Contains(m_rollOver)) { if (m_rollOver.Visible) m_rollOver.OK(); }
             else if (page.Contains(m_events)) m_events.OK();
         }
 
         private void ShowTab(TabPage page)
         {
             if (m_selected == null || page == null) return;
-            if (page.Contains(m_actions)) m_selected.ManageObject.SetTabActions(m_actions);
-            else if (page.Contains(m_rollOver)) m_selected.ManageObject.SetTabRollOver(m_rollOver);
+            if (page.Contains(m_actions)) { if (m_actions.Visible) m_selected.ManageObject.SetTabActions(m_actions); }
+            else if (page.Contains(m_rollOver)) { if (m_rollOver.Visible) m_selected.ManageObject.SetTabRollOver(m_rollOver); }
             else if (page.Contains(m_events))
             {
                 m_selected.GetEventsName(out string[] events);
@@ -140,6 +142,7 @@ namespace Host
             m_selected = obj;
             m_objectTab.Controls.Clear();
             m_grid.SelectedObject = null;
+            m_actions.Visible = m_rollOver.Visible = false;
             if (obj != null)
             {
                 var m = obj.ManageObject;

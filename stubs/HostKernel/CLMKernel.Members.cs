@@ -216,10 +216,10 @@ namespace LMHypKernelWrp11
         public readonly string[] GlobalHn = new string[7];
         public void SetGlobalHn(int n, string value) => GlobalHn[n] = value;
 
-        /// <summary>The appearance effects an object can have, by id.</summary>
+        /// <summary>The appearance effects an object can have, by id (the General tab leaves out 1-15, 23, 28 and 29).</summary>
         public void GetListEffectApp(out int[] ids, out string[] names)
         {
-            ids = new[] { 0, 1, 2, 3 };
+            ids = new[] { 0, 16, 17, 18 };
             names = new[] { "None", "Fade", "Slide", "Zoom" };
         }
 

@@ -254,6 +254,14 @@ namespace LMHypKernelWrp11
             string used = body.ToString() + script + js + LMScript;
             if (!Mobile && Regex.IsMatch(used, @"\$[(.]") && !pre.ToString().Contains("jquery.min.js"))
                 links.Append("<script src='wc-jquery/jquery.min.js'></script>\n<script src='wc-jquery/jquery-ui.min.js'></script>\n");
+            // On a mobile page whose scripts use jQuery UI's widgets, the same jQuery UI after jQuery Mobile's jQuery.
+            string jqueryUI = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "wc-jquery", "jquery-ui.min.js");
+            if (Mobile && Regex.IsMatch(used, @"\.(datepicker|dialog)\b") && File.Exists(jqueryUI))
+            {
+                Directory.CreateDirectory(WebPath + "wc-jquery");
+                File.Copy(jqueryUI, WebPath + "wc-jquery" + Path.DirectorySeparatorChar + "jquery-ui.min.js", true);
+                links.Append("<script src='wc-jquery/jquery-ui.min.js'></script>\n");
+            }
             string library = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "lmpagescripts.js");
             if (File.Exists(library) && Regex.Matches(File.ReadAllText(library), @"^function (\w+)\(", RegexOptions.Multiline).Cast<Match>().Any(f => Regex.IsMatch(used, @"\b" + f.Groups[1].Value + @"\(")))
             {
@@ -268,7 +276,7 @@ namespace LMHypKernelWrp11
                 + "<script>\nvar LMObjects = []; var objindex = 0;\n"
                 + "function LMDiv(id) { var e = document.getElementById(id); if (e) { e.Show = function () { e.style.visibility = 'visible'; }; e.Hide = function () { e.style.visibility = 'hidden'; }; } return e; }\n"
                 + "function LMRollOver(id, visible) { var e = document.getElementById(id); if (e) { if (visible) e.Show(); else e.Hide(); } }\n"
-                + script + LMScript
+                + script + LMScript + "\n"
                 + string.Concat(Objects.Select(o => "LMDiv('" + o.objectname + "');\n"))
                 + string.Concat(Objects.SelectMany(o => new[] { "OnClick", "OnMouseEnter", "OnMouseLeave", "OnMouseOver", "OnMouseOut" }.Select(ev =>
                     "if (typeof " + o.objectname + "_" + ev + " === 'function') document.getElementById('" + o.objectname + "')." + ev.ToLowerInvariant() + " = " + o.objectname + "_" + ev + ";\n")))
