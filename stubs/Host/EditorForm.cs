@@ -115,16 +115,16 @@ namespace Host
         private void CommitTab(TabPage page)
         {
             if (m_selected == null || page == null) return;
-            if (page.Contains(m_actions)) { if (m_actions.Visible) m_actions.OK(); }
-            else if (page.Contains(m_rollOver)) { if (m_rollOver.Visible) m_rollOver.OK(); }
+            if (page.Contains(m_actions) && m_actions.Visible) m_actions.OK();
+            else if (page.Contains(m_rollOver) && m_rollOver.Visible) m_rollOver.OK();
             else if (page.Contains(m_events)) m_events.OK();
         }
 
         private void ShowTab(TabPage page)
         {
             if (m_selected == null || page == null) return;
-            if (page.Contains(m_actions)) { if (m_actions.Visible) m_selected.ManageObject.SetTabActions(m_actions); }
-            else if (page.Contains(m_rollOver)) { if (m_rollOver.Visible) m_selected.ManageObject.SetTabRollOver(m_rollOver); }
+            if (page.Contains(m_actions) && m_actions.Visible) m_selected.ManageObject.SetTabActions(m_actions);
+            else if (page.Contains(m_rollOver) && m_rollOver.Visible) m_selected.ManageObject.SetTabRollOver(m_rollOver);
             else if (page.Contains(m_events))
             {
                 m_selected.GetEventsName(out string[] events);
