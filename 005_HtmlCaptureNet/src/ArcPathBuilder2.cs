@@ -27,7 +27,7 @@ internal sealed class ArcPathBuilder2
         float halfSweep = 0.5f * (endAngle - startAngle);
         // The usual handle length for a Bezier arc. For a quarter turn, halfSweep = pi/4 and
         // control is about 0.552.
-        float control = (float)(4.0 / 3.0 * Math.Sin(halfSweep * 0.5) * Math.Sin(halfSweep * 0.5) / Math.Sin(halfSweep));
+        float control = (float)(8.0 / 3.0 * Math.Sin(halfSweep * 0.5) * Math.Sin(halfSweep * 0.5) / Math.Sin(halfSweep));
         float x1 = centerX + (float)Math.Cos(startAngle) - control * (float)Math.Sin(startAngle);
         float y1 = centerY + (float)Math.Sin(startAngle) + control * (float)Math.Cos(startAngle);
         float x3 = centerX + (float)Math.Cos(endAngle);
@@ -120,9 +120,9 @@ internal sealed class ArcPathBuilder2
         PointF last = new PointF(startX, startY);
         for (segment = 0; segment < segments; segment++)
         {
-            // Each piece starts from the path's current last point, so the pieces join without
-            // gaps.
-            last = path.GetLastPoint();
+            // The first piece starts at the given start point and each later one from the path's
+            // last point, so the pieces join without gaps.
+            if (segment > 0) last = path.GetLastPoint();
             AddArcSegment(path, last.X, last.Y, centerX, centerY, startAngle + segment * sweepAngle / segments, startAngle + (segment + 1) * sweepAngle / segments, radiusX, radiusY, rotation);
         }
     }
