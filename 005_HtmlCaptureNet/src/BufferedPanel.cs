@@ -67,6 +67,10 @@ internal class BufferedPanel : Panel
 		{
 			return;
 		}
+		if (base.ClientSize.Width <= 0 || base.ClientSize.Height <= 0)
+		{
+			return;
+		}
 		if (this.m_imgDouble == null)
 		{
 			this.m_imgDouble = new Bitmap(base.ClientSize.Width, base.ClientSize.Height);
@@ -83,6 +87,7 @@ internal class BufferedPanel : Panel
 			this.rootElement.Paint(paintEventArgs);
 		}
 		this.PaintOverlay(paintEventArgs);
+		graphics.Dispose();
 		// Base painting runs before the bitmap is copied, so the copy covers anything the base
 		// drew.
 		base.OnPaint(e);
