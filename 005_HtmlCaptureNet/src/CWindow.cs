@@ -465,13 +465,15 @@ internal class CompositeElement : CanvasItem
 	public override RectangleF GetBounds()
 	{
 		RectangleF rect = new RectangleF(0, 0, 0, 0);
+		bool first = true;
 		ShapeCursor cursor = GetChildren().GetCursor();
 		try
 		{
 			while (cursor.Advance())
 			{
 				CanvasItem child = (CanvasItem)cursor.GetCurrent();
-				rect = RectangleF.Union(rect, child.GetBounds());
+				rect = first ? child.GetBounds() : RectangleF.Union(rect, child.GetBounds());
+				first = false;
 			}
 		}
 		finally
@@ -485,11 +487,12 @@ internal class CompositeElement : CanvasItem
 		return rect;
 	}
 	/// <summary>
-	/// This starts from an infinite Region and unions each child's clip region into it.
+	/// This starts from an empty Region and unions each child's clip region into it.
 	/// </summary>
 	public override Region GetClipRegion()
 	{
 		Region rgn = new Region();
+		rgn.MakeEmpty();
 		ShapeCursor cursor = GetChildren().GetCursor();
 		try
 		{
@@ -547,14 +550,16 @@ internal sealed class SvgPathParser2
 		Single[] Para = new Single[8];
 		NumberLexer cpp = new NumberLexer(pathData);
 		PointF cpoint = new PointF(0.0F, 0.0F);
+		bool moved = false;
 		while (cpp.Advance())
 		{
 			// The current point is taken from the end of the path before each command, so every
-			// segment continues from where the last one ended.
-			if (gpath.PointCount > 0)
+			// segment continues from where the last one ended, unless a move command set it.
+			if (gpath.PointCount > 0 && !moved)
 			{
 				cpoint = gpath.GetLastPoint();
 			}
+			moved = false;
 			char order = cpp.GetExponentChar();
 			switch (order)
 			{
@@ -587,6 +592,8 @@ internal sealed class SvgPathParser2
 				case 'M':	// absolute move to
 					cpoint.X = cpp.GetValue();
 					cpoint.Y = cpp.ReadValue(order);
+					gpath.StartFigure();
+					moved = true;
 					break;
 				case 'Q':	// absolute curv. line to
 					Para[0] = cpp.GetValue();
@@ -634,6 +641,8 @@ internal sealed class SvgPathParser2
 				case 'm':	// relative move to
 					cpoint.X += cpp.GetValue();
 					cpoint.Y += cpp.ReadValue(order);
+					gpath.StartFigure();
+					moved = true;
 					break;
 				case 'l':	// relative line to
 					Para[0] = cpp.GetValue();
