@@ -93,9 +93,9 @@ internal abstract class CanvasItem : XmlNodeBase
 	/// </summary>
 	public Matrix GetWorldTransform()
 	{
-		// The world matrix is cached; changing the local matrix clears only this node's flag, not
-		// those of its children.
-		if (!worldTransformValid)
+		// The world matrix is cached only for items without a canvas parent; items with one
+		// recompute it on each request.
+		if (!worldTransformValid || Parent is CanvasItem)
 		{
 			worldTransform.Reset();
 			// Local transform is applied first, then the parent's, so child coordinates are mapped
@@ -103,7 +103,7 @@ internal abstract class CanvasItem : XmlNodeBase
 			worldTransform.Multiply(localTransform);
 			CanvasItem parentNode = Parent as CanvasItem;
 			if (parentNode != null)
-				worldTransform.Multiply(parentNode.GetWorldTransform());
+				worldTransform.Multiply(parentNode.GetWorldTransform(), MatrixOrder.Append);
 			worldTransformValid = true;
 		}
 		return worldTransform;
@@ -181,9 +181,9 @@ internal abstract class CanvasItem : XmlNodeBase
 
 		// Translation, scale and back-translation are appended so the anchor point stays fixed
 		// while scaling.
-		localTransform.Translate(center.X, center.Y, MatrixOrder.Append);
-		localTransform.Scale(xscale, yscale, MatrixOrder.Append);
 		localTransform.Translate(-center.X, -center.Y, MatrixOrder.Append);
+		localTransform.Scale(xscale, yscale, MatrixOrder.Append);
+		localTransform.Translate(center.X, center.Y, MatrixOrder.Append);
 
 		worldTransformValid = false;
 
