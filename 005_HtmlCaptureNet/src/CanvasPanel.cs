@@ -146,6 +146,7 @@ internal class CanvasPanel : Panel
 		
 		// Report the paint time.
 		RaisePaintHandlers (epa);
+		g.Dispose ();
 		
 		// Copy from buffer to window.
 		base.OnPaint (e);
