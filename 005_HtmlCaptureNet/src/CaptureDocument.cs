@@ -163,9 +163,10 @@ internal sealed class CaptureDocument : ElementSettings
 	/// </summary>
 	public void Refresh()
 	{
-		// If a Validating handler cancels, the tree is not cleared but a new default root is still
-		// added, so the document can end up with an extra layer.
-		Validate();
+		// If a Validating handler cancels, the document is left as it is and no default root is
+		// added.
+		if (!TryValidate())
+			return;
 		AddRoot(StringTable.ResolveString(-1508994825));
 		InvalidateLayers();
 	}
@@ -175,7 +176,8 @@ internal sealed class CaptureDocument : ElementSettings
 	/// </summary>
 	public Boolean LoadFromXml(String path)
 	{
-		Validate();
+		if (!TryValidate())
+			return false;
 
 		String loadTimer = StringTable.ResolveString(-1508994843);
 		String nodeTimer = StringTable.ResolveString(-1508994834);
@@ -219,6 +221,14 @@ internal sealed class CaptureDocument : ElementSettings
 	/// </summary>
 	public void Validate()
 	{
+		TryValidate();
+	}
+
+	/// <summary>
+	/// Запрос на сброс документа; возвращает true, если дерево очищено.
+	/// </summary>
+	private Boolean TryValidate()
+	{
 		Boolean cancel = false;
 		// The cancel flag is passed by reference; the last handler in the delegate chain to write
 		// it decides.
@@ -231,6 +241,7 @@ internal sealed class CaptureDocument : ElementSettings
 			if (Refreshed != null)
 				Refreshed(this);
 		}
+		return !cancel;
 	}
 
 	/// <summary>
