@@ -58,8 +58,13 @@ internal sealed class CaptureProxy : IDisposable, IBrowser
     public void ApplySettings(CaptureSettings args)
     {
         // Forwarding handlers are hooked before the settings are applied, so events raised while
-        // applying are already forwarded. Each call adds another set of handlers, so events are
-        // forwarded once per call.
+        // applying are already forwarded. Handlers from an earlier call are removed first, so
+        // events are forwarded once.
+        mBackend.RemoveCompleteHandler(new CompleteEventHandler(OnComplete));
+        mBackend.RemoveNavigateErrorHandler(new NavigateErrorCallback(OnNavigateError));
+        mBackend.RemoveFrameEventHandler(new MmEventCallback(OnFrameEvent));
+        mBackend.RemoveRedirectHandler(new JcEventCallback(OnRedirect));
+        mBackend.RemoveDownloadHandler(new DkEventCallback(OnDownload));
         mBackend.AddCompleteHandler(new CompleteEventHandler(OnComplete));
         mBackend.AddNavigateErrorHandler(new NavigateErrorCallback(OnNavigateError));
         mBackend.AddFrameEventHandler(new MmEventCallback(OnFrameEvent));
