@@ -133,7 +133,7 @@ internal sealed class CaptureSettings
 			saveFolder += StringTable.ResolveString(-1508986333);
 		}
 		// Only the logged text has the suffix replaced. The stored folder keeps it.
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508986326), new object[] { saveFolder.Replace(StringTable.ResolveString(-1508986333), StringTable.ResolveString(-1508985906)) });
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986326), new object[] { saveFolder == null ? null : saveFolder.Replace(StringTable.ResolveString(-1508986333), StringTable.ResolveString(-1508985906)) });
 		mSaveFolder = saveFolder;
 	}
 
