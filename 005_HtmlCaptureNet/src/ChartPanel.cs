@@ -80,6 +80,7 @@ internal class ChartPanel : Panel
 			this.root.Paint(paintEventArgs);
 		}
 		this.PaintChartOverlay(paintEventArgs);
+		graphics.Dispose();
 		base.OnPaint(e);
 		e.Graphics.DrawImage(this.m_imgDouble, 0, 0);
 	}
