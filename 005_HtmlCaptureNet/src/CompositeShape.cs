@@ -50,13 +50,15 @@ internal class CompositeShape : TransformableElement
     {
         // With no children, the result is an empty rectangle at the origin.
         RectangleF bounds = new RectangleF(0f, 0f, 0f, 0f);
+        bool hasBounds = false;
         SegmentEnumerator enumerator = GetChildren().CreateEnumerator();
         try
         {
             while (enumerator.MoveNext())
             {
                 TransformableElement child = (TransformableElement)enumerator.GetCurrent();
-                bounds = RectangleF.Union(bounds, child.GetBounds());
+                bounds = hasBounds ? RectangleF.Union(bounds, child.GetBounds()) : child.GetBounds();
+                hasBounds = true;
             }
         }
         finally
