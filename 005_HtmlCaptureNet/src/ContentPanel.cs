@@ -90,6 +90,7 @@ internal class ContentPanel: Panel
 		PaintBackdrop (pe);
 		if (content != null) content.DrawContent (pe);
 		PaintOverlay (pe);
+		graph.Dispose ();
 		
 		base.OnPaint (e);
 		
