@@ -82,12 +82,16 @@ internal struct CookieSession
         int infoSize = Marshal.SizeOf(info);
         info.Size = infoSize;
         info.OptionCount = size;
-        elementData[0].Option = 2u;
+        elementData[0].Option = 1u;
+        elementData[0].Value = new IntPtr(2);
+        elementData[1].Option = 2u;
         elementData[1].Value = Marshal.StringToHGlobalAnsi(string.Format(StringTable.ResolveString(-1508986761), host, port));
 
         var buffer = new byte[elementSize * size];
         var bufferDataPointer = Marshal.AllocCoTaskMem(size * elementSize);
         Marshal.Copy(buffer, 0, bufferDataPointer, size * elementSize);
+        for (var i = 0; i < size; i++)
+            Marshal.StructureToPtr(elementData[i], new IntPtr(bufferDataPointer.ToInt64() + i * elementSize), false);
         info.Options = bufferDataPointer;
 
         var infoPointer = Marshal.AllocCoTaskMem(infoSize);
