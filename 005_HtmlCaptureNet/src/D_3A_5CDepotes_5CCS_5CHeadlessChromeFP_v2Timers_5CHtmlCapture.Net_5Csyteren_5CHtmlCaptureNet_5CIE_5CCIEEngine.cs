@@ -285,6 +285,7 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 		content[0] = htmlContent;
 		// IHTMLDocument2.write takes a SAFEARRAY of variants, hence the one-element object array.
 		document.write(content);
+		document.close();
 
 		bRunning = true;
 	}
@@ -804,7 +805,7 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 	#endregion
 
 	/// <summary>
-	/// Each listed interface is handed out from this object; any other request returns
+	/// Each listed interface that this object implements is handed out from this object; any other request returns
 	/// E_NOINTERFACE with a zero pointer.
 	/// </summary>
 	int IServiceProvider.QueryService(ref Guid service, ref Guid riid, out IntPtr result)
@@ -814,22 +815,22 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 
 		// This branch needs both the service and the interface id to match, unlike the branches
 		// below, which match on the interface id alone.
-		if (service == GuidRegistry.ClassGuid07 && riid == GuidRegistry.ClassGuid07)
+		if (service == GuidRegistry.ClassGuid07 && riid == GuidRegistry.ClassGuid07 && this is IAuthenticate)
 		{
 			result = Marshal.GetComInterfaceForObject(this, typeof(IAuthenticate));
 			hr = 0;
 		}
-		else if (riid == GuidRegistry.ClassGuid18)
+		else if (riid == GuidRegistry.ClassGuid18 && this is IInternetSecurityManager)
 		{
 			result = Marshal.GetComInterfaceForObject(this, typeof(IInternetSecurityManager));
 			hr = 0;
 		}
-		else if (riid == GuidRegistry.ClassGuid09)
+		else if (riid == GuidRegistry.ClassGuid09 && this is IHttpSecurity)
 		{
 			result = Marshal.GetComInterfaceForObject(this, typeof(IHttpSecurity));
 			hr = 0;
 		}
-		else if (riid == GuidRegistry.ClassGuid10)
+		else if (riid == GuidRegistry.ClassGuid10 && this is INewWindowManager)
 		{
 			result = Marshal.GetComInterfaceForObject(this, typeof(INewWindowManager));
 			hr = 0;
@@ -869,13 +870,14 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 			NativeMethods.NativeRect bounds = new NativeMethods.NativeRect(0, 0, size.Width, size.Height);
 			// The first argument, 1, is DVASPECT_CONTENT, which draws the document content into
 			// the supplied device context.
-			int hr = viewObject.Draw(1u, 1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref bounds, IntPtr.Zero, IntPtr.Zero, 0u);
+			int hr = viewObject.Draw(1u, -1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref bounds, IntPtr.Zero, IntPtr.Zero, 0u);
 			// The HDC must be released before the Graphics is disposed or the bitmap is used
 			// again.
 			g.ReleaseHdc(hdc);
 			if (hr < 0)
 			{
 				bmp.Dispose();
+				Marshal.ThrowExceptionForHR(hr);
 			}
 		}
 

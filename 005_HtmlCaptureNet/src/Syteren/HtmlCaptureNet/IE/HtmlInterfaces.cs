@@ -18,6 +18,8 @@ internal interface IHTMLDocument2
 	IHTMLWindow2 parentWindow { [return: MarshalAs(UnmanagedType.Interface)] get; }
 
 	void write([MarshalAs(UnmanagedType.SafeArray, SafeArraySubType = VarEnum.VT_VARIANT)] object[] psarray);
+
+	void close();
 }
 
 [ComImport]
