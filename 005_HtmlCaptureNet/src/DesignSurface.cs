@@ -18,8 +18,8 @@ internal sealed class DesignSurface : ChartPanel
         this.selectedItems = new List<Element2>();
         this.tools = new Dictionary<ElementKind, PageItemBase>();
         base.BackColor = Color.White;
-        // Only the Select kind has a tool; any other active kind makes the tools lookups throw
-        // KeyNotFoundException.
+        // Only the Select kind has a tool; for any other active kind the tools lookups find no
+        // tool and the input is ignored.
         this.tools.Add(ElementKind.Select, new ResizeHandleTool(this));
     }
     #region Property
@@ -144,7 +144,7 @@ internal sealed class DesignSurface : ChartPanel
         e.Graphics.ResetTransform();
         foreach (Element2 item in this.selectedItems)
         {
-            PageItemBase tool = this.tools[this.activeTool];
+            PageItemBase tool; this.tools.TryGetValue(this.activeTool, out tool);
             if ((tool != null) && (item != null))
             {
                 tool.OnPaintItem(item, e);
@@ -155,7 +155,7 @@ internal sealed class DesignSurface : ChartPanel
 
     protected override void OnMouseDown(MouseEventArgs e)
     {
-        PageItemBase tool = this.tools[this.activeTool];
+        PageItemBase tool; this.tools.TryGetValue(this.activeTool, out tool);
         if (tool != null)
         {
             tool.OnMouseDown(e);
@@ -164,7 +164,7 @@ internal sealed class DesignSurface : ChartPanel
 
     protected override void OnMouseUp(MouseEventArgs e)
     {
-        PageItemBase tool = this.tools[this.activeTool];
+        PageItemBase tool; this.tools.TryGetValue(this.activeTool, out tool);
         if (tool != null)
         {
             tool.OnMouseUp(e);
@@ -173,7 +173,7 @@ internal sealed class DesignSurface : ChartPanel
 
     protected override void OnMouseDoubleClick(MouseEventArgs e)
     {
-        PageItemBase tool = this.tools[this.activeTool];
+        PageItemBase tool; this.tools.TryGetValue(this.activeTool, out tool);
         // A double click is passed to the tool as a move event.
         if (tool != null)
         {
@@ -183,7 +183,7 @@ internal sealed class DesignSurface : ChartPanel
 
     protected override void OnMouseMove(MouseEventArgs e)
     {
-        PageItemBase tool = this.tools[this.activeTool];
+        PageItemBase tool; this.tools.TryGetValue(this.activeTool, out tool);
         if (tool != null)
         {
             // Mouse moves are passed to the tool's HandleMouseDown.
