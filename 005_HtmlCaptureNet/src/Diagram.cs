@@ -289,8 +289,8 @@ internal sealed class Diagram : Surface
 
   public void RenameItem(int index, string name)
   {
-    // Uses the cached list directly, so it indexes whatever the last GetItems call built.
-    Items[index].SetPageName(name);
+    // Goes through GetItems, so the page list is rebuilt first when it is stale.
+    GetItems()[index].SetPageName(name);
   }
 
   public CanvasItem HitTest(PointF point)
