@@ -44,18 +44,19 @@ internal abstract class Element2 : ConfigElement
 	}
 
 	/// <summary>
-	/// The cache is cleared only by this element's own transform changes.
+	/// The cache is cleared only by this element's own transform changes; elements with a parent
+	/// element recompute on every call so parent changes are picked up.
 	/// </summary>
 	public Matrix GetWorldMatrix()
 	{
-		if (!this.worldMatrixValid)
+		if (!this.worldMatrixValid || this.parent is Element2)
 		{
 			this.worldMatrix.Reset();
 			this.worldMatrix.Multiply(this.transform);
 			Element2 parentElement = this.parent as Element2;
 			if (parentElement != null)
 			{
-				this.worldMatrix.Multiply(parentElement.GetWorldMatrix());
+				this.worldMatrix.Multiply(parentElement.GetWorldMatrix(), MatrixOrder.Append);
 			}
 			this.worldMatrixValid = true;
 		}
@@ -255,12 +256,21 @@ internal abstract class Element2 : ConfigElement
 		{
 			throw new global::System.InvalidOperationException(StringTable.ResolveString(-1508993326));
 		}
+		Syteren.HtmlCaptureNet.Status previousStatus = this.status;
 		this.status = Syteren.HtmlCaptureNet.Status.Busy;
-		this.CreateBrowser();
-		this.browser.NavigateTo(url);
-		while (this.browser.IsBusy())
+		try
 		{
-			global::System.Threading.Thread.Sleep(100);
+			this.CreateBrowser();
+			this.browser.NavigateTo(url);
+			while (this.browser.IsBusy())
+			{
+				global::System.Threading.Thread.Sleep(100);
+			}
+		}
+		catch
+		{
+			this.status = previousStatus;
+			throw;
 		}
 		if (this.status == Syteren.HtmlCaptureNet.Status.Success && this.GetCanvas().GetDelayMilliseconds() > 0)
 		{
