@@ -312,6 +312,7 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
             // write takes a parameter array, so the markup is wrapped in a one-element array.
             object[] content = { value };
             target.write(content);
+            target.close();
         }
 
         busy = true;
@@ -470,6 +471,13 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
         // Unadvise must use the cookie from Advise, otherwise the browser keeps a reference to
         // this sink.
         connectionPoint.Unadvise(cookie);
+
+        Syteren.HtmlCaptureNet.IE.IOleObject oleObject = webBrowser as Syteren.HtmlCaptureNet.IE.IOleObject;
+        if (oleObject != null)
+        {
+            oleObject.SetClientSite(null);
+        }
+        Marshal.ReleaseComObject(webBrowser);
 
         webBrowser = null;
         initialized = false;
@@ -933,16 +941,16 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
 
             // The document is drawn directly into the bitmap's HDC over the full requested
             // rectangle.
-            int hResult = e.Draw(1, 1, IntPtr.Zero, IntPtr.Zero,
+            int hResult = e.Draw(1, -1, IntPtr.Zero, IntPtr.Zero,
                 IntPtr.Zero, hdc, ref bounds, IntPtr.Zero, IntPtr.Zero, 0);
 
             g.ReleaseHdc(hdc);
 
-            // On failure the bitmap is disposed but the same object is still returned, so callers
-            // get an unusable image rather than null.
+            // On failure the bitmap is disposed and an exception for the failure code is thrown.
             if (hResult < 0)
             {
                 bitmap.Dispose();
+                Marshal.ThrowExceptionForHR(hResult);
             }
         }
 
