@@ -340,6 +340,9 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
         connection.FindConnectionPoint(ref guid, out connectionPoint);
         connectionPoint.Unadvise(this.cookie);
 
+        IOleObject oleObject = this.webBrowser as IOleObject;
+        oleObject.SetClientSite(null);
+
         this.webBrowser = null;
         // After this, ApplySettings can run again on the same instance and create a new browser.
         this.initialized = false;
@@ -564,7 +567,7 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
             NativeMethods.NativeRect bounds = new NativeMethods.NativeRect(0, 0, size.Width, size.Height);
             int result = viewObject.Draw(
                 (uint) DVASPECT.DVASPECT_CONTENT, // Draw whole page.
-                1,
+                -1,
                 IntPtr.Zero, // Parameter not used.
                 IntPtr.Zero, // Target device information.
                 IntPtr.Zero, // Target device context.
@@ -575,8 +578,10 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
                 0
             );
             graphics.ReleaseHdc(deviceContext);
-            if (result < 0)
+            if (result < 0) {
                 image.Dispose();
+                throw new HtmlCaptureException("Unable to draw the page image.");
+            }
         } finally {
             graphics.Dispose();
         }
