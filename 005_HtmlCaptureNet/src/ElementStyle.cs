@@ -63,7 +63,7 @@ internal struct ElementStyle
 					}
 					break;
 				case 175:
-					if (!this.listStyle.IsSet)
+					if (!this.computedStyle.IsParsed)
 					{
 						Parsers.TryParseStroke(value, ref this.computedStyle);
 					}
