@@ -55,7 +55,7 @@ internal struct ElementStyleInfo
 					}
 					break;
 				case 175:
-					if (!this.visibility.HasValue)
+					if (!this.computed.HasColor)
 					{
 						InputParser.TryParseDimension(value, ref this.computed);
 					}
