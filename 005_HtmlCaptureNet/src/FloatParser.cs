@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 
 /// <summary>
 /// Represents numeric string parser.
@@ -186,7 +187,7 @@ internal sealed class FloatParser
     }
 
     /// <summary>
-    /// Reads optional signs followed by digit-set characters. float.Parse uses the current culture,
+    /// Reads optional signs followed by digit-set characters. float.Parse uses the invariant culture,
     /// and empty or malformed text returns false while keeping the previous number.
     /// </summary>
     private bool Proceed2()
@@ -203,7 +204,7 @@ internal sealed class FloatParser
         string text = this.s.Substring(startAt, this.pos - startAt);
         try
         {
-            this.number = float.Parse(text);
+            this.number = float.Parse(text, CultureInfo.InvariantCulture);
         }
         catch
         {
