@@ -42,13 +42,15 @@ internal class GroupElement : VisualElement
     {
         // Union of all sub-element bounds.
         RectangleF rectangle = new RectangleF(0, 0, 0, 0);
+        bool first = true;
         SequenceWalker walker = GetChildren().GetWalker();
         try
         {
             while (walker.MoveNext())
             {
                 VisualElement element = (VisualElement)walker.GetCurrent();
-                rectangle = RectangleF.Union(rectangle, element.GetBounds());
+                rectangle = first ? element.GetBounds() : RectangleF.Union(rectangle, element.GetBounds());
+                first = false;
             }
         }
         finally
@@ -65,6 +67,7 @@ internal class GroupElement : VisualElement
     public override Region GetClipRegion()
     {
         Region result = new Region();
+        result.MakeEmpty();
         SequenceWalker walker = GetChildren().GetWalker();
         try
         {
