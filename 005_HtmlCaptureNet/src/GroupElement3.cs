@@ -31,14 +31,16 @@ internal class GroupElement3 : Element2 {
     }
 
     public override System.Drawing.RectangleF GetBounds() {
-        // Because the union starts from an empty rectangle at the origin, the result always
-        // contains (0,0). An empty group returns a zero-sized rectangle.
+        // The union starts from the first child's bounds, so the origin is not forced into the
+        // result. An empty group returns a zero-sized rectangle.
         System.Drawing.RectangleF bounds = new System.Drawing.RectangleF(0f, 0f, 0f, 0f);
+        bool first = true;
         ItemCursor cursor = GetChildren().ayi();
         try {
             while (cursor.MoveNext()) {
                 Element2 child = (Element2)cursor.Current;
-                bounds = System.Drawing.RectangleF.Union(bounds, child.GetBounds());
+                bounds = first ? child.GetBounds() : System.Drawing.RectangleF.Union(bounds, child.GetBounds());
+                first = false;
             }
         } finally {
             System.IDisposable disposable = (object)cursor as System.IDisposable;
