@@ -154,6 +154,7 @@ internal class ShapeGroup : TransformableShape
 	public override Region GetRegion()
 	{
 		Region region = new Region();
+		region.MakeEmpty();
 		foreach (TransformableShape child in base.GetChildren())
 		{
 			region.Union(child.GetRegion());
