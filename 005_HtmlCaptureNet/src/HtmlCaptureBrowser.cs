@@ -829,10 +829,13 @@ internal class HtmlCaptureBrowser : VisualElement, IDisposable, IBrowser, DWebBr
             // again.
             IntPtr hdc = graphics.GetHdc();
             NativeMethods.NativeRect rect = new NativeMethods.NativeRect(0, 0, size.Width, size.Height);
-            int hr = viewObject.Draw(1, 1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref rect, IntPtr.Zero, IntPtr.Zero, 0);
+            int hr = viewObject.Draw(1, -1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref rect, IntPtr.Zero, IntPtr.Zero, 0);
             graphics.ReleaseHdc(hdc);
             if (hr < 0)
+            {
                 result.Dispose();
+                Marshal.ThrowExceptionForHR(hr);
+            }
         }
         return result;
     }
