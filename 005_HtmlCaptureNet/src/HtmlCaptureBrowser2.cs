@@ -746,15 +746,16 @@ internal class HtmlCaptureBrowser2 : CanvasItem, IDisposable, IBrowser, DWebBrow
             graphics.Clear(Color.White);
             IntPtr hdc = graphics.GetHdc();
             NativeMethods.NativeRect lprcBounds = new NativeMethods.NativeRect(0, 0, size.Width, size.Height);
-            // Draw aspect 1 is DVASPECT_CONTENT, with lindex -1 (passed here as 1 as it stands);
+            // Draw aspect 1 is DVASPECT_CONTENT, with lindex -1;
             // the bounds rectangle sets the size the page is drawn at.
-            int num = viewObject.Draw(1u, 1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref lprcBounds, IntPtr.Zero, IntPtr.Zero, 0u);
+            int num = viewObject.Draw(1u, -1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref lprcBounds, IntPtr.Zero, IntPtr.Zero, 0u);
             graphics.ReleaseHdc(hdc);
-            // A failed Draw disposes the bitmap but still returns it, so callers get a disposed
-            // Bitmap on a failed render.
+            // A failed Draw disposes the bitmap and throws the failure code as an exception, so
+            // callers never get a disposed Bitmap.
             if (num < 0)
             {
                 bitmap.Dispose();
+                Marshal.ThrowExceptionForHR(num);
             }
         }
         return bitmap;
