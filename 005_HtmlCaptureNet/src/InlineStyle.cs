@@ -52,7 +52,7 @@ internal struct InlineStyle
 					}
 					break;
 				case 175:
-					if (!Extra.HasValue)
+					if (!Primary.hasValue)
 					{
 						ValueParser.TryParseBuValue(value, ref Primary);
 					}
