@@ -73,7 +73,7 @@ internal sealed class InternetSession
             {
                 // A set failure is read from the last error but not reported, so clearing is best
                 // effort.
-                if (!NativeMethods.InternetSetCookie(url, cookie.ToString(), string.Empty))
+                if (!NativeMethods.InternetSetCookie(url, cookieName, string.Empty))
                 {
                     Marshal.GetLastWin32Error();
                 }
@@ -88,7 +88,7 @@ internal sealed class InternetSession
     /// </summary>
     public static void SetConnectionProxy ( string host , int port )
     {
-        int count = 2 ;
+        int count = 1 ;
         NativeMethods.ConnectionOptionList list = new NativeMethods.ConnectionOptionList() ;
 
         NativeMethods.ConnectionOption[] options = new NativeMethods.ConnectionOption[count] ;
@@ -99,11 +99,15 @@ internal sealed class InternetSession
         list.OptionCount = (uint)count ;
 
         options[0].Option = PerConnectionProxyServer ;
-        options[1].Value = Marshal.StringToHGlobalAnsi(string.Format(StringTable.ResolveString(-1508986761),host,port)) ;
+        options[0].Value = Marshal.StringToHGlobalAnsi(string.Format(StringTable.ResolveString(-1508986761),host,port)) ;
 
         byte[] buffer = new byte[ size2 * count ] ;
         IntPtr opts = Marshal.AllocCoTaskMem(count * size2) ;
         Marshal.Copy(buffer,0,opts,count*size2) ;
+        for (int i = 0; i < count; i++)
+        {
+            Marshal.StructureToPtr(options[i], new IntPtr(opts.ToInt64() + i * size2), false) ;
+        }
 
         list.Options = opts ;
 
@@ -121,7 +125,7 @@ internal sealed class InternetSession
 
         // Freed only on success; when InternetSetOption fails, the throw above skips these calls.
         Marshal.FreeCoTaskMem(bufferIntPtr) ;
-        Marshal.FreeHGlobal(options[1].Value) ;
+        Marshal.FreeHGlobal(options[0].Value) ;
     }
     #endregion
 }
