@@ -58,8 +58,8 @@ internal static class InternetSession3
         // The proxy string is allocated in unmanaged ANSI memory and must outlive the
         // InternetSetOption call; it is freed at the end.
         structureArray[1].StringValue = Marshal.StringToHGlobalAnsi(string.Format(StringTable.ResolveString(-1508986761), host, port));
-        // Each option is packed as a 4-byte id followed by its value at offset 4, so one buffer
-        // slot is elmSize bytes.
+        // Each option is packed as a 4-byte id followed by its value at a pointer-sized offset,
+        // so one buffer slot is elmSize bytes.
         byte[] buffer = new byte[elmSize * num];
         int index = 0;
         while (index < num)
@@ -68,14 +68,13 @@ internal static class InternetSession3
             switch (structureArray[index].Option)
             {
                 case 1:
-                    BitConverter.GetBytes(structureArray[index].Value).CopyTo(buffer, (index * elmSize) + 4);
+                    BitConverter.GetBytes(structureArray[index].Value).CopyTo(buffer, (index * elmSize) + IntPtr.Size);
                     break;
 
                 case 2:
                 case 3:
-                    // The string pointer is written as 32 bits, so this packing matches only a
-                    // 32-bit process layout.
-                    BitConverter.GetBytes((structureArray[index].StringValue).ToInt32()).CopyTo(buffer, (index * elmSize) + 4);
+                    // The string pointer is written at the width of a pointer in this process.
+                    (IntPtr.Size == 8 ? BitConverter.GetBytes((structureArray[index].StringValue).ToInt64()) : BitConverter.GetBytes((structureArray[index].StringValue).ToInt32())).CopyTo(buffer, (index * elmSize) + IntPtr.Size);
                     break;
             }
             index++;
@@ -124,12 +123,12 @@ internal static class InternetSession3
             switch (structureArray[index].Option)
             {
                 case 1:
-                    BitConverter.GetBytes(structureArray[index].Value).CopyTo(buffer, (index * elmSize) + 4);
+                    BitConverter.GetBytes(structureArray[index].Value).CopyTo(buffer, (index * elmSize) + IntPtr.Size);
                     break;
 
                 case 2:
                 case 3:
-                    BitConverter.GetBytes((structureArray[index].StringValue).ToInt32()).CopyTo(buffer, (index * elmSize) + 4);
+                    (IntPtr.Size == 8 ? BitConverter.GetBytes((structureArray[index].StringValue).ToInt64()) : BitConverter.GetBytes((structureArray[index].StringValue).ToInt32())).CopyTo(buffer, (index * elmSize) + IntPtr.Size);
                     break;
             }
             index++;
@@ -173,7 +172,7 @@ internal static class InternetSession3
                     string[] strArray = str3.Split(new char[] { '=' }, 2);
                     if (strArray.Length == 2)
                     {
-                        string name = strArray[0];
+                        string name = strArray[0].Trim();
                         // Existing cookies are cleared by setting each name to an empty value;
                         // failures are logged and the loop goes on.
                         if (!NativeMethods.InternetSetCookie(url, name, string.Empty))
