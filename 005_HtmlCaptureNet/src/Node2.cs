@@ -432,7 +432,7 @@ internal abstract class Node2
             if ((target != null) && (target != this))
             {
                 string name = document.MakeUniqueName(null, target.GetKindName());
-                target.Text = name;
+                target.SetText(name);
             }
         }
 
