@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 
 /// <summary>
 /// Reads a sequence of signed numbers from a string, one per TryAdvance call. Character classes are
@@ -148,8 +149,8 @@ internal sealed class NumberParser
         }
         try
         {
-            // Parses with the current culture, so a comma decimal culture reads "1.5" differently.
-            this.value = float.Parse(this.exp.Substring(start, this.index - start));
+            // Parses with the invariant culture, so "1.5" reads the same under any current culture.
+            this.value = float.Parse(this.exp.Substring(start, this.index - start), CultureInfo.InvariantCulture);
         }
         catch
         {
