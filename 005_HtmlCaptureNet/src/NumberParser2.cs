@@ -145,7 +145,7 @@ internal sealed class NumberParser2 {
 		value = text.Substring(x, (position - x));
 		try
 		{
-			number = float.Parse(value);
+			number = float.Parse(value, System.Globalization.CultureInfo.InvariantCulture);
 		}
 		catch
 		{
