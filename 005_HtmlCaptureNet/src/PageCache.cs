@@ -349,16 +349,14 @@ sealed class PageCache : StyledElement2
 
     public Page GetPage(int index)
     {
-        // This detaches the page from the document and returns it, which also invalidates the
-        // cached page list.
-        return (Page)Remove(GetPages()[index]);
+        // This returns the page at the index; the page stays in the document.
+        return GetPages()[index];
     }
 
     public void RenamePage(int index, string name)
     {
-        // This reads the cached list directly, so it relies on GetPages having run since the last
-        // structural change.
-        Page page = Pages[index];
+        // GetPages rebuilds the list if a structural change has made it stale.
+        Page page = GetPages()[index];
         page.SetName(name);
     }
 
