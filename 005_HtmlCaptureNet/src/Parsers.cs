@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Text;
+using System.Globalization;
 using System.Drawing.Drawing2D;
 
 /// <summary>
@@ -155,7 +156,7 @@ internal sealed class Parsers
                     {
                         // Empty entries come from repeated separators such as ", " and are
                         // skipped. Only real numbers advance argumentCount.
-                        arguments[argumentCount++] = float.Parse(argString);
+                        arguments[argumentCount++] = float.Parse(argString, CultureInfo.InvariantCulture);
                     }
                 }
             }
@@ -240,8 +241,8 @@ internal sealed class Parsers
                     return false;
                 }
 
-                // The argument is passed straight to Shear as a factor.
-                matrix.Shear(arguments[0], 0.0f);
+                // The angle in degrees is converted to a shear factor via its tangent.
+                matrix.Shear((float)Math.Tan(arguments[0] * Math.PI / 180.0), 0.0f);
             }
             else if (sb.ToString() == "skewY")
             {
@@ -250,7 +251,7 @@ internal sealed class Parsers
                     return false;
                 }
 
-                matrix.Shear(0.0f, arguments[0]);
+                matrix.Shear(0.0f, (float)Math.Tan(arguments[0] * Math.PI / 180.0));
             }
             else
             {
@@ -314,12 +315,12 @@ internal sealed class Parsers
 
                 if (resetPosition)
                 {
-                    param1 = Single.Parse(currParam);
+                    param1 = Single.Parse(currParam, CultureInfo.InvariantCulture);
                     resetPosition = false;
                 }
                 else
                 {
-                    param2 = Single.Parse(currParam);
+                    param2 = Single.Parse(currParam, CultureInfo.InvariantCulture);
 
                     // The first point only sets the start position. Each later point adds a line
                     // from the previous point, so three points add two lines.
