@@ -2,8 +2,7 @@ using System;
 
 /// <summary>
 /// Turns vector path command text into GraphicsPath segments. The pen position is taken from the
-/// path's last point before each command, so a move that adds no points is only kept until the next
-/// command reads it.
+/// path's last point before each command, except after a move or a close, which set it themselves.
 /// </summary>
 internal sealed class PathDataParser2
 {
@@ -24,17 +23,20 @@ internal sealed class PathDataParser2
         float[] data = new float[8];
         PathReader parser = new PathReader(text);
         System.Drawing.PointF current = new System.Drawing.PointF(0f, 0f);
+        System.Drawing.PointF subpathStart = current;
+        bool keepCurrent = false;
         
         char op;
         
         while (parser.HasMore())
         {
 
-            // Sync with the path so closes and prior segments set the start point.
-            if (path.PointCount > 0)
+            // Sync with the path so prior segments set the start point.
+            if (path.PointCount > 0 && !keepCurrent)
             {
                 current = path.GetLastPoint();
             }
+            keepCurrent = false;
 
             op = parser.ReadCommand();
 
@@ -45,6 +47,9 @@ internal sealed class PathDataParser2
                     {
                         current.X = (op == 'm') ? (current.X + parser.ReadNumber()) : parser.ReadNumber();
                         current.Y = (op == 'm') ? (current.Y + parser.ReadNextNumber(op)) : parser.ReadNextNumber(op);
+                        path.StartFigure();
+                        subpathStart = current;
+                        keepCurrent = true;
                         break;
                     }
                 case 'L':
@@ -131,6 +136,8 @@ internal sealed class PathDataParser2
                 case 'z':
                     {
                         path.CloseFigure();
+                        current = subpathStart;
+                        keepCurrent = true;
                         break;
                     }
                 default:
