@@ -29,24 +29,31 @@ internal sealed class PathDataParser3
         pathParser = new NumberParser2(pathString);
 
         PointF lastPoint = new PointF(0, 0);
+        PointF startPoint = lastPoint;
+        int lastCount = 0;
 
         // Each pass handles one command: GetNumber supplies its first argument and ReadExpected
         // supplies the rest.
         while (pathParser.TryReadNumber())
         {
-            // The current point is re-read from the path before each command. Until something is
-            // drawn it starts at (0,0).
-            if (m_path.PointCount > 0)
+            // The current point is re-read from the path whenever something new has been drawn.
+            // Until something is drawn it starts at (0,0).
+            if (m_path.PointCount != lastCount)
+            {
                 lastPoint = m_path.GetLastPoint();
+                lastCount = m_path.PointCount;
+            }
 
             c = pathParser.GetSuffix();
             switch (c)
             {
                 case 'M':
                     {
-                        // M and m only move the local current point; nothing is added to the path.
+                        // M and m move the local current point and start a new figure; no point is added.
                         lastPoint.X = pathParser.GetNumber();
                         lastPoint.Y = pathParser.ReadExpected(c);
+                        m_path.StartFigure();
+                        startPoint = lastPoint;
                     }
                     break;
 
@@ -97,6 +104,8 @@ internal sealed class PathDataParser3
                         // (10,5), "l 3 4" draws to (13,9).
                         lastPoint.X += pathParser.GetNumber();
                         lastPoint.Y += pathParser.ReadExpected(c);    
+                        m_path.StartFigure();
+                        startPoint = lastPoint;
                     }
                     break;
 
@@ -230,6 +239,7 @@ internal sealed class PathDataParser3
                 case 'z':
                     {
                         m_path.CloseFigure();
+                        lastPoint = startPoint;
                     }
                     break;
 
