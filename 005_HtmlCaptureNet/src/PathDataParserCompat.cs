@@ -29,15 +29,18 @@ internal sealed class PathDataParserCompat
         pathParser = new NumberParser(pathString);
 
         PointF lastPoint = new PointF(0, 0);
+        PointF subpathStart = lastPoint;
+        bool keepPoint = false;
 
         // Each pass handles one command: GetCurrentValue gives its first argument and
         // ReadFloatAfter gives the remaining ones.
         while (pathParser.TryAdvance())
         {
-            // The current point is taken from the path's last point before every command. While
-            // the path is empty it starts at (0,0).
-            if (m_path.PointCount > 0)
+            // The current point is taken from the path's last point before each command, except
+            // right after a move or close. While the path is empty it starts at (0,0).
+            if (m_path.PointCount > 0 && !keepPoint)
                 lastPoint = m_path.GetLastPoint();
+            keepPoint = false;
 
             c = pathParser.GetCurrentChar();
             switch (c)
@@ -47,6 +50,9 @@ internal sealed class PathDataParserCompat
                         // M and m change only the local current point and add nothing to the path.
                         lastPoint.X = pathParser.GetCurrentValue();
                         lastPoint.Y = pathParser.ReadFloatAfter(c);
+                        m_path.StartFigure();
+                        subpathStart = lastPoint;
+                        keepPoint = true;
                     }
                     break;
 
@@ -97,6 +103,9 @@ internal sealed class PathDataParserCompat
                         // 4" ends at (13,9).
                         lastPoint.X += pathParser.GetCurrentValue();
                         lastPoint.Y += pathParser.ReadFloatAfter(c);
+                        m_path.StartFigure();
+                        subpathStart = lastPoint;
+                        keepPoint = true;
                     }
                     break;
 
@@ -229,6 +238,8 @@ internal sealed class PathDataParserCompat
                 case 'z':
                     {
                         m_path.CloseFigure();
+                        lastPoint = subpathStart;
+                        keepPoint = true;
                     }
                     break;
 
