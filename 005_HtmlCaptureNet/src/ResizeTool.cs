@@ -131,8 +131,8 @@ internal sealed class ResizeTool : CaptureElement
 				ratio_x = ratio_y = (bounds.Right - point.X) / bounds.Width;
 				break;
 			case 2: // top center
-				// A zero width or height makes these ratios infinite or NaN; NaN passes the clamps
-				// below unchanged.
+				// A zero width or height makes these ratios infinite or NaN; such ratios are reset
+				// to 1 below.
 				ratio_y = (bounds.Bottom - point.Y) / bounds.Height;
 				break;
 			case 3: // top right
@@ -153,6 +153,14 @@ internal sealed class ResizeTool : CaptureElement
 			case 8: // middle left
 				ratio_x = (bounds.Right - point.X) / bounds.Width;
 				break;
+		}
+		if (float.IsNaN(ratio_x) || float.IsInfinity(ratio_x))
+		{
+			ratio_x = 1;
+		}
+		if (float.IsNaN(ratio_y) || float.IsInfinity(ratio_y))
+		{
+			ratio_y = 1;
 		}
 		// Dragging a handle past the opposite edge gives a ratio of zero or less; it is clamped to
 		// 0.1 so the item never collapses or flips.
@@ -176,7 +184,7 @@ internal sealed class ResizeTool : CaptureElement
 		for (int handle = 1; handle <= GetHandleIndex(item); ++handle)
 		{
 			// Clears the transform so handles are drawn in untransformed coordinates.
-			args.Graphics.Transform.Reset();
+			args.Graphics.ResetTransform();
 			args.Graphics.FillRegion(Brushes.LimeGreen, GetHandleRegion(item, handle));
 		}
 	}
