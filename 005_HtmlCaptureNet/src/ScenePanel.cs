@@ -99,6 +99,7 @@ internal class ScenePanel : System.Windows.Forms.Panel
     }
 
     this.DrawOverlay(bufferArgs);
+    bufferGraphics.Dispose();
     base.OnPaint(e);
     // The buffer is drawn last, covering whatever base.OnPaint drew.
     e.Graphics.DrawImage(this.buffer, 0, 0);
