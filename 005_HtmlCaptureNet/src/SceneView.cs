@@ -286,7 +286,7 @@ internal sealed class SceneView : FillableItem
 
 	public void SetItemText(int index, string value)
 	{
-		rootItems[index].SetName(value);
+		GetItems()[index].SetName(value);
 	}
 
 	public TransformableItem HitTest(PointF point)
