@@ -278,6 +278,7 @@ internal sealed partial class SelectionTool : InteractionTool
         {
             FindHitTarget().InvalidateViews();
         }
+        mode = SelectionState.Idle;
 
         base.OnMouseMove(e);
     }
