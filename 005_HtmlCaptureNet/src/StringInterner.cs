@@ -289,18 +289,21 @@ internal sealed class StringInterner
 			return 0;
 		}
 		int code;
-		// Messages are compared by string value, so equal text always gets the same id.
-		if(errorCodeTable.Contains(message))
+		lock(errorCodeTable)
 		{
-			code = (int)errorCodeTable[message];
-		}
-		else
-		{
-			// The message is added to the list before its count is read. The new message's id is
-			// therefore the new list length, which is one more than its index.
-			errorCodeList.Add(message);
-			code = errorCodeList.Count;
-			errorCodeTable.Add(message, code);
+			// Messages are compared by string value, so equal text always gets the same id.
+			if(errorCodeTable.Contains(message))
+			{
+				code = (int)errorCodeTable[message];
+			}
+			else
+			{
+				// The message is added to the list before its count is read. The new message's id is
+				// therefore the new list length, which is one more than its index.
+				errorCodeList.Add(message);
+				code = errorCodeList.Count;
+				errorCodeTable.Add(message, code);
+			}
 		}
 		return code;
 	}
