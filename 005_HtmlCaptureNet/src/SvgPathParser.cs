@@ -25,25 +25,34 @@ internal sealed class SvgPathParser
 		float[] values = new float[8];
 		FloatParser parser = new FloatParser(data);
 		System.Drawing.PointF current = new System.Drawing.PointF(0f, 0f);
+		System.Drawing.PointF start = current;
+		bool keepCurrent = false;
 		while (parser.MoveNext())
 		{
-			// The current point is re-read from the path after each command, so a move with no
-			// following drawing command is overwritten by the path's last point on the next pass.
-			if (path.PointCount > 0)
+			// The current point is re-read from the path after each drawing command; after a move
+			// or close it is kept as that command set it.
+			if (path.PointCount > 0 && !keepCurrent)
 			{
 				current = path.GetLastPoint();
 			}
+			keepCurrent = false;
 			char command = parser.CurrentChar();
 			switch (command)
 			{
 				case 'M':
 					current.X = parser.CurrentValue();
 					current.Y = parser.ReadFloatAfter(command);
+					path.StartFigure();
+					start = current;
+					keepCurrent = true;
 					break;
 
 				case 'm':
 					current.X += parser.CurrentValue();
 					current.Y += parser.ReadFloatAfter(command);
+					path.StartFigure();
+					start = current;
+					keepCurrent = true;
 					break;
 
 				case 'L':
@@ -169,9 +178,10 @@ internal sealed class SvgPathParser
 
 				case 'Z':
 				case 'z':
-					// Closing does not move current back to the figure start; the next iteration
-					// takes the path's last point instead.
+					// Closing moves current back to the figure start.
 					path.CloseFigure();
+					current = start;
+					keepCurrent = true;
 					break;
 
 				default:
