@@ -23,25 +23,34 @@ internal sealed class SvgPathParserFallback
 		float[] values = new float[8];
 		PathDataParser parser = new PathDataParser(data);
 		System.Drawing.PointF current = new System.Drawing.PointF(0f, 0f);
+		System.Drawing.PointF start = current;
+		bool keepCurrent = false;
 		while (parser.TryAdvance())
 		{
-			// Current point comes from the path's last point, so a lone move is replaced on the
-			// next iteration.
-			if (path.PointCount > 0)
+			// Current point comes from the path's last point, unless the previous command was a
+			// move or close, which set it directly.
+			if (path.PointCount > 0 && !keepCurrent)
 			{
 				current = path.GetLastPoint();
 			}
+			keepCurrent = false;
 			char command = parser.CurrentCommand();
 			switch (command)
 			{
 				case 'M':
 					current.X = parser.CurrentValue();
 					current.Y = parser.ReadExpected(command);
+					path.StartFigure();
+					start = current;
+					keepCurrent = true;
 					break;
 
 				case 'm':
 					current.X += parser.CurrentValue();
 					current.Y += parser.ReadExpected(command);
+					path.StartFigure();
+					start = current;
+					keepCurrent = true;
 					break;
 
 				case 'L':
@@ -165,8 +174,10 @@ internal sealed class SvgPathParserFallback
 
 				case 'Z':
 				case 'z':
-					// Current stays at the path's last point after closing, not the figure start.
+					// Current returns to the figure start after closing.
 					path.CloseFigure();
+					current = start;
+					keepCurrent = true;
 					break;
 
 				default:
