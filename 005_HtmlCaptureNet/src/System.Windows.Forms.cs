@@ -604,7 +604,7 @@ internal sealed partial class SelectTool : HandleHost {
 		{
 			// The transform is reset before each handle so the handle regions are filled in
 			// untransformed coordinates.
-			args.Graphics.Transform.Reset();
+			args.Graphics.ResetTransform();
 			args.Graphics.FillRegion(System.Drawing.Brushes.LimeGreen, this.rq(shape, i));
 		}
 	}
