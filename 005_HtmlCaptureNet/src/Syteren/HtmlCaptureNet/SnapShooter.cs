@@ -436,6 +436,8 @@ namespace Syteren.HtmlCaptureNet
             this.status = Status.Ok;
             if (!String.IsNullOrEmpty(this.settings.GetLanguage()))
                 this.browser.RunReadyScript(this.settings.GetLanguage());
+            CompleteEventHandler handler = this.complete;
+            if (handler != null) handler(this, m);
         }
         
         private void OnNavigateError(object e, ItemEventArgs m) {
