@@ -74,7 +74,7 @@ internal sealed class TextParsers
 
             StringBuilder type = new StringBuilder();
             int transformLength = 0;
-            while (char.IsLetterOrDigit(input[i]) || input[i] == '-')
+            while (i < input.Length && (char.IsLetterOrDigit(input[i]) || input[i] == '-'))
             {
                 //Keep adding letters on ;)
                 type.Append(input[i++]);
@@ -91,7 +91,7 @@ internal sealed class TextParsers
                 ++i; //jump whitespaces
 
             // Every transform name must be followed by "(", possibly after whitespace.
-            if (input[i] != '(')
+            if (i >= input.Length || input[i] != '(')
             {
                 //error...all transforms are made of the form "transformer(inputs)"
                 return false;
