@@ -46,12 +46,12 @@ internal abstract class TransformableElement : Node2
     }
 
     /// <summary>
-    /// Computes local times parent, recursing up the tree. Only this element's flag is checked, so
-    /// a changed parent matrix leaves a child's cached result in place.
+    /// Computes local times parent, recursing up the tree. The result is rebuilt whenever a parent
+    /// exists, so a changed parent matrix is always picked up.
     /// </summary>
     public Matrix GetCombinedTransform()
     {
-        if (!this.transformValid)
+        if (!this.transformValid || Parent is TransformableElement)
         {
             this.combinedTransform.Reset();
             this.combinedTransform.Multiply(this.transform);
@@ -59,7 +59,7 @@ internal abstract class TransformableElement : Node2
             parent = ((Parent as TransformableElement));
             if (parent != null)
             {
-                this.combinedTransform.Multiply(parent.GetCombinedTransform());
+                this.combinedTransform.Multiply(parent.GetCombinedTransform(), MatrixOrder.Append);
             }
             this.transformValid = true;
         }
@@ -151,11 +151,11 @@ internal abstract class TransformableElement : Node2
 	            origin.Y = center.Y;
 	            break;
         };
-        // All three steps use Append order, so the scale happens after translating by +origin.
-        // That makes the fixed point the reverse of the order -origin, scale, +origin.
-        this.transform.Translate(origin.X, origin.Y, MatrixOrder.Append);
-        this.transform.Scale(scaleX, scaleY, MatrixOrder.Append);
+        // All three steps use Append order, so the scale happens after translating by -origin.
+        // That keeps the origin fixed through the order -origin, scale, +origin.
         this.transform.Translate(-origin.X, -origin.Y, MatrixOrder.Append);
+        this.transform.Scale(scaleX, scaleY, MatrixOrder.Append);
+        this.transform.Translate(origin.X, origin.Y, MatrixOrder.Append);
         this.transformValid = false;
         this.Context.InvalidateItem(this);
     }
