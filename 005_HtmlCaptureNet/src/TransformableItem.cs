@@ -60,7 +60,7 @@ internal abstract class TransformableItem : Node
             TransformableItem parent = this.Parent as TransformableItem;
             if( parent != null)
             {
-                this.worldTransform.Multiply(parent.GetWorldTransform());
+                this.worldTransform.Multiply(parent.GetWorldTransform(), MatrixOrder.Append);
             }
             this.worldTransformValid = true;
         }
@@ -151,9 +151,9 @@ internal abstract class TransformableItem : Node
 
         // All three steps are appended after the existing transform, so the scale applies in
         // already-transformed coordinates.
-        this.transform.Translate(origin.X, origin.Y, MatrixOrder.Append);
-        this.transform.Scale(scaleX, scaleY, MatrixOrder.Append);
         this.transform.Translate(-origin.X, -origin.Y, MatrixOrder.Append);
+        this.transform.Scale(scaleX, scaleY, MatrixOrder.Append);
+        this.transform.Translate(origin.X, origin.Y, MatrixOrder.Append);
         this.worldTransformValid = false;
         this.Owner.InvalidateItem(this);
     }
