@@ -36,7 +36,7 @@ internal abstract class TransformableShape : DocumentNode
 			TransformableShape parent = Previous as TransformableShape;
 			if (parent != null)
 			{
-				cachedTransform.Multiply(parent.GetTransform());
+				cachedTransform.Multiply(parent.GetTransform(), MatrixOrder.Append);
 			}
 			transformValid = true;
 		}
@@ -121,9 +121,9 @@ internal abstract class TransformableShape : DocumentNode
 		}
 		// The translate, scale, translate sequence in Append order keeps the chosen origin fixed.
 		// For example, scaling by 2 about origin x = 10 keeps that point at 10.
-		localTransform.Translate(origin.X, origin.Y, MatrixOrder.Append);
-		localTransform.Scale(scaleX, scaleY, MatrixOrder.Append);
 		localTransform.Translate(-origin.X, -origin.Y, MatrixOrder.Append);
+		localTransform.Scale(scaleX, scaleY, MatrixOrder.Append);
+		localTransform.Translate(origin.X, origin.Y, MatrixOrder.Append);
 		transformValid = false;
 		Owner.InvalidateItem(this);
 	}
@@ -169,6 +169,7 @@ internal abstract class TransformableShape : DocumentNode
 			{
 				localTransform.Reset();
 			}
+			transformValid = false;
 			return;
 		}
 		if (id == 160)
