@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using Syteren.HtmlCaptureNet;
 
 /// <summary>
@@ -96,9 +97,9 @@ internal struct UnitValue {
 		}
 		try
 		{
-			// Uses the current culture's number format; any text that does not parse makes the
+			// Uses the invariant number format; any text that does not parse makes the
 			// method return false and leaves the target unchanged.
-			r = float.Parse(x1.Substring(0, y));
+			r = float.Parse(x1.Substring(0, y), CultureInfo.InvariantCulture);
 		}
 		catch
 		{
