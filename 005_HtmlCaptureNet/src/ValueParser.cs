@@ -105,7 +105,7 @@ internal sealed class ValueParser
         {
           if (!(part == string.Empty))
           {
-            values[count++] = float.Parse(part);
+            values[count++] = float.Parse(part, System.Globalization.CultureInfo.InvariantCulture);
           }
         }
       }
@@ -186,7 +186,7 @@ internal sealed class ValueParser
           return false;
         }
 
-        matrix.Shear(values[0], 0f);
+        matrix.Shear((float)System.Math.Tan(values[0] * System.Math.PI / 180.0), 0f);
       }
       else if (name.ToString() == StringTable.ResolveString(-1508994770))
       {
@@ -195,7 +195,7 @@ internal sealed class ValueParser
           return false;
         }
 
-        matrix.Shear(0f, values[0]);
+        matrix.Shear(0f, (float)System.Math.Tan(values[0] * System.Math.PI / 180.0));
       }
       else
       {
@@ -242,12 +242,12 @@ internal sealed class ValueParser
           {
             if (expectX)
             {
-              x = float.Parse(part);
+              x = float.Parse(part, System.Globalization.CultureInfo.InvariantCulture);
               expectX = false;
             }
             else
             {
-              y = float.Parse(part);
+              y = float.Parse(part, System.Globalization.CultureInfo.InvariantCulture);
               if (!firstPoint)
               {
                 path.AddLine(lastX, lastY, x, y);
