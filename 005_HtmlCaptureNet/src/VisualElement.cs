@@ -86,7 +86,7 @@ internal abstract class VisualElement : TreeNode
             {
                 // The parent's matrix is multiplied in after the local one, so local changes apply
                 // first; a parent change does not clear this cache.
-                this.worldTransform.Multiply(parent.GetTransform());
+                this.worldTransform.Multiply(parent.GetTransform(), MatrixOrder.Append);
             }
             this.transformValid = true;
         }
@@ -171,11 +171,11 @@ internal abstract class VisualElement : TreeNode
                 empty.Y = ptB.Y;
                 break;
         }
-        // The offsets are appended in the order +anchor, scale, −anchor; with anchor (10,0) and sx
+        // The offsets are appended in the order −anchor, scale, +anchor; with anchor (10,0) and sx
         // 2 the point (10,0) maps to (10,0), not (20,0).
-        this.transform.Translate(empty.X, empty.Y, MatrixOrder.Append);
-        this.transform.Scale(sx, sy, MatrixOrder.Append);
         this.transform.Translate(-empty.X, -empty.Y, MatrixOrder.Append);
+        this.transform.Scale(sx, sy, MatrixOrder.Append);
+        this.transform.Translate(empty.X, empty.Y, MatrixOrder.Append);
         this.transformValid = false;
         this.Context.InvalidateItem(this);
     }
