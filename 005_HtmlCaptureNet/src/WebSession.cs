@@ -75,9 +75,8 @@ internal sealed class WebSession
 			// updated.
 			if (NativeMethods.InternetGetCookie(url, null, sbCookieValue, ref origLen))
 			{
-				// The whole cookie string read back is passed as the URL-relative name, and
-				// cookieName is not used.
-				NativeMethods.InternetSetCookie(url, sbCookieValue.ToString(), string.Empty);
+				// The named cookie is set again with an expiry date in the past.
+				NativeMethods.InternetSetCookie(url, cookieName, ";expires=Sat, 01-Jan-2000 00:00:00 GMT");
 			}
 		}
 	}
@@ -104,9 +103,12 @@ internal sealed class WebSession
 		list[1].StringValue = Marshal.StringToHGlobalAnsi(string.Format(StringTable.ResolveString(-1508986761), server, port));
 		byte[] optionsBytes = new byte[itemLen * iLen];
 		IntPtr options = Marshal.AllocCoTaskMem(iLen * itemLen);
-		// The options block is filled from a fresh all-zero array, so the two list entries set
-		// above are not what is copied into it.
+		// The options block is zeroed first, then the two list entries set above are copied into it.
 		Marshal.Copy(optionsBytes, 0, options, iLen * itemLen);
+		for (int i = 0; i < iLen; i++)
+		{
+			Marshal.StructureToPtr(list[i], new IntPtr(options.ToInt64() + i * itemLen), false);
+		}
 		struct_INTERNET_PER_CONN_OPTION_LISTSet.Options = options;
 		IntPtr ptrSet = Marshal.AllocCoTaskMem(totalLen);
 		Marshal.StructureToPtr(struct_INTERNET_PER_CONN_OPTION_LISTSet, ptrSet, false);
