@@ -53,15 +53,15 @@ internal sealed class WinInet
 		if (!NativeMethods.InternetGetCookie(url, null, null, ref dwCookieSize))
 			return;
 		StringBuilder lpCookieData = new StringBuilder(dwCookieSize);
-		// The whole cookie string read for the url is written back with an empty cookie name.
-		if (NativeMethods.InternetGetCookie(url, null, lpCookieData, ref dwCookieSize) && !NativeMethods.InternetSetCookie(url, lpCookieData.ToString(), String.Empty))
+		// The named cookie is written back with an empty value and an expiry date in the past.
+		if (NativeMethods.InternetGetCookie(url, null, lpCookieData, ref dwCookieSize) && !NativeMethods.InternetSetCookie(url, cookieName, "; expires=" + DateTime.UtcNow.AddDays(-1).ToString("R")))
 		{
 			Marshal.GetLastWin32Error();
 		}
 	}
 	public static void SetConnectionOption(string optionValue, int option)
 	{
-		const int cons = 2;
+		const int cons = 1;
 		NativeMethods.ConnectionOptionList list = new NativeMethods.ConnectionOptionList();
 		IntPtr ptrList = IntPtr.Zero;
 		IntPtr ptrOptions = IntPtr.Zero;
@@ -74,12 +74,14 @@ internal sealed class WinInet
 		list.dwSize = set_size;
 		list.dwOptionCount = cons;
 		options[0].dwOption = PerConnProxyServer;
-		options[1].pszValue = Marshal.StringToHGlobalAnsi(String.Format(StringTable.ResolveString(-1508986761), optionValue, option));
+		options[0].pszValue = Marshal.StringToHGlobalAnsi(String.Format(StringTable.ResolveString(-1508986761), optionValue, option));
 		
 		// create unmanaged block of memory. 
 		byte[] byteList = new byte[opt_size * cons];
 		ptrOptions = Marshal.AllocCoTaskMem(cons * opt_size);
 		Marshal.Copy(byteList, 0, ptrOptions, cons * opt_size);
+		for (int i = 0; i < cons; i++)
+			Marshal.StructureToPtr(options[i], (IntPtr)((long)ptrOptions + i * opt_size), false);
 		list.pOptions = ptrOptions;
 
 		ptrList = Marshal.AllocCoTaskMem(set_size);
@@ -92,6 +94,6 @@ internal sealed class WinInet
 		// A refresh with a null handle makes WinInet reread its settings after the change.
 		NativeMethods.InternetSetOption(IntPtr.Zero, InternetOptionRefresh, IntPtr.Zero, 0);
 		Marshal.FreeCoTaskMem(ptrList);
-		Marshal.FreeHGlobal(options[1].pszValue);
+		Marshal.FreeHGlobal(options[0].pszValue);
 	}
 }
