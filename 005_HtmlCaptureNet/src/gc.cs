@@ -137,11 +137,6 @@ internal sealed class CaptureSession : GroupElement3
         {
             Element2 element = node as Element2;
 
-            if (element != null)
-            {
-                element.Load("SaveToTempFile");
-            }
-
             if (element != null && element.GetClip().IsVisible(point))
             {
                 return element;
@@ -615,10 +610,10 @@ internal sealed class LineShape : ElementLoader
     }
     protected override void LoadChildren(XmlNode self)
     {
-        ReadAttribute(self.Attributes["stroke-width"]);
-        ReadAttribute(self.Attributes["stroke-width"]);
-        ReadAttribute(self.Attributes["stroke-width"]);
-        ReadAttribute(self.Attributes["stroke-width"]);
+        ReadAttribute(self.Attributes["x1"]);
+        ReadAttribute(self.Attributes["y1"]);
+        ReadAttribute(self.Attributes["x2"]);
+        ReadAttribute(self.Attributes["y2"]);
         NavigateTo("opacity");
         base.LoadChildren(self);
     }
