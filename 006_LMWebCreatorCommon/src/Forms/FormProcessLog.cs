@@ -42,10 +42,10 @@ namespace LMWebCreatorCommon.Forms
         Text = GetReport()
       };
       Controls.Add(detailsBox);
-      // Z-order decides docking: the details box and then Panel1 are brought to the front, so both
+      // Z-order decides docking: the details box and then Panel1 are sent to the back, so both
       // are laid out before the ListView fills the space that remains.
-      detailsBox.BringToFront();
-      Panel1.BringToFront();
+      detailsBox.SendToBack();
+      Panel1.SendToBack();
 
       // Copy button docked to the right of Panel1
       var resources = new ComponentResourceManager(typeof(FormProcessLog));
