@@ -335,6 +335,8 @@ namespace BelreRio
         public void ReplaceInnerImg(string newImg)
         {
             string oldImg = this.GetImagePath();
+            if (oldImg == "")
+                return;
             // A doubled backslash in the stored path is collapsed before matching the text in
             // InnerPag.
             this.InnerPag = this.InnerPag.Replace(oldImg.Replace("\\\\", "\\"), newImg);
@@ -509,10 +511,10 @@ namespace BelreRio
                 string bgimgsrc = page.PropertyBag.FindValue("bgImgSrc");
                 bool isUrl = Uri.TryCreate(bgimgsrc, UriKind.Absolute, out Uri uri)
                     && (uri.Scheme == Uri.UriSchemeHttp || uri.Scheme == Uri.UriSchemeHttps);
-                // The rewrite to the project image folder is skipped only when the value is an
-                // http(s) URL and also exists as a file under solution_path. Empty values are
+                // The rewrite to the project image folder is skipped when the value is an
+                // http(s) URL or exists as a file under solution_path. Empty values are
                 // never changed.
-                if (!(File.Exists(solution_path + bgimgsrc) && isUrl) && !bgimgsrc.Equals(""))
+                if (!(File.Exists(solution_path + bgimgsrc) || isUrl) && !bgimgsrc.Equals(""))
                 {
                     if (!bgimgsrc.Equals(""))
                     {
