@@ -178,11 +178,16 @@ namespace SolviZa
 		/// <returns>Information about the child control at the point or null if there's no child control at the point.</returns>
 		public NavigationBarHitTestResult HitTest( drawing.Point clientPoint )
 		{
-			// GetChildAtPoint returns only direct children. The lookups below then test that child
-			// and its ancestors, so the first match is the child itself or one of its parents.
+			// GetChildAtPoint returns only direct children, so the search goes down to the deepest
+			// control at the point. The lookups below then test that control and its ancestors,
+			// so the first match is the control itself or one of its parents.
 			forms.Control child = this.GetChildAtPoint( clientPoint );
 			if( child == null || !Control.IsChild( this, child ) )
 				return null;
+
+			drawing.Point screenPoint = this.PointToScreen( clientPoint );
+			for( forms.Control inner = child.GetChildAtPoint( child.PointToClient( screenPoint ) ); inner != null; inner = inner.GetChildAtPoint( inner.PointToClient( screenPoint ) ) )
+				child = inner;
 
 			NavigationBarItem item = FindParentControlOfType<NavigationBarItem>( child );
 			if( item != null )
@@ -2633,7 +2638,7 @@ namespace SolviZa
 			try
 			{
 				NavigationBarGroupHeader groupHeader = GetHeaderByGroup( group );
-				Rectangle contentRectangle = this.ContentRectangle;
+				Rectangle contentRectangle = this.normalModeContentContainer.ClientRectangle;
 				// Positions are read before any change. When content ends below the view, it
 				// scrolls down, but never so far that the header leaves the top. The header gets
 				// priority over the content's end.
@@ -2712,8 +2717,9 @@ namespace SolviZa
 					if( itemBottom > contentRect.Bottom )
 					{
 						this.VScrollBar.Value += itemBottom - contentRect.Bottom;
-						if( groupHeader.Top < contentRect.Top )
-							this.VScrollBar.Value += groupHeader.Top - contentRect.Top;
+						// The header's position is relative to the content container, whose top is 0.
+						if( groupHeader.Top < 0 )
+							this.VScrollBar.Value += groupHeader.Top;
 					}
 				}
 			}
