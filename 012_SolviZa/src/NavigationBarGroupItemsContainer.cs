@@ -363,14 +363,14 @@ namespace SolviZa
         }
 
         /// <summary>
-        /// When inheriting, the bar is read through Group, with no separate check that the group
-        /// has a bar.
+        /// When inheriting, the bar is read through Group; with no group or no bar, the
+        /// container's own mode is used.
         /// </summary>
         public GroupedNavigationBarItemActionMode GetItemActionModeEffective()
         {
-            if (Group != null && UseParentActionMode)
+            if (GroupedNavigationBar != null && UseParentActionMode)
             {
-                return Group.GroupedNavigationBar.ItemActionMode;
+                return GroupedNavigationBar.ItemActionMode;
             }
 
             return ItemActionMode;
