@@ -332,9 +332,9 @@ namespace SolviZa
             if (!String.IsNullOrEmpty(text))
             {
                 Size textPreferredSize = this.MeasureItemText(item);
-                // The left edge is centered on the full text width, so text wider than the item
-                // gets a negative offset and its width is then clipped on the next line.
-                int left = itemBounds.Left + (itemBounds.Width - textPreferredSize.Width) / 2;
+                // The left edge is centered on the capped text width, so text wider than the item
+                // starts at the content's left edge.
+                int left = itemBounds.Left + (itemBounds.Width - Math.Min(itemBounds.Width, textPreferredSize.Width)) / 2;
                 // The width is capped at the content width, and the expand tip code compares
                 // against this capped width to decide whether the text is cut off.
                 textRect = new Rectangle(left, top, Math.Min(itemBounds.Width, textPreferredSize.Width), textPreferredSize.Height);
