@@ -24,6 +24,7 @@ namespace LMServicePhotogallery
         public Bitmap m_bmpThumbnail = null;
         public Bitmap m_snappyShot = null;
         private bool m_snappyShotIsReady = false;
+        private Bitmap m_snappyShotToDispose = null;
         private bool m_isLoadinSnappyShot = false;
         public Photogallery CurrentPhotogallery { get; set; } = null;
         private ResourceManager m_ResMan = null;
@@ -242,17 +243,18 @@ namespace LMServicePhotogallery
 
         public override void Draw(Graphics graf, int xi, int yi, int wi, int hi)
         {
-            if (CurrentPhotogallery != null && m_snappyShot != null)
+            var snappyShot = m_snappyShot;
+            if (CurrentPhotogallery != null && snappyShot != null)
             {
                 if (m_snappyShotIsReady)
                 {
-                    graf.DrawImage(m_snappyShot, xi, yi, wi, hi);
+                    graf.DrawImage(snappyShot, xi, yi, wi, hi);
                 }
                 else
                 {
                     // While a download is still in progress, the previous snapshot is shown
                     // pixelated so it reads as provisional.
-                    graf.DrawImage(PixelateImage(ref m_snappyShot), xi, yi, wi, hi);
+                    graf.DrawImage(PixelateImage(ref snappyShot), xi, yi, wi, hi);
                 }
             }
             else
@@ -270,7 +272,8 @@ namespace LMServicePhotogallery
 
         public override void DrawThumbnail(Graphics graf, int wi, int hi)
         {
-            if (m_snappyShot != null)
+            var snappyShot = m_snappyShot;
+            if (snappyShot != null)
             {
                 int newImage_start_x = 0;
                 int newImage_start_y = 0;
@@ -283,7 +286,7 @@ namespace LMServicePhotogallery
                     wi, hi,
                     ref newImage_start_x, ref newImage_start_y, ref newImage_width, ref newImage_height);
 
-                graf.DrawImage(m_snappyShot, newImage_start_x, newImage_start_y, newImage_width, newImage_height);
+                graf.DrawImage(snappyShot, newImage_start_x, newImage_start_y, newImage_width, newImage_height);
             }
             else if (m_bmpThumbnail != null)
             {
@@ -516,7 +519,7 @@ namespace LMServicePhotogallery
                 m_isLoadinSnappyShot = false;
                 if (m_snappyShot != null)
                 {
-                    m_snappyShot.Dispose();
+                    m_snappyShotToDispose = m_snappyShot;
                 }
                 m_snappyShot = null;
                 m_snappyShotIsReady = false;
@@ -537,6 +540,11 @@ namespace LMServicePhotogallery
 
         private void bgWorkerGetSnappyShot_RunWorkerCompleted(object sender, System.ComponentModel.RunWorkerCompletedEventArgs e)
         {
+            if (m_snappyShotToDispose != null)
+            {
+                m_snappyShotToDispose.Dispose();
+                m_snappyShotToDispose = null;
+            }
             // Signal change to model control
             if (m_objectwrp == null) return;
             try
