@@ -41,7 +41,9 @@ namespace LMServicePhotogallery.WebService
         {
             if (serviceJson is null)
                 serviceJson = GetService(serviceName);
-            // Unlike GetPhotogalleries, this is not guarded against a missing service description.
+            // Like GetPhotogalleries, a missing service description yields no route.
+            if (serviceJson is null)
+                return null;
             return InjectLocale(InjectAccessToken(serviceJson.route.edit));
         }
 
