@@ -1405,12 +1405,12 @@ namespace Syteren.HtmlCaptureNet.IE
                     try
                     {
                         // Freeze the page:
-                        viewObject.Freeze(DVASPECT_CONTENT, 1, IntPtr.Zero, out var dwFreeze);
+                        viewObject.Freeze(DVASPECT_CONTENT, -1, IntPtr.Zero, out var dwFreeze);
 
                         // set up the RECT structure we use to decide what part of the IE window 
                         // should be rendered to our bitmap:
                         NativeMethods.NativeRect b = new NativeMethods.NativeRect(0, 0, size.Width, size.Height);
-                        hr = viewObject.Draw(DVASPECT_CONTENT, 1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref b, IntPtr.Zero, IntPtr.Zero, 0);
+                        hr = viewObject.Draw(DVASPECT_CONTENT, -1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, hdc, ref b, IntPtr.Zero, IntPtr.Zero, 0);
                         
                         // Unfreeze:
                         viewObject.Unfreeze(dwFreeze);
