@@ -82,6 +82,17 @@ namespace LMWebCreatorCommon.Tests
             ((Button)form.Controls.Find("ButOK", true)[0]).PerformClick();
             Assert.Null(sent);
         }
+
+        [Fact]
+        public void TheListEndsAboveTheDetailsAndTheButtons()
+        {
+            var form = new FormProcessLog(Logs(), r => { });
+            form.Show();
+            var list = form.Controls.Find("ListView1", true)[0];
+            var details = form.Controls.OfType<TextBox>().Single();
+            Assert.True(list.Bottom <= details.Top, list.Bounds + " overlaps " + details.Bounds);
+            Assert.True(details.Bottom <= form.Controls.Find("Panel1", true)[0].Top);
+        }
     }
 
     public class PathUtilitiesTests
