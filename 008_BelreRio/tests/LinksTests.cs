@@ -70,6 +70,24 @@ namespace BelreRio.Tests
         }
 
         [Fact]
+        public void ThemeAndBackgroundLeaveAnImageWithoutFileAndAWebAddress()
+        {
+            File.WriteAllText(m_dir + "a.json", PageJson("index"));
+            Projet p = Projet.ImportProject(m_dir);
+            Objet page = p.GetPage("index");
+            page.Children[0].PropertyBag.SetValue("imgFile", "");
+            Directory.CreateDirectory(m_dir + "one");
+            File.WriteAllText(m_dir + "one/x.jpg", "x");
+            p.ChangeTheme("one", m_dir);
+            Assert.Equal("<img src='old.jpg'>", page.Children[0].InnerPag);
+            Assert.Equal(@".\images\x.jpg", page.Children[0].GetImagePath());
+
+            page.PropertyBag.SetValue("bgImgSrc", "https://cdn.example/bg.png");
+            p.BgImageToSolutionRoot(m_dir);
+            Assert.Equal("https://cdn.example/bg.png", page.PropertyBag.FindValue("bgImgSrc"));
+        }
+
+        [Fact]
         public void PropertyBagIsSetOnEveryPageButTitleAndFileNameStay()
         {
             File.WriteAllText(m_dir + "a.json", PageJson("index"));
