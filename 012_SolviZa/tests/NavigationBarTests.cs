@@ -153,6 +153,26 @@ namespace SolviZa.Tests
 			Click( item );
 			Assert.False( item.Selected );
 			Assert.Single( clicks );
+
+			var detached = new NavigationBarGroup { ContentControl = new NavigationBarGroupItemsContainer() };
+			( (NavigationBarGroupItemsContainer)detached.ContentControl ).Items.Add( new NavigationBarItem( "Alone", null, null ) );
+			Click( ItemOf( detached, 0 ) );
+			Assert.True( ItemOf( detached, 0 ).Selected );
+		}
+
+		[Fact]
+		public void NormalMode_HitTestOverAnItemFindsThatItem()
+		{
+			var bar = CreateBar( GroupedNavigationBarBehaviorMode.Normal );
+			using( var form = new Form() )
+			{
+				form.Controls.Add( bar );
+				form.Show();
+				var item = ItemOf( bar.Groups[ 0 ], 1 );
+				NavigationBarHitTestResult hit = bar.HitTest( bar.PointToClient( item.PointToScreen( new System.Drawing.Point( 2, 2 ) ) ) );
+				Assert.Equal( NavigationBarHitTestResultType.Item, hit.Type );
+				Assert.Same( item, hit.Target );
+			}
 		}
 
 		[Fact]
