@@ -103,7 +103,7 @@ internal struct LengthValue2
         try
         {
             // Any parse failure returns false and leaves v unchanged.
-            num = float.Parse(str.Substring(0, length));
+            num = float.Parse(str.Substring(0, length), System.Globalization.CultureInfo.InvariantCulture);
         }
         catch
         {

@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Globalization;
 using System.Text;
 
 internal sealed class TextParsers
@@ -43,7 +44,7 @@ internal sealed class TextParsers
         input = input.Trim();
         try
         {
-            value = float.Parse(input);
+            value = float.Parse(input, CultureInfo.InvariantCulture);
         }
         catch
         {
@@ -126,7 +127,7 @@ internal sealed class TextParsers
                         continue;
                     }
 
-                    values[floatAt++] = float.Parse(s);
+                    values[floatAt++] = float.Parse(s, CultureInfo.InvariantCulture);
                 }
             }
             catch
@@ -185,12 +186,12 @@ internal sealed class TextParsers
             else if (typeString == "skewX")
             {
                 if (floatAt != 1) return false; //error...needs 1 float number
-                matrix.Shear(values[0], 0);
+                matrix.Shear((float)Math.Tan(values[0] * Math.PI / 180.0), 0);
             }
             else if (typeString  == "skewY")
             {
                 if (floatAt != 1) return false; //error...needs 1 float number
-                matrix.Shear(0.0f, values[0]);
+                matrix.Shear(0.0f, (float)Math.Tan(values[0] * Math.PI / 180.0));
             }
             else
             {
@@ -243,7 +244,7 @@ internal sealed class TextParsers
 
                     if (first) //x coordinate of the next point
                     {
-                        lastX = float.Parse(number);
+                        lastX = float.Parse(number, CultureInfo.InvariantCulture);
                         first = false;
                     }
                     else
@@ -254,7 +255,7 @@ internal sealed class TextParsers
                         //second iteration evaluates line from 10,10 to 10,20
 
                         //get y point
-                        lastY = float.Parse(number);
+                        lastY = float.Parse(number, CultureInfo.InvariantCulture);
 
                         //connect to the previous point, if there is one
                         if (!firstLine)

@@ -24,7 +24,7 @@ internal struct ViewBox
 
             foreach (string str in text.Split(new char[] { ' ', '\r', '\n', '\t', ',' }))
             {
-                if (str != string.Empty) data[num++] = float.Parse(str);
+                if (str != string.Empty) data[num++] = float.Parse(str, System.Globalization.CultureInfo.InvariantCulture);
             }
 
             // On any failure, viewBox is left as it was.
