@@ -1,5 +1,7 @@
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Globalization;
+using System.Linq;
 using Xunit;
 
 public class SceneTests
@@ -30,5 +32,39 @@ public class SceneTests
     {
         using (GraphicsPath path = new GraphicsPath())
             Assert.Throws<System.FormatException>(() => PathDataParser2.ParsePath("M 10", path));
+    }
+
+    [Fact]
+    public void EachMoveAndTheLineAfterACloseStartAFigureWhereTheySay()
+    {
+        using (GraphicsPath path = new GraphicsPath())
+        {
+            PathDataParser2.ParsePath("M0 0 L10 0 M20 20 L30 20 M40 40 L50 40 L50 50 Z l5 0 M100 100 A10 10 0 0 1 120 100", path);
+            PointF[] starts = path.PathPoints.Where((p, i) => (path.PathTypes[i] & 7) == 0).ToArray();
+            Assert.Equal(new[] { new PointF(0, 0), new PointF(20, 20), new PointF(40, 40), new PointF(40, 40), new PointF(100, 100) }, starts);
+        }
+    }
+
+    [Fact]
+    public void TransformsAndLengthsReadPointDecimalsUnderACommaCultureAndSkewByTheAngle()
+    {
+        CultureInfo saved = CultureInfo.CurrentCulture;
+        CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+        try
+        {
+            Matrix matrix = new Matrix();
+            Assert.True(TextParsers.TryParseTransform("translate(1.5 0)", ref matrix));
+            Assert.Equal(1.5f, matrix.OffsetX);
+            LengthValue2 length = default(LengthValue2);
+            Assert.True(LengthValue2.TryParse("1.5", ref length));
+            Assert.Equal(1.5f, length.pixels);
+            matrix = new Matrix();
+            Assert.True(TextParsers.TryParseTransform("skewX(45)", ref matrix));
+            Assert.Equal(1f, matrix.Elements[2], 4);
+        }
+        finally
+        {
+            CultureInfo.CurrentCulture = saved;
+        }
     }
 }
