@@ -1,4 +1,4 @@
-// LanneTec's host-level screens (issue 5): the new page and new project wizards, the project
+// LanneTec's host-level screens: the new page and new project wizards, the project
 // folder tree, the web-service account and browser, and the COM helpers the host creates by
 // ProgId. Each prints its result on the console, as the host would act on it.
 using System;
