@@ -49,11 +49,12 @@ internal abstract class TransformableItem : Node
     /// <summary>
     /// The cached world transform is the local transform followed by the parent's world transform.
     /// Any change to the local matrix must clear worldTransformValid, or callers keep getting the
-    /// stale product.
+    /// stale product; an item with a parent item recomputes it on each call, so the parent's changes
+    /// are seen.
     /// </summary>
     public Matrix GetWorldTransform()
     {
-        if( !this.worldTransformValid )
+        if( !this.worldTransformValid || this.Parent is TransformableItem )
         {
             this.worldTransform.Reset();
             this.worldTransform.Multiply(this.transform);
@@ -191,6 +192,7 @@ internal abstract class TransformableItem : Node
             case 160:
                 break;
             case 31:
+                this.worldTransformValid = false;
                 if( !TextParsers.TryParseTransform(value, ref this.transform) )
                 {
                     this.transform.Reset();
