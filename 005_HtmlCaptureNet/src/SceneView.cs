@@ -110,7 +110,7 @@ internal sealed class SceneView : FillableItem
 
 	public void Refresh()
 	{
-		RaiseChanged();
+		if(!RaiseChanged()) return;
 		AddItem(StringTable.ResolveString(-1508994825));
 		InvalidateViews();
 	}
@@ -126,7 +126,7 @@ internal sealed class SceneView : FillableItem
 		string parseKey = StringTable.ResolveString(-1508994834);
 		string suffix = StringTable.ResolveString(-1508994882);
 
-		RaiseChanged();
+		if(!RaiseChanged()) return false;
 		ProfileTimer.Start(loadKey);
 		ProfileTimer.Reset(parseKey);
 
@@ -157,8 +157,9 @@ internal sealed class SceneView : FillableItem
 
 	/// <summary>
 	/// Asks the validating callbacks and, unless vetoed, clears the scene and raises the change event.
+	/// Returns false when a callback vetoed it.
 	/// </summary>
-	public void RaiseChanged()
+	public bool RaiseChanged()
 	{
 		// A validating callback vetoes the change by setting handled to true, which keeps the
 		// current contents and skips Changed.
@@ -174,6 +175,7 @@ internal sealed class SceneView : FillableItem
 				Changed(this);
 			}
 		}
+		return !handled;
 	}
 
 	public override void Paint(PaintEventArgs e)
@@ -280,8 +282,7 @@ internal sealed class SceneView : FillableItem
 
 	public LabelLayer GetItemAt(int index)
 	{
-		// The layer at the index is detached from the scene and returned, not just read.
-		return (LabelLayer)RemoveChild(GetItems()[index]);
+		return GetItems()[index];
 	}
 
 	public void SetItemText(int index, string value)
