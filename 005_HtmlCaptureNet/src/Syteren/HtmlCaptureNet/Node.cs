@@ -541,15 +541,14 @@ namespace Syteren.HtmlCaptureNet
             public void SetValue(string value)
             {
                 // Names are kept unique within the owner. If another node already has this name,
-                // that node is renamed to a fresh name made from its kind, and it gets no
-                // value-changed event.
+                // that node is renamed to a fresh name made from its kind, registered as its own.
                 if (value != null)
                 {
                     Syteren.HtmlCaptureNet.Node existing = this.Owner.FindItem(value);
                     if (existing != null && existing != this)
                     {
                         string uniqueName = this.Owner.MakeUniqueName(null, existing.GetKindName());
-                        existing.Value = uniqueName;
+                        existing.SetValue(uniqueName);
                     }
                 }
                 // The old name is released by registering null under it before the new name is
