@@ -37,9 +37,6 @@ internal sealed class LabelLayer : ElementBase2
 		// Walks from the last child backwards, so the item drawn last wins when items overlap.
 		for (Node node = GetLastChild(); node != null; node = node.GetPreviousSibling()) {
 			TransformableItem item = node as TransformableItem;
-			if (item != null) {
-				item.CaptureUrl(StringTable.ResolveString(-1508995025));
-			}
 			// Children that are not transformable items are skipped; null means nothing is under
 			// the point.
 			if (item != null && item.GetClip().IsVisible(point)) {
