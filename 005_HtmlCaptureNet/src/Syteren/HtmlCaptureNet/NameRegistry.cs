@@ -272,14 +272,17 @@ namespace Syteren.HtmlCaptureNet
                 // An unseen name is appended and gets the new count as its id, so ids stay dense
                 // and never change after they are assigned. For example, the 192nd distinct name
                 // gets id 192.
-                if (!NameRegistry.idsByName.Contains(name))
+                lock (NameRegistry.idsByName)
                 {
-                    NameRegistry.names.Add(name);
-                    int id = NameRegistry.names.Count;
-                    NameRegistry.idsByName.Add(name, id);
-                    return id;
+                    if (!NameRegistry.idsByName.Contains(name))
+                    {
+                        NameRegistry.names.Add(name);
+                        int id = NameRegistry.names.Count;
+                        NameRegistry.idsByName.Add(name, id);
+                        return id;
+                    }
+                    return (int)NameRegistry.idsByName[name];
                 }
-                return (int)NameRegistry.idsByName[name];
             }
 
             /// <summary>
