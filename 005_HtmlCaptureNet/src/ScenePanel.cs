@@ -82,6 +82,11 @@ internal class ScenePanel : System.Windows.Forms.Panel
       return;
     }
 
+    if (this.ClientSize.Width <= 0 || this.ClientSize.Height <= 0)
+    {
+      return;
+    }
+
     if (this.buffer == null)
     {
       this.buffer = new System.Drawing.Bitmap(this.ClientSize.Width, this.ClientSize.Height);
