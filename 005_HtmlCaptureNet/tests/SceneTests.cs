@@ -67,4 +67,50 @@ public class SceneTests
             CultureInfo.CurrentCulture = saved;
         }
     }
+
+    [Fact]
+    public void ChildrenFollowTheirParentAndItemsTheirTransformAttribute()
+    {
+        Syteren.HtmlCaptureNet.SceneView scene = new Syteren.HtmlCaptureNet.SceneView();
+        Syteren.HtmlCaptureNet.ElementBase2 parent = new Syteren.HtmlCaptureNet.ElementBase2();
+        Syteren.HtmlCaptureNet.ElementBase2 child = new Syteren.HtmlCaptureNet.ElementBase2();
+        parent.SetOwner(scene);
+        child.SetOwner(scene);
+        parent.AppendChild(child);
+        child.GetWorldTransform();
+        parent.Translate(10, 20);
+        Assert.Equal(new[] { 10f, 20f }, new[] { child.GetWorldTransform().OffsetX, child.GetWorldTransform().OffsetY });
+
+        Syteren.HtmlCaptureNet.ElementBase2 root = new Syteren.HtmlCaptureNet.ElementBase2();
+        root.GetWorldTransform();
+        root.SetAttribute(Syteren.HtmlCaptureNet.NameRegistry.GetName(31), "translate(5 0)");
+        Assert.Equal(5f, root.GetWorldTransform().OffsetX);
+    }
+
+    [Fact]
+    public void AVetoedRefreshKeepsTheLayersAndReadingTheSceneChangesNothing()
+    {
+        Syteren.HtmlCaptureNet.SceneView scene = new Syteren.HtmlCaptureNet.SceneView();
+        scene.AddItem("a");
+        scene.AddValidating((Syteren.HtmlCaptureNet.SceneView s, ref bool handled) => handled = true);
+        scene.Refresh();
+        Assert.Single(scene.GetItems());
+
+        RoundedRectangle rect = new RoundedRectangle();
+        rect.SetOwner(scene);
+        rect.SetWidth(20f);
+        rect.SetHeight(20f);
+        LabelLayer layer = scene.GetItemAt(0);
+        layer.AppendChild(rect);
+        Assert.Same(rect, scene.HitTest(new PointF(5, 5)));
+        Assert.Same(scene, layer.GetParent());
+
+        LabelLayer other = new LabelLayer("b");
+        layer.SetOwner(scene);
+        other.SetOwner(scene);
+        layer.SetValue("shared");
+        other.SetValue("shared");
+        Assert.Same(other, scene.FindItem("shared"));
+        Assert.Same(layer, scene.FindItem(layer.GetValue()));
+    }
 }
