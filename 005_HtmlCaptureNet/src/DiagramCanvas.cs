@@ -14,8 +14,8 @@ internal sealed class DiagramCanvas : ContentPanel
     private List<CanvasItem> selectedShapes = new List<CanvasItem>();
 
     /// <summary>
-    /// Only the Selection tool is registered; indexing with another active key throws
-    /// KeyNotFoundException.
+    /// Only the Selection tool is registered; with another active key the handlers find no tool
+    /// and do nothing.
     /// </summary>
     private Dictionary<ElementKind3, CaptureViewBase> tools = new Dictionary<ElementKind3, CaptureViewBase>();
 
@@ -167,7 +167,7 @@ internal sealed class DiagramCanvas : ContentPanel
         e.Graphics.ResetTransform();
         foreach (var shape in selectedShapes)
         {
-            CaptureViewBase tool = tools[activeKey];
+            CaptureViewBase tool; tools.TryGetValue(activeKey, out tool);
             if ((tool != null) && (shape != null))
             {
                 tool.OnPaint(shape, e);
@@ -179,7 +179,7 @@ internal sealed class DiagramCanvas : ContentPanel
 
     protected override void OnMouseDown(MouseEventArgs e)
     {
-        CaptureViewBase tool = tools[activeKey];
+        CaptureViewBase tool; tools.TryGetValue(activeKey, out tool);
         if (tool != null)
         {
             tool.OnMouseDown(e);
@@ -188,7 +188,7 @@ internal sealed class DiagramCanvas : ContentPanel
 
     protected override void OnMouseUp(MouseEventArgs e)
     {
-        CaptureViewBase tool = tools[activeKey];
+        CaptureViewBase tool; tools.TryGetValue(activeKey, out tool);
         if (tool != null)
         {
             tool.OnMouseUp(e);
@@ -197,7 +197,7 @@ internal sealed class DiagramCanvas : ContentPanel
 
     protected override void OnMouseDoubleClick(MouseEventArgs e)
     {
-        CaptureViewBase tool = tools[activeKey];
+        CaptureViewBase tool; tools.TryGetValue(activeKey, out tool);
         if (tool != null)
         {
             tool.OnMouseMove(e);
@@ -206,7 +206,7 @@ internal sealed class DiagramCanvas : ContentPanel
 
     protected override void OnMouseMove(MouseEventArgs e)
     {
-        CaptureViewBase tool = tools[activeKey];
+        CaptureViewBase tool; tools.TryGetValue(activeKey, out tool);
         if (tool != null)
         {
             tool.HandleMouseInput(e);

@@ -11,7 +11,7 @@ internal sealed class ItemCanvas: ScenePanel
 	ShapeKind2 mode;
 	List<TransformableItem> selectedItems = new List<TransformableItem> ();
 	/// <summary>
-	/// Only Default has a tool; any other mode makes the indexer throw KeyNotFoundException.
+	/// Only Default has a tool; in any other mode the handlers find no tool and do nothing.
 	/// </summary>
 	Dictionary<ShapeKind2, CaptureElement> tools = new Dictionary<ShapeKind2, CaptureElement> ();
 	
@@ -124,7 +124,7 @@ internal sealed class ItemCanvas: ScenePanel
 		
 		foreach (TransformableItem item in selectedItems)
 		{
-			CaptureElement tool = tools[mode];
+			CaptureElement tool; tools.TryGetValue(mode, out tool);
 			if (tool != null && item != null)
 				tool.PaintHandle (item, e);
 		}
@@ -134,28 +134,28 @@ internal sealed class ItemCanvas: ScenePanel
 	
 	protected override void OnMouseDown(MouseEventArgs e)
 	{
-		CaptureElement tool = tools[mode];
+		CaptureElement tool; tools.TryGetValue(mode, out tool);
 		if (tool != null)
 			tool.OnMouseDown (e);
 	}
 	
 	protected override void OnMouseUp(MouseEventArgs e)
 	{
-		CaptureElement tool = tools[mode];
+		CaptureElement tool; tools.TryGetValue(mode, out tool);
 		if (tool != null)
 			tool.OnMouseUp (e);
 	}
 	
 	protected override void OnMouseDoubleClick(MouseEventArgs e)
 	{
-		CaptureElement tool = tools[mode];
+		CaptureElement tool; tools.TryGetValue(mode, out tool);
 		if (tool != null)
 			tool.OnMouseMove (e);
 	}
 	
 	protected override void OnMouseMove(MouseEventArgs e)
 	{
-		CaptureElement tool = tools[mode];
+		CaptureElement tool; tools.TryGetValue(mode, out tool);
 		if (tool != null)
 			tool.HandleMouseEvent (e);
 	}

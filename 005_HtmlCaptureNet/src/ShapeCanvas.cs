@@ -9,8 +9,8 @@ internal sealed class ShapeCanvas : CanvasPanel
     private Dictionary<ShapeKind, InteractionTool> tools = new Dictionary<ShapeKind, InteractionTool>();
 
     /// <summary>
-    /// Only the selection tool is registered, so the dictionary indexer in the paint and mouse
-    /// handlers throws KeyNotFoundException for any other active kind.
+    /// Only the selection tool is registered, so for any other active kind the paint and mouse
+    /// handlers find no tool and do nothing.
     /// </summary>
     public ShapeCanvas()
     {
@@ -172,7 +172,7 @@ internal sealed class ShapeCanvas : CanvasPanel
         e.Graphics.ResetTransform();
         foreach (TransformableShape d in shapes)
         {
-            InteractionTool tool = tools[activeKind];
+            InteractionTool tool; tools.TryGetValue(activeKind, out tool);
             if (tool != null && d != null)
             {
                 tool.Paint(d, e);
@@ -183,7 +183,7 @@ internal sealed class ShapeCanvas : CanvasPanel
 
     protected override void OnMouseDown(MouseEventArgs e)
     {
-        InteractionTool tool = tools[activeKind];
+        InteractionTool tool; tools.TryGetValue(activeKind, out tool);
         if (tool != null)
         {
             tool.OnMouseDown(e);
@@ -192,7 +192,7 @@ internal sealed class ShapeCanvas : CanvasPanel
 
     protected override void OnMouseUp(MouseEventArgs e)
     {
-        InteractionTool tool = tools[activeKind];
+        InteractionTool tool; tools.TryGetValue(activeKind, out tool);
         if (tool != null)
         {
             tool.OnMouseMove(e);
@@ -201,7 +201,7 @@ internal sealed class ShapeCanvas : CanvasPanel
 
     protected override void OnMouseDoubleClick(MouseEventArgs e)
     {
-        InteractionTool tool = tools[activeKind];
+        InteractionTool tool; tools.TryGetValue(activeKind, out tool);
         if (tool != null)
         {
             tool.OnMouseUp(e);
@@ -210,7 +210,7 @@ internal sealed class ShapeCanvas : CanvasPanel
 
     protected override void OnMouseMove(MouseEventArgs e)
     {
-        InteractionTool tool = tools[activeKind];
+        InteractionTool tool; tools.TryGetValue(activeKind, out tool);
         if (tool != null)
         {
             tool.HandleMouse(e);
