@@ -254,12 +254,21 @@ internal abstract class TransformableItem : Node
             throw new InvalidOperationException("Current capture is busy,please try again later!");
         }
 
+        Status previousStatus = this.status;
         this.status = Status.Busy;
-        this.CreateComponent();
-        this.component.NavigateTo(url);
-        while(this.component.IsBusy())
+        try
         {
-            Thread.Sleep(100);
+            this.CreateComponent();
+            this.component.NavigateTo(url);
+            while(this.component.IsBusy())
+            {
+                Thread.Sleep(100);
+            }
+        }
+        catch
+        {
+            this.status = previousStatus;
+            throw;
         }
 
         // With a delay configured, a successful load waits until the status becomes TimeOut. That

@@ -15,6 +15,8 @@ public class SnapShooterTests
         SnapShooter shooter = new SnapShooter();
         shooter.TimeOut = 2000;
         Assert.Throws<HtmlCaptureException>(() => shooter.SnapHtmlString("<p>x</p>"));
+        // The failed snap does not leave the shooter busy: the next one runs and fails the same way.
+        Assert.Throws<HtmlCaptureException>(() => shooter.SnapUrl("http://localhost/"));
         Assert.Null(shooter.RawImage);
         Assert.Null(shooter.Image);
     }

@@ -54,57 +54,64 @@ namespace Syteren.HtmlCaptureNet
              TraceLogger.LogInfo("Start to snap Url.", url);
              if (String.IsNullOrEmpty(url)) throw new ArgumentException("Parameter url can not be null.");
              if (status == Status.Busy) throw new InvalidOperationException("You can not request a snap action if SnapShooter is busy.");   //Use if to handle error
+             Status previousStatus = this.status;
              this.status = Status.Busy;
-             // A TimeOut of zero means no limit, so the timer gets int.MaxValue milliseconds
-             // instead of expiring at once.
-             ExpiryTimer timer = new ExpiryTimer(this.TimeOut == 0 ? int.MaxValue : this.TimeOut);      //Declaring a new timer, sets it to infinity if this.TimeOut = 0, otherwise set it to this.TimeOut
-             //Dispose image buffers.
-             this.DisposeImages();
-             //Clean wraper window's state.
-             this.InitializeBrowser();
-             //Goto the about:blank page quickly.
-             this.browser.NavigateTo("about:blank");
-             //Waitting start navigating.
-             while (this.browser.IsBusy() && !timer.IsExpired()) {
-                 System.Threading.Thread.Sleep(100);
-             }
-             // If the blank page already used up the timeout, the real page is never requested and
-             // the status becomes TimeOut below.
-             if (!timer.IsExpired()) {
-                 //Befor navigateing register handler
-                 this.browser.AddCompleteHandler(new CompleteEventHandler(this.OnComplete));
-                 this.browser.AddNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
-                 //Start navigate
-                 this.browser.NavigateTo(url);
-                 //Waitting to complete
+             try {
+                 // A TimeOut of zero means no limit, so the timer gets int.MaxValue milliseconds
+                 // instead of expiring at once.
+                 ExpiryTimer timer = new ExpiryTimer(this.TimeOut == 0 ? int.MaxValue : this.TimeOut);      //Declaring a new timer, sets it to infinity if this.TimeOut = 0, otherwise set it to this.TimeOut
+                 //Dispose image buffers.
+                 this.DisposeImages();
+                 //Clean wraper window's state.
+                 this.InitializeBrowser();
+                 //Goto the about:blank page quickly.
+                 this.browser.NavigateTo("about:blank");
+                 //Waitting start navigating.
                  while (this.browser.IsBusy() && !timer.IsExpired()) {
                      System.Threading.Thread.Sleep(100);
                  }
-                 // Removal passes new delegates; delegate equality compares target and method, so
-                 // these match the ones added above.
-                 this.browser.RemoveCompleteHandler(new CompleteEventHandler(this.OnComplete));
-                 this.browser.RemoveNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
-             }
-             // The delay only runs after a successful load and still stops at the overall timeout,
-             // e.g. TimeOut 5000 with 3000 spent loading leaves at most 2000 of a 4000 delay.
-             if (this.status == Status.Ok && this.DelayTime > 0) {
-                 ExpiryTimer delay = new ExpiryTimer(this.DelayTime);
-                 while (!delay.IsExpired() && !timer.IsExpired())
-                 {
-                     System.Threading.Thread.Sleep(100);
+                 // If the blank page already used up the timeout, the real page is never requested and
+                 // the status becomes TimeOut below.
+                 if (!timer.IsExpired()) {
+                     //Befor navigateing register handler
+                     this.browser.AddCompleteHandler(new CompleteEventHandler(this.OnComplete));
+                     this.browser.AddNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
+                     //Start navigate
+                     this.browser.NavigateTo(url);
+                     //Waitting to complete
+                     while (this.browser.IsBusy() && !timer.IsExpired()) {
+                         System.Threading.Thread.Sleep(100);
+                     }
+                     // Removal passes new delegates; delegate equality compares target and method, so
+                     // these match the ones added above.
+                     this.browser.RemoveCompleteHandler(new CompleteEventHandler(this.OnComplete));
+                     this.browser.RemoveNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
                  }
+                 // The delay only runs after a successful load and still stops at the overall timeout,
+                 // e.g. TimeOut 5000 with 3000 spent loading leaves at most 2000 of a 4000 delay.
+                 if (this.status == Status.Ok && this.DelayTime > 0) {
+                     ExpiryTimer delay = new ExpiryTimer(this.DelayTime);
+                     while (!delay.IsExpired() && !timer.IsExpired())
+                     {
+                         System.Threading.Thread.Sleep(100);
+                     }
+                 }
+                 // An expired timer overrides any earlier status, including Ok or NavigateError.
+                 if (timer.IsExpired()) this.status = Status.TimeOut;
+                 // ForceSnap captures even after an error or timeout, so a partial page can still be
+                 // returned with a non-Ok status.
+                 if (this.status == Status.Ok || this.ForceSnap) { //get it if it's Ok or forced
+                     this.rawImage = this.browser.CaptureImage();
+                     // A null capture is reported as UnknownError even when ForceSnap was used after a
+                     // different failure.
+                     if (this.rawImage == null) this.status = Status.UnknownError;
+                 }
+                 return this.status;
+             } catch {
+                 // A snap that throws leaves the status as it was, so the next snap can run.
+                 this.status = previousStatus;
+                 throw;
              }
-             // An expired timer overrides any earlier status, including Ok or NavigateError.
-             if (timer.IsExpired()) this.status = Status.TimeOut;
-             // ForceSnap captures even after an error or timeout, so a partial page can still be
-             // returned with a non-Ok status.
-             if (this.status == Status.Ok || this.ForceSnap) { //get it if it's Ok or forced
-                 this.rawImage = this.browser.CaptureImage();
-                 // A null capture is reported as UnknownError even when ForceSnap was used after a
-                 // different failure.
-                 if (this.rawImage == null) this.status = Status.UnknownError;
-             }
-             return this.status;
         }
 
 
@@ -119,46 +126,53 @@ namespace Syteren.HtmlCaptureNet
             TraceLogger.LogInfo("Start to snap htmlString.", new object[0]);
             if (String.IsNullOrEmpty(htmlString)) throw new ArgumentException("Parameter htmlString can not be null.");
             if (this.status == Status.Busy) throw new InvalidOperationException("You can not request a snap action if SnapShooter is busy.");
+            Status previousStatus = this.status;
             this.status = Status.Busy;
-            ExpiryTimer timer = new ExpiryTimer(this.TimeOut == 0 ? int.MaxValue : this.TimeOut);      //Declaring a new timer, sets it to infinity if this.TimeOut = 0, otherwise set it to this.TimeOut
+            try {
+                ExpiryTimer timer = new ExpiryTimer(this.TimeOut == 0 ? int.MaxValue : this.TimeOut);      //Declaring a new timer, sets it to infinity if this.TimeOut = 0, otherwise set it to this.TimeOut
              
-            this.DisposeImages();
+                this.DisposeImages();
 
-            this.InitializeBrowser();
-            //Goto the about:blank page quickly.
-            this.browser.NavigateTo("about:blank");
-            //Waitting start navigating.
-            while (this.browser.IsBusy() && !timer.IsExpired()) {
-                // This copy of the snap sequence polls every 10 ms where SnapUrl polls every 100
-                // ms; otherwise the steps and rules are the same.
-                System.Threading.Thread.Sleep(10);
-            }
-            if (!timer.IsExpired()) {
-                //Befor navigateing register handler
-                this.browser.AddCompleteHandler(new CompleteEventHandler(this.OnComplete));
-                this.browser.AddNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
-                //Start navigate
-                this.browser.LoadHtml(htmlString);
-                //Waitting to complete
+                this.InitializeBrowser();
+                //Goto the about:blank page quickly.
+                this.browser.NavigateTo("about:blank");
+                //Waitting start navigating.
                 while (this.browser.IsBusy() && !timer.IsExpired()) {
+                    // This copy of the snap sequence polls every 10 ms where SnapUrl polls every 100
+                    // ms; otherwise the steps and rules are the same.
                     System.Threading.Thread.Sleep(10);
                 }
-                this.browser.RemoveCompleteHandler(new CompleteEventHandler(this.OnComplete));
-                this.browser.RemoveNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
-            }
-            if (this.status == Status.Ok && this.DelayTime > 0) {
-                ExpiryTimer delay = new ExpiryTimer(this.DelayTime);
-                while (!delay.IsExpired() && !timer.IsExpired())
-                {
-                    System.Threading.Thread.Sleep(10);
+                if (!timer.IsExpired()) {
+                    //Befor navigateing register handler
+                    this.browser.AddCompleteHandler(new CompleteEventHandler(this.OnComplete));
+                    this.browser.AddNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
+                    //Start navigate
+                    this.browser.LoadHtml(htmlString);
+                    //Waitting to complete
+                    while (this.browser.IsBusy() && !timer.IsExpired()) {
+                        System.Threading.Thread.Sleep(10);
+                    }
+                    this.browser.RemoveCompleteHandler(new CompleteEventHandler(this.OnComplete));
+                    this.browser.RemoveNavigateErrorHandler(new NavigateErrorCallback(this.OnNavigateError));
                 }
+                if (this.status == Status.Ok && this.DelayTime > 0) {
+                    ExpiryTimer delay = new ExpiryTimer(this.DelayTime);
+                    while (!delay.IsExpired() && !timer.IsExpired())
+                    {
+                        System.Threading.Thread.Sleep(10);
+                    }
+                }
+                if (timer.IsExpired()) this.status = Status.TimeOut;
+                if (this.status == Status.Ok || this.ForceSnap) { //get it if it's Ok or forced
+                     this.rawImage = this.browser.CaptureImage();
+                     if (this.rawImage == null) this.status = Status.UnknownError;
+                }
+                return this.status;
+            } catch {
+                // A snap that throws leaves the status as it was, so the next snap can run.
+                this.status = previousStatus;
+                throw;
             }
-            if (timer.IsExpired()) this.status = Status.TimeOut;
-            if (this.status == Status.Ok || this.ForceSnap) { //get it if it's Ok or forced
-                 this.rawImage = this.browser.CaptureImage();
-                 if (this.rawImage == null) this.status = Status.UnknownError;
-            }
-            return this.status;
         }
 
         /*
