@@ -141,12 +141,14 @@ internal class ShapeGroup : TransformableShape
 
 	public override RectangleF GetBounds()
 	{
-		// The union starts from an empty rectangle at the origin, so the result always includes
-		// (0,0).
+		// The union starts from the first child's bounds, so the origin is not forced into the
+		// result.
 		RectangleF rectangleF = new RectangleF(0f, 0f, 0f, 0f);
+		bool first = true;
 		foreach (TransformableShape child in base.GetChildren())
 		{
-			rectangleF = RectangleF.Union(rectangleF, child.GetBounds());
+			rectangleF = first ? child.GetBounds() : RectangleF.Union(rectangleF, child.GetBounds());
+			first = false;
 		}
 		return rectangleF;
 	}

@@ -82,11 +82,13 @@ namespace Syteren.HtmlCaptureNet
         public override RectangleF GetBounds()
         {
             RectangleF bounds = RectangleF.Empty;
+            bool first = true;
             for (Node node = GetFirstChild(); node != null; node = node.GetNextSibling())
             {
                 TransformableItem item = node as TransformableItem;
                 if (item == null) continue;
-                bounds = bounds.IsEmpty ? item.GetBounds() : RectangleF.Union(bounds, item.GetBounds());
+                bounds = first ? item.GetBounds() : RectangleF.Union(bounds, item.GetBounds());
+                first = false;
             }
             return bounds;
         }
