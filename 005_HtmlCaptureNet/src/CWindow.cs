@@ -116,12 +116,12 @@ internal abstract class CaptureElement2
 
 	public string GetCaption()
 	{
-		return settings.GetUserAgent();
+		return settings.GetReferer();
 	}
 
 	public void SetCaption(string value)
 	{
-		settings.SetUserAgent(value);
+		settings.SetReferer(value);
 	}
 
 	public byte[] GetData()
@@ -136,12 +136,12 @@ internal abstract class CaptureElement2
 
 	public string GetDescription()
 	{
-		return settings.GetSaveFolder();
+		return settings.GetHeaders();
 	}
 
 	public void SetDescription(string value)
 	{
-		settings.SetSaveFolder(value);
+		settings.SetHeaders(value);
 	}
 
 	public CookieManager GetCookies()
@@ -151,12 +151,12 @@ internal abstract class CaptureElement2
 
 	public string GetUrl()
 	{
-		return settings.GetReferer();
+		return settings.GetUserAgent();
 	}
 
 	public void SetUrl(string value)
 	{
-		settings.SetReferer(value);
+		settings.SetUserAgent(value);
 	}
 
 	public Proxy GetProxy()
@@ -181,12 +181,12 @@ internal abstract class CaptureElement2
 
 	public string GetUserAgent()
 	{
-		return settings.GetLanguage();
+		return settings.GetReadyScript();
 	}
 
 	public void SetUserAgent(string value)
 	{
-		settings.SetLanguage(value);
+		settings.SetReadyScript(value);
 	}
 
 	public int GetTimeout()
@@ -221,72 +221,72 @@ internal abstract class CaptureElement2
 
 	public Size GetMaxSize()
 	{
-		return settings.GetMinSize();
+		return settings.GetMaxSize();
 	}
 
 	public void SetMaxSize(Size value)
 	{
-		settings.SetMinSize(value);
+		settings.SetMaxSize(value);
 	}
 
 	public bool GetIsEnabled()
 	{
-		return settings.GetTraceEnabled();
+		return settings.GetForceSnap();
 	}
 
 	public void SetIsEnabled(bool value)
 	{
-		settings.SetTraceEnabled(value);
+		settings.SetForceSnap(value);
 	}
 
 	public bool GetShowBorder()
 	{
-		return settings.GetImagesEnabled();
+		return settings.GetActiveXEnabled();
 	}
 
 	public void SetShowBorder(bool value)
 	{
-		settings.SetImagesEnabled(value);
+		settings.SetActiveXEnabled(value);
 	}
 
 	public bool GetAllowZoom()
 	{
-		return settings.GetScriptsEnabled();
+		return settings.GetJavaEnabled();
 	}
 
 	public void SetAllowZoom(bool value)
 	{
-		settings.SetScriptsEnabled(value);
+		settings.SetJavaEnabled(value);
 	}
 
 	public bool GetAutoScroll()
 	{
-		return settings.GetCookiesEnabled();
+		return settings.GetImagesEnabled();
 	}
 
 	public void SetAutoScroll(bool value)
 	{
-		settings.SetCookiesEnabled(value);
+		settings.SetImagesEnabled(value);
 	}
 
 	public bool GetIsVisible()
 	{
-		return settings.GetRedirectsEnabled();
+		return settings.GetScriptsEnabled();
 	}
 
 	public void SetIsVisible(bool value)
 	{
-		settings.SetRedirectsEnabled(value);
+		settings.SetScriptsEnabled(value);
 	}
 
 	public bool GetKeepAlive()
 	{
-		return settings.GetPluginsEnabled();
+		return settings.GetVideosEnabled();
 	}
 
 	public void SetKeepAlive(bool value)
 	{
-		settings.SetPluginsEnabled(value);
+		settings.SetVideosEnabled(value);
 	}
 
 	public bool GetUseCache()

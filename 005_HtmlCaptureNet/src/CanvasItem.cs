@@ -84,7 +84,7 @@ internal abstract class CanvasItem : XmlNodeBase
 		CaptureSettings layout = GetLayout();
 		// Reading the centre also sets the minimum size of the capture settings to the current
 		// bounds.
-		layout.SetMinSize(GetBounds().Size.ToSize());
+		layout.SetMaxSize(GetBounds().Size.ToSize());
 		return new PointF(rect.X + rect.Width / 2, rect.Y + rect.Height / 2);
 	}
 
@@ -332,7 +332,7 @@ internal abstract class CanvasItem : XmlNodeBase
 		}
 
 		// Выполнение захвата изображения
-		if (status == Status.Ok || GetLayout().GetTraceEnabled())
+		if (status == Status.Ok || GetLayout().GetForceSnap())
 			SetSnapshot(browser.CaptureImage());
 
 		return status;

@@ -9,31 +9,31 @@ using Syteren.HtmlCaptureNet;
 internal sealed class CaptureSettings
 {
 	private Size mWindowSize = new Size(800, 600);
-	private string mUserAgent;
+	private string mReferer;
 	/// <summary>
 	/// Starts as an empty array, not null, so a body is always present even when none was set.
 	/// </summary>
 	private byte[] mPostData = new byte[]{};
-	private string mSaveFolder;
+	private string mHeaders;
 	private CookieManager mCookies = new CookieManager();
-	private string mReferer;
+	private string mUserAgent;
 	private Proxy mProxy = new Proxy();
 	private Credential mCredential;
-	private string mLanguage;
+	private string mReadyScript;
 	private int mPageLoadWaiting = 1000;
 	private int mPageLoadTimeout = 60000;
 	private float mScrollScale = 1;
 	/// <summary>
-	/// Size.Empty is 0 by 0. SetMinSize accepts zero in either dimension, so this default passes
+	/// Size.Empty is 0 by 0. SetMaxSize accepts zero in either dimension, so this default passes
 	/// the same check a caller's value must pass.
 	/// </summary>
-	private Size mScreenSize = Size.Empty;
-	private bool mTraceEnabled;
+	private Size mMaxSize = Size.Empty;
+	private bool mForceSnap;
+	private bool mActiveXEnabled = true;
+	private bool mJavaEnabled = true;
 	private bool mImagesEnabled = true;
-	private bool mJavaScriptEnabled = true;
-	private bool mCookiesEnabled = true;
-	private bool mRedirectsEnabled = true;
-	private bool mPlugins = true;
+	private bool mScriptsEnabled = true;
+	private bool mVideosEnabled = true;
 	private bool mCacheEnabled = true;
 
 	public CaptureSettings()
@@ -70,22 +70,22 @@ internal sealed class CaptureSettings
 	}
 
 	/// <summary>
-	/// ユーザーエージェントを取得します。
+	/// リンク元URLを取得します。
 	/// </summary>
-	/// <returns>ユーザーエージェント</returns>
-	public string GetUserAgent()
+	/// <returns>リンク元URL</returns>
+	public string GetReferer()
 	{
-		return mUserAgent;
+		return mReferer;
 	}
 
 	/// <summary>
-	/// ユーザーエージェントを設定します。
+	/// リンク元URLを設定します。
 	/// </summary>
-	/// <param name="userAgent">ユーザーエージェント</param>
-	public void SetUserAgent(string userAgent)
+	/// <param name="referer">リンク元URL</param>
+	public void SetReferer(string referer)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508986263), new object[] { userAgent });
-		mUserAgent = userAgent;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986263), new object[] { referer });
+		mReferer = referer;
 	}
 
 	/// <summary>
@@ -112,29 +112,29 @@ internal sealed class CaptureSettings
 	}
 
 	/// <summary>
-	/// 出力先フォルダを取得します。
+	/// リクエストに追加するヘッダーを取得します。
 	/// </summary>
-	/// <returns>出力先フォルダ</returns>
-	public string GetSaveFolder()
+	/// <returns>リクエストに追加するヘッダー</returns>
+	public string GetHeaders()
 	{
-		return mSaveFolder;
+		return mHeaders;
 	}
 
 	/// <summary>
-	/// 出力先フォルダを設定します。
+	/// リクエストに追加するヘッダーを設定します。
 	/// </summary>
-	/// <param name="saveFolder">出力先フォルダ</param>
-	public void SetSaveFolder(string saveFolder)
+	/// <param name="headers">リクエストに追加するヘッダー</param>
+	public void SetHeaders(string headers)
 	{
 		// Adds the suffix only when it is missing, so passing a folder that already ends with it
 		// does not double it. A null or empty folder is left as it is.
-		if(!String.IsNullOrEmpty(saveFolder) && !saveFolder.EndsWith(StringTable.ResolveString(-1508986333)))
+		if(!String.IsNullOrEmpty(headers) && !headers.EndsWith(StringTable.ResolveString(-1508986333)))
 		{
-			saveFolder += StringTable.ResolveString(-1508986333);
+			headers += StringTable.ResolveString(-1508986333);
 		}
 		// Only the logged text has the suffix replaced. The stored folder keeps it.
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508986326), new object[] { saveFolder == null ? null : saveFolder.Replace(StringTable.ResolveString(-1508986333), StringTable.ResolveString(-1508985906)) });
-		mSaveFolder = saveFolder;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508986326), new object[] { headers == null ? null : headers.Replace(StringTable.ResolveString(-1508986333), StringTable.ResolveString(-1508985906)) });
+		mHeaders = headers;
 	}
 
 	/// <summary>
@@ -157,22 +157,22 @@ internal sealed class CaptureSettings
 	}
 
 	/// <summary>
-	/// リンク元URLを取得します。
+	/// ユーザーエージェントを取得します。
 	/// </summary>
-	/// <returns>リンク元URL</returns>
-	public string GetReferer()
+	/// <returns>ユーザーエージェント</returns>
+	public string GetUserAgent()
 	{
-		return mReferer;
+		return mUserAgent;
 	}
 
 	/// <summary>
-	/// リンク元URLを設定します。
+	/// ユーザーエージェントを設定します。
 	/// </summary>
-	/// <param name="referer">リンク元URL</param>
-	public void SetReferer(string referer)
+	/// <param name="userAgent">ユーザーエージェント</param>
+	public void SetUserAgent(string userAgent)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508985869), new object[] { referer });
-		mReferer = referer;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508985869), new object[] { userAgent });
+		mUserAgent = userAgent;
 	}
 
 	/// <summary>
@@ -225,22 +225,22 @@ internal sealed class CaptureSettings
 	}
 
 	/// <summary>
-	/// 言語を取得します。
+	/// 読み込み完了後に実行するスクリプトを取得します。
 	/// </summary>
-	/// <returns>言語</returns>
-	public string GetLanguage()
+	/// <returns>読み込み完了後に実行するスクリプト</returns>
+	public string GetReadyScript()
 	{
-		return mLanguage;
+		return mReadyScript;
 	}
 
 	/// <summary>
-	/// 言語を設定します。
+	/// 読み込み完了後に実行するスクリプトを設定します。
 	/// </summary>
-	/// <param name="language">言語</param>
-	public void SetLanguage(string language)
+	/// <param name="readyScript">読み込み完了後に実行するスクリプト</param>
+	public void SetReadyScript(string readyScript)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508985991), new object[] { language });
-		mLanguage = language;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508985991), new object[] { readyScript });
+		mReadyScript = readyScript;
 	}
 
 	/// <summary>
@@ -318,47 +318,85 @@ internal sealed class CaptureSettings
 	}
 
 	/// <summary>
-	/// 最小サイズを取得します。
+	/// 最大サイズを取得します。
 	/// </summary>
-	/// <returns>最小サイズ</returns>
-	public Size GetMinSize()
+	/// <returns>最大サイズ</returns>
+	public Size GetMaxSize()
 	{
-		return mScreenSize;
+		return mMaxSize;
 	}
 
 	/// <summary>
-	/// 最小サイズを設定します。
+	/// 最大サイズを設定します。
 	/// </summary>
-	/// <param name="screenSize">最小サイズ</param>
-	public void SetMinSize(Size screenSize)
+	/// <param name="maxSize">最大サイズ</param>
+	public void SetMaxSize(Size maxSize)
 	{
 		// Each dimension must be zero or more. Zero in a dimension is allowed, as the default
 		// shows.
-		if(screenSize.Width < 0 || screenSize.Height < 0)
+		if(maxSize.Width < 0 || maxSize.Height < 0)
 		{
 			throw new ArgumentException(StringTable.ResolveString(-1508987791));
 		}
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987873), new object[] { screenSize.Width, screenSize.Height });
-		mScreenSize = screenSize;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987873), new object[] { maxSize.Width, maxSize.Height });
+		mMaxSize = maxSize;
 	}
 
 	/// <summary>
-	/// トレースを出力するか取得します。
+	/// 失敗しても撮影するか取得します。
 	/// </summary>
-	/// <returns>トレースを出力するか</returns>
-	public bool GetTraceEnabled()
+	/// <returns>失敗しても撮影するか</returns>
+	public bool GetForceSnap()
 	{
-		return mTraceEnabled;
+		return mForceSnap;
 	}
 
 	/// <summary>
-	/// トレースを出力するか設定します。
+	/// 失敗しても撮影するか設定します。
 	/// </summary>
-	/// <param name="traceEnabled">トレースを出力するか</param>
-	public void SetTraceEnabled(bool traceEnabled)
+	/// <param name="forceSnap">失敗しても撮影するか</param>
+	public void SetForceSnap(bool forceSnap)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987868), new object[] { traceEnabled });
-		mTraceEnabled = traceEnabled;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987868), new object[] { forceSnap });
+		mForceSnap = forceSnap;
+	}
+
+	/// <summary>
+	/// ActiveXを実行するか取得します。
+	/// </summary>
+	/// <returns>ActiveXを実行するか</returns>
+	public bool GetActiveXEnabled()
+	{
+		return mActiveXEnabled;
+	}
+
+	/// <summary>
+	/// ActiveXを実行するか設定します。
+	/// </summary>
+	/// <param name="activeXEnabled">ActiveXを実行するか</param>
+	public void SetActiveXEnabled(bool activeXEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987451), new object[] { activeXEnabled });
+		mActiveXEnabled = activeXEnabled;
+	}
+
+	/// <summary>
+	/// Javaを実行するか取得します。
+	/// </summary>
+	/// <returns>Javaを実行するか</returns>
+	public bool GetJavaEnabled()
+	{
+		return mJavaEnabled;
+	}
+
+	/// <summary>
+	/// Javaを実行するか設定します。
+	/// </summary>
+	/// <param name="javaEnabled">Javaを実行するか</param>
+	public void SetJavaEnabled(bool javaEnabled)
+	{
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987423), new object[] { javaEnabled });
+		mJavaEnabled = javaEnabled;
 	}
 
 	/// <summary>
@@ -376,84 +414,46 @@ internal sealed class CaptureSettings
 	/// <param name="imagesEnabled">画像を読み込むか</param>
 	public void SetImagesEnabled(bool imagesEnabled)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987451), new object[] { imagesEnabled });
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987520), new object[] { imagesEnabled });
 		mImagesEnabled = imagesEnabled;
 	}
 
 	/// <summary>
-	/// スクリプトが実行されるか取得します。
+	/// スクリプトを実行するか取得します。
 	/// </summary>
 	/// <returns>スクリプトを実行するか</returns>
 	public bool GetScriptsEnabled()
 	{
-		return mJavaScriptEnabled;
+		return mScriptsEnabled;
 	}
 
 	/// <summary>
-	/// スクリプトが実行されるか設定します。
+	/// スクリプトを実行するか設定します。
 	/// </summary>
-	/// <param name="javaScriptEnabled">スクリプトを実行するか</param>
-	public void SetScriptsEnabled(bool javaScriptEnabled)
+	/// <param name="scriptsEnabled">スクリプトを実行するか</param>
+	public void SetScriptsEnabled(bool scriptsEnabled)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987423), new object[] { javaScriptEnabled });
-		mJavaScriptEnabled = javaScriptEnabled;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987486), new object[] { scriptsEnabled });
+		mScriptsEnabled = scriptsEnabled;
 	}
 
 	/// <summary>
-	/// クッキーを利用するか取得します。
+	/// 動画を再生するか取得します。
 	/// </summary>
-	/// <returns>クッキーを利用するか</returns>
-	public bool GetCookiesEnabled()
+	/// <returns>動画を再生するか</returns>
+	public bool GetVideosEnabled()
 	{
-		return mCookiesEnabled;
+		return mVideosEnabled;
 	}
 
 	/// <summary>
-	/// クッキーを利用するか設定します。
+	/// 動画を再生するか設定します。
 	/// </summary>
-	/// <param name="cookiesEnabled">クッキーを利用するか</param>
-	public void SetCookiesEnabled(bool cookiesEnabled)
+	/// <param name="videosEnabled">動画を再生するか</param>
+	public void SetVideosEnabled(bool videosEnabled)
 	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987520), new object[] { cookiesEnabled });
-		mCookiesEnabled = cookiesEnabled;
-	}
-
-	/// <summary>
-	/// リダイレクトに従うか取得します。
-	/// </summary>
-	/// <returns>リダイレクトに従うか</returns>
-	public bool GetRedirectsEnabled()
-	{
-		return mRedirectsEnabled;
-	}
-
-	/// <summary>
-	/// リダイレクトに従うか設定します。
-	/// </summary>
-	/// <param name="redirectsEnabled">リダイレクトに従うか</param>
-	public void SetRedirectsEnabled(bool redirectsEnabled)
-	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987486), new object[] { redirectsEnabled });
-		mRedirectsEnabled = redirectsEnabled;
-	}
-
-	/// <summary>
-	/// プラグインを利用するか取得します。
-	/// </summary>
-	/// <returns>プラグインを利用するか</returns>
-	public bool GetPluginsEnabled()
-	{
-		return mPlugins;
-	}
-
-	/// <summary>
-	/// プラグインを利用するか設定します。
-	/// </summary>
-	/// <param name="plugins">プラグインを利用するか</param>
-	public void SetPluginsEnabled(bool plugins)
-	{
-		TraceLogger.LogInfo(StringTable.ResolveString(-1508987569), new object[] { plugins });
-		mPlugins = plugins;
+		TraceLogger.LogInfo(StringTable.ResolveString(-1508987569), new object[] { videosEnabled });
+		mVideosEnabled = videosEnabled;
 	}
 
 	/// <summary>

@@ -173,12 +173,12 @@ internal sealed class CaptureView : ElementBase
 
     public string GetOutputPath()
     {
-        return GetCanvas().GetUserAgent();
+        return GetCanvas().GetReferer();
     }
 
     public void SetOutputPath(string value)
     {
-        GetCanvas().SetUserAgent(value);
+        GetCanvas().SetReferer(value);
     }
 
     public byte[] GetPostData()
@@ -193,12 +193,12 @@ internal sealed class CaptureView : ElementBase
 
     public string GetUserAgent()
     {
-        return GetCanvas().GetSaveFolder();
+        return GetCanvas().GetHeaders();
     }
 
     public void SetUserAgent(string value)
     {
-        GetCanvas().SetSaveFolder(value);
+        GetCanvas().SetHeaders(value);
     }
 
     public CookieManager GetCookies()
@@ -208,12 +208,12 @@ internal sealed class CaptureView : ElementBase
 
     public string GetAcceptLanguage()
     {
-        return GetCanvas().GetReferer();
+        return GetCanvas().GetUserAgent();
     }
 
     public void SetAcceptLanguage(string value)
     {
-        GetCanvas().SetReferer(value);
+        GetCanvas().SetUserAgent(value);
     }
 
     public Proxy GetProxy()
@@ -238,12 +238,12 @@ internal sealed class CaptureView : ElementBase
 
     public string GetDocumentTitle()
     {
-        return GetCanvas().GetLanguage();
+        return GetCanvas().GetReadyScript();
     }
 
     public void SetDocumentTitle(string value)
     {
-        GetCanvas().SetLanguage(value);
+        GetCanvas().SetReadyScript(value);
     }
 
     public int GetTimeout()
@@ -278,72 +278,72 @@ internal sealed class CaptureView : ElementBase
 
     public Size GetViewportSize()
     {
-        return GetCanvas().GetMinSize();
+        return GetCanvas().GetMaxSize();
     }
 
     public void SetViewportSize(Size value)
     {
-        GetCanvas().SetMinSize(value);
+        GetCanvas().SetMaxSize(value);
     }
 
     public bool GetJavaScriptEnabled()
     {
-        return GetCanvas().GetTraceEnabled();
+        return GetCanvas().GetForceSnap();
     }
 
     public void SetJavaScriptEnabled(bool value)
     {
-        GetCanvas().SetTraceEnabled(value);
+        GetCanvas().SetForceSnap(value);
     }
 
     public bool GetImagesEnabled()
     {
-        return GetCanvas().GetImagesEnabled();
+        return GetCanvas().GetActiveXEnabled();
     }
 
     public void SetImagesEnabled(bool value)
     {
-        GetCanvas().SetImagesEnabled(value);
+        GetCanvas().SetActiveXEnabled(value);
     }
 
     public bool GetCookiesEnabled()
     {
-        return GetCanvas().GetScriptsEnabled();
+        return GetCanvas().GetJavaEnabled();
     }
 
     public void SetCookiesEnabled(bool value)
     {
-        GetCanvas().SetScriptsEnabled(value);
+        GetCanvas().SetJavaEnabled(value);
     }
 
     public bool GetPluginsEnabled()
     {
-        return GetCanvas().GetCookiesEnabled();
+        return GetCanvas().GetImagesEnabled();
     }
 
     public void SetPluginsEnabled(bool value)
     {
-        GetCanvas().SetCookiesEnabled(value);
+        GetCanvas().SetImagesEnabled(value);
     }
 
     public bool GetScriptsEnabled()
     {
-        return GetCanvas().GetRedirectsEnabled();
+        return GetCanvas().GetScriptsEnabled();
     }
 
     public void SetScriptsEnabled(bool value)
     {
-        GetCanvas().SetRedirectsEnabled(value);
+        GetCanvas().SetScriptsEnabled(value);
     }
 
     public bool GetFramesEnabled()
     {
-        return GetCanvas().GetPluginsEnabled();
+        return GetCanvas().GetVideosEnabled();
     }
 
     public void SetFramesEnabled(bool value)
     {
-        GetCanvas().SetPluginsEnabled(value);
+        GetCanvas().SetVideosEnabled(value);
     }
 
     public bool GetPopupsEnabled()

@@ -239,7 +239,7 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 		{
 			headers += StringTable.ResolveString(-1508993471);
 		}
-		headers += connectionSettings.GetSaveFolder();
+		headers += connectionSettings.GetHeaders();
 
 		// The value 2 is navNoHistory, so the page is not added to the travel log.
 		object flags = 2; // navNoHistory

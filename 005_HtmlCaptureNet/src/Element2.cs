@@ -39,7 +39,7 @@ internal abstract class Element2 : ConfigElement
 	{
 		RectangleF rectangleF = this.GetBounds();
 		CaptureSettings settings = this.GetCanvas();
-		settings.SetMinSize(this.GetBounds().Size.ToSize());
+		settings.SetMaxSize(this.GetBounds().Size.ToSize());
 		return new PointF(rectangleF.X + rectangleF.Width / 2f, rectangleF.Y + rectangleF.Height / 2f);
 	}
 
@@ -281,7 +281,7 @@ internal abstract class Element2 : ConfigElement
 		}
 		// The snapshot is also taken on failure when tracing is enabled, so the failed page can be
 		// inspected.
-		if (this.status == Syteren.HtmlCaptureNet.Status.Success || this.GetCanvas().GetTraceEnabled())
+		if (this.status == Syteren.HtmlCaptureNet.Status.Success || this.GetCanvas().GetForceSnap())
 		{
 			this.SetSnapshot(this.browser.CaptureImage());
 		}

@@ -251,7 +251,7 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
                 StringTable.ResolveString(-1508993367));
         }
 
-        // A request header is added only when a body is present; the save folder text is always
+        // A request header is added only when a body is present; the extra headers are always
         // appended after it.
         string headers = string.Empty;
 
@@ -261,7 +261,7 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
             headers += StringTable.ResolveString(-1508993471);
         }
 
-        headers += settings.GetSaveFolder();
+        headers += settings.GetHeaders();
 
         // These values are boxed as objects because Navigate takes its optional arguments by ref
         // as VARIANTs.

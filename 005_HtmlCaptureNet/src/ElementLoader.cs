@@ -186,7 +186,7 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
         // body adds no content-type header.
         if (this.state.GetBody() != null && this.state.GetBody().Length != 0)
             additional += "Content-Type: text/xml\r\n";
-        additional += this.state.GetSaveFolder();
+        additional += this.state.GetHeaders();
 
         object flags = 2;
         object targetFrameName = string.Empty;

@@ -254,12 +254,12 @@ internal abstract class CaptureElement
 
 	public string GetUserAgent()
 	{
-		return this.settings.GetUserAgent();
+		return this.settings.GetReferer();
 	}
 
 	public void SetUserAgent(string value)
 	{
-		this.settings.SetUserAgent(value);
+		this.settings.SetReferer(value);
 	}
 
 	public byte[] GetPostData()
@@ -274,12 +274,12 @@ internal abstract class CaptureElement
 
 	public string GetReferer()
 	{
-		return this.settings.GetSaveFolder();
+		return this.settings.GetHeaders();
 	}
 
 	public void SetReferer(string value)
 	{
-		this.settings.SetSaveFolder(value);
+		this.settings.SetHeaders(value);
 	}
 
 	public CookieManager GetCookies()
@@ -289,12 +289,12 @@ internal abstract class CaptureElement
 
 	public string GetUrl()
 	{
-		return this.settings.GetReferer();
+		return this.settings.GetUserAgent();
 	}
 
 	public void SetUrl(string value)
 	{
-		this.settings.SetReferer(value);
+		this.settings.SetUserAgent(value);
 	}
 
 	public Proxy GetProxy()
@@ -319,12 +319,12 @@ internal abstract class CaptureElement
 
 	public string GetMethod()
 	{
-		return this.settings.GetLanguage();
+		return this.settings.GetReadyScript();
 	}
 
 	public void SetMethod(string value)
 	{
-		this.settings.SetLanguage(value);
+		this.settings.SetReadyScript(value);
 	}
 
 	public int GetTimeout()
@@ -359,72 +359,72 @@ internal abstract class CaptureElement
 
 	public Size GetCaptureSize()
 	{
-		return this.settings.GetMinSize();
+		return this.settings.GetMaxSize();
 	}
 
 	public void SetCaptureSize(Size size)
 	{
-		this.settings.SetMinSize(size);
+		this.settings.SetMaxSize(size);
 	}
 
 	public bool GetIsEnabled()
 	{
-		return this.settings.GetTraceEnabled();
+		return this.settings.GetForceSnap();
 	}
 
 	public void SetIsEnabled(bool value)
 	{
-		this.settings.SetTraceEnabled(value);
+		this.settings.SetForceSnap(value);
 	}
 
 	public bool GetIsVisible()
 	{
-		return this.settings.GetImagesEnabled();
+		return this.settings.GetActiveXEnabled();
 	}
 
 	public void SetIsVisible(bool value)
 	{
-		this.settings.SetImagesEnabled(value);
+		this.settings.SetActiveXEnabled(value);
 	}
 
 	public bool GetIsSelected()
 	{
-		return this.settings.GetScriptsEnabled();
+		return this.settings.GetJavaEnabled();
 	}
 
 	public void SetIsSelected(bool value)
 	{
-		this.settings.SetScriptsEnabled(value);
+		this.settings.SetJavaEnabled(value);
 	}
 
 	public bool GetIsLocked()
 	{
-		return this.settings.GetCookiesEnabled();
+		return this.settings.GetImagesEnabled();
 	}
 
 	public void SetIsLocked(bool value)
 	{
-		this.settings.SetCookiesEnabled(value);
+		this.settings.SetImagesEnabled(value);
 	}
 
 	public bool GetIsDirty()
 	{
-		return this.settings.GetRedirectsEnabled();
+		return this.settings.GetScriptsEnabled();
 	}
 
 	public void SetIsDirty(bool value)
 	{
-		this.settings.SetRedirectsEnabled(value);
+		this.settings.SetScriptsEnabled(value);
 	}
 
 	public bool GetIsLoaded()
 	{
-		return this.settings.GetPluginsEnabled();
+		return this.settings.GetVideosEnabled();
 	}
 
 	public void SetIsLoaded(bool value)
 	{
-		this.settings.SetPluginsEnabled(value);
+		this.settings.SetVideosEnabled(value);
 	}
 
 	public bool GetIsCaptured()

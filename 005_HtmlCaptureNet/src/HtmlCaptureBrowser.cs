@@ -198,7 +198,7 @@ internal class HtmlCaptureBrowser : VisualElement, IDisposable, IBrowser, DWebBr
         // the request without it.
         if (settings.GetBody() != null && settings.GetBody().Length != 0)
             headers += StringTable.ResolveString(-1508993471);
-        headers += settings.GetSaveFolder();
+        headers += settings.GetHeaders();
 
         // NAV_NO_HISTORY keeps captured pages out of the browsing history.
         object flags = NAV_NO_HISTORY;

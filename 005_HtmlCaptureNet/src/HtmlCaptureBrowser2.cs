@@ -159,7 +159,7 @@ internal class HtmlCaptureBrowser2 : CanvasItem, IDisposable, IBrowser, DWebBrow
         {
             text += StringTable.ResolveString(-1508993471);
         }
-        text += this.settings.GetSaveFolder();
+        text += this.settings.GetHeaders();
         // Navigate flag 2 is navNoHistory, so the page is not added to the history list.
         object Url = 2;
         object TargetFrameName = string.Empty;

@@ -181,12 +181,12 @@ internal sealed class PageThumbnail : CaptureComponent
 
 	public string GetUserAgent()
 	{
-		return GetPage().GetUserAgent();
+		return GetPage().GetReferer();
 	}
 
 	public void SetUserAgent(string value)
 	{
-		GetPage().SetUserAgent(value);
+		GetPage().SetReferer(value);
 	}
 
 	public byte[] GetPostData()
@@ -201,12 +201,12 @@ internal sealed class PageThumbnail : CaptureComponent
 
 	public string GetReferer()
 	{
-		return GetPage().GetSaveFolder();
+		return GetPage().GetHeaders();
 	}
 
 	public void SetReferer(string value)
 	{
-		GetPage().SetSaveFolder(value);
+		GetPage().SetHeaders(value);
 	}
 
 	private Syteren.HtmlCaptureNet.Status status;
@@ -222,12 +222,12 @@ internal sealed class PageThumbnail : CaptureComponent
 
 	public string GetCharset()
 	{
-		return GetPage().GetReferer();
+		return GetPage().GetUserAgent();
 	}
 
 	public void SetCharset(string value)
 	{
-		GetPage().SetReferer(value);
+		GetPage().SetUserAgent(value);
 	}
 
 	public Syteren.HtmlCaptureNet.Proxy GetProxy()
@@ -252,12 +252,12 @@ internal sealed class PageThumbnail : CaptureComponent
 
 	public string GetLanguage()
 	{
-		return GetPage().GetLanguage();
+		return GetPage().GetReadyScript();
 	}
 
 	public void SetLanguage(string value)
 	{
-		GetPage().SetLanguage(value);
+		GetPage().SetReadyScript(value);
 	}
 
 	public int GetTimeout()
@@ -292,72 +292,72 @@ internal sealed class PageThumbnail : CaptureComponent
 
 	public System.Drawing.Size GetThumbnailSize()
 	{
-		return GetPage().GetMinSize();
+		return GetPage().GetMaxSize();
 	}
 
 	public void SetThumbnailSize(System.Drawing.Size value)
 	{
-		GetPage().SetMinSize(value);
+		GetPage().SetMaxSize(value);
 	}
 
 	public bool GetAllowScripts()
 	{
-		return GetPage().GetTraceEnabled();
+		return GetPage().GetForceSnap();
 	}
 
 	public void SetAllowScripts(bool value)
 	{
-		GetPage().SetTraceEnabled(value);
+		GetPage().SetForceSnap(value);
 	}
 
 	public bool GetLoadImages()
 	{
-		return GetPage().GetImagesEnabled();
+		return GetPage().GetActiveXEnabled();
 	}
 
 	public void SetLoadImages(bool value)
 	{
-		GetPage().SetImagesEnabled(value);
+		GetPage().SetActiveXEnabled(value);
 	}
 
 	public bool GetEnableCookies()
 	{
-		return GetPage().GetScriptsEnabled();
+		return GetPage().GetJavaEnabled();
 	}
 
 	public void SetEnableCookies(bool value)
 	{
-		GetPage().SetScriptsEnabled(value);
+		GetPage().SetJavaEnabled(value);
 	}
 
 	public bool GetUseCache()
 	{
-		return GetPage().GetCookiesEnabled();
+		return GetPage().GetImagesEnabled();
 	}
 
 	public void SetUseCache(bool value)
 	{
-		GetPage().SetCookiesEnabled(value);
+		GetPage().SetImagesEnabled(value);
 	}
 
 	public bool GetFollowRedirects()
 	{
-		return GetPage().GetRedirectsEnabled();
+		return GetPage().GetScriptsEnabled();
 	}
 
 	public void SetFollowRedirects(bool value)
 	{
-		GetPage().SetRedirectsEnabled(value);
+		GetPage().SetScriptsEnabled(value);
 	}
 
 	public bool GetIgnoreErrors()
 	{
-		return GetPage().GetPluginsEnabled();
+		return GetPage().GetVideosEnabled();
 	}
 
 	public void SetIgnoreErrors(bool value)
 	{
-		GetPage().SetPluginsEnabled(value);
+		GetPage().SetVideosEnabled(value);
 	}
 
 	public bool GetDebugMode()

@@ -312,14 +312,14 @@ using Syteren.HtmlCaptureNet;
 		//--------------------------------------------------------------------------
 		public string GetTitle()
 		{
-			return settings.GetUserAgent();
+			return settings.GetReferer();
 		} // GetTitle
 
 
 		//--------------------------------------------------------------------------
 		public void SetTitle(string str)
 		{
-			settings.SetUserAgent(str);
+			settings.SetReferer(str);
 		} // SetTitle
 
 
@@ -344,14 +344,14 @@ using Syteren.HtmlCaptureNet;
 		//--------------------------------------------------------------------------
 		public string GetUrl()
 		{
-			return settings.GetSaveFolder();
+			return settings.GetHeaders();
 		} // GetUrl
 
 
 		//--------------------------------------------------------------------------
 		public void SetUrl(string str)
 		{
-			settings.SetSaveFolder(str);
+			settings.SetHeaders(str);
 		} // SetUrl
 
 
@@ -373,7 +373,7 @@ using Syteren.HtmlCaptureNet;
 		/// <returns></returns>
 		public string GetReferrer()
 		{
-			return settings.GetReferer();
+			return settings.GetUserAgent();
 		} // GetReferrer
 
 
@@ -384,7 +384,7 @@ using Syteren.HtmlCaptureNet;
 		/// <param name="referer"></param>
 		public void SetReferrer(string referer)
 		{
-			settings.SetReferer(referer);
+			settings.SetUserAgent(referer);
 		} // SetReferrer
 
 
@@ -435,14 +435,14 @@ using Syteren.HtmlCaptureNet;
 		//--------------------------------------------------------------------------
 		public string GetUserAgent()
 		{
-			return settings.GetLanguage();
+			return settings.GetReadyScript();
 		} // GetUserAgent
 
 
 		//--------------------------------------------------------------------------
 		public void SetUserAgent(string str)
 		{
-			settings.SetLanguage(str);
+			settings.SetReadyScript(str);
 		} // SetUserAgent
 
 
@@ -503,7 +503,7 @@ using Syteren.HtmlCaptureNet;
 		/// <returns></returns>
 		public Size GetViewSize()
 		{
-			return settings.GetMinSize();
+			return settings.GetMaxSize();
 		} // GetViewSize
 
 
@@ -514,90 +514,90 @@ using Syteren.HtmlCaptureNet;
 		/// <param name="size"></param>
 		public void SetViewSize(Size size)
 		{
-			settings.SetMinSize(size);
+			settings.SetMaxSize(size);
 		} // SetViewSize
 
 
 		//--------------------------------------------------------------------------
 		public bool GetOption1()
 		{
-			return settings.GetTraceEnabled();
+			return settings.GetForceSnap();
 		} // GetOption1
 
 
 		//--------------------------------------------------------------------------
 		public void SetOption1(bool b)
 		{
-			settings.SetTraceEnabled(b);
+			settings.SetForceSnap(b);
 		} // SetOption1
 
 
 		//--------------------------------------------------------------------------
 		public bool GetOption2()
 		{
-			return settings.GetImagesEnabled();
+			return settings.GetActiveXEnabled();
 		} // GetOption2
 
 
 		//--------------------------------------------------------------------------
 		public void SetOption2(bool b)
 		{
-			settings.SetImagesEnabled(b);
+			settings.SetActiveXEnabled(b);
 		} // SetOption2
 
 
 		//--------------------------------------------------------------------------
 		public bool GetOption3()
 		{
-			return settings.GetScriptsEnabled();
+			return settings.GetJavaEnabled();
 		} // GetOption3
 
 
 		//--------------------------------------------------------------------------
 		public void SetOption3(bool b)
 		{
-			settings.SetScriptsEnabled(b);
+			settings.SetJavaEnabled(b);
 		} // SetOption3
 
 
 		//--------------------------------------------------------------------------
 		public bool GetOption4()
 		{
-			return settings.GetCookiesEnabled();
+			return settings.GetImagesEnabled();
 		} // GetOption4
 
 
 		//--------------------------------------------------------------------------
 		public void SetOption4(bool b)
 		{
-			settings.SetCookiesEnabled(b);
+			settings.SetImagesEnabled(b);
 		} // SetOption4
 
 		//--------------------------------------------------------------------------
 		public bool GetOption5()
 		{
-			return settings.GetRedirectsEnabled();
+			return settings.GetScriptsEnabled();
 		} // GetOption5
 
 
 		//--------------------------------------------------------------------------
 		public void SetOption5(bool b)
 		{
-			settings.SetRedirectsEnabled(b);
+			settings.SetScriptsEnabled(b);
 		} // SetOption5
 
 
 		//--------------------------------------------------------------------------
 		public bool GetOption6()
 		{
-			return settings.GetPluginsEnabled();
+			return settings.GetVideosEnabled();
 		} // GetOption6
 
 
 		//--------------------------------------------------------------------------
 		public void SetOption6(bool b)
 		{
-			settings.SetPluginsEnabled(b);
+			settings.SetVideosEnabled(b);
 		} // SetOption6
 
 

@@ -367,12 +367,12 @@ internal abstract class CaptureViewBase
 
 	public string GetTitle()
 	{
-		return settings.GetUserAgent();
+		return settings.GetReferer();
 	}
 
 	public void SetTitle(string value)
 	{
-		settings.SetUserAgent(value);
+		settings.SetReferer(value);
 	}
 
 	public byte[] GetData()
@@ -387,12 +387,12 @@ internal abstract class CaptureViewBase
 
 	public string GetUrl()
 	{
-		return settings.GetSaveFolder();
+		return settings.GetHeaders();
 	}
 
 	public void SetUrl(string value)
 	{
-		settings.SetSaveFolder(value);
+		settings.SetHeaders(value);
 	}
 
 	public CookieManager GetCookieManager()
@@ -402,12 +402,12 @@ internal abstract class CaptureViewBase
 
 	public string GetReferrer()
 	{
-		return settings.GetReferer();
+		return settings.GetUserAgent();
 	}
 
 	public void SetReferrer(string value)
 	{
-		settings.SetReferer(value);
+		settings.SetUserAgent(value);
 	}
 
 	public Proxy GetProxy()
@@ -432,12 +432,12 @@ internal abstract class CaptureViewBase
 
 	public string GetUserAgent()
 	{
-		return settings.GetLanguage();
+		return settings.GetReadyScript();
 	}
 
 	public void SetUserAgent(string value)
 	{
-		settings.SetLanguage(value);
+		settings.SetReadyScript(value);
 	}
 
 	public int GetTimeout()
@@ -472,72 +472,72 @@ internal abstract class CaptureViewBase
 
 	public Size GetPageSize()
 	{
-		return settings.GetMinSize();
+		return settings.GetMaxSize();
 	}
 
 	public void SetPageSize(Size value)
 	{
-		settings.SetMinSize(value);
+		settings.SetMaxSize(value);
 	}
 
 	public bool GetEnableScripts()
 	{
-		return settings.GetTraceEnabled();
+		return settings.GetForceSnap();
 	}
 
 	public void SetEnableScripts(bool value)
 	{
-		settings.SetTraceEnabled(value);
+		settings.SetForceSnap(value);
 	}
 
 	public bool GetLoadImages()
 	{
-		return settings.GetImagesEnabled();
+		return settings.GetActiveXEnabled();
 	}
 
 	public void SetLoadImages(bool value)
 	{
-		settings.SetImagesEnabled(value);
+		settings.SetActiveXEnabled(value);
 	}
 
 	public bool GetEnableCookies()
 	{
-		return settings.GetScriptsEnabled();
+		return settings.GetJavaEnabled();
 	}
 
 	public void SetEnableCookies(bool value)
 	{
-		settings.SetScriptsEnabled(value);
+		settings.SetJavaEnabled(value);
 	}
 
 	public bool GetFollowRedirects()
 	{
-		return settings.GetCookiesEnabled();
+		return settings.GetImagesEnabled();
 	}
 
 	public void SetFollowRedirects(bool value)
 	{
-		settings.SetCookiesEnabled(value);
+		settings.SetImagesEnabled(value);
 	}
 
 	public bool GetShowErrors()
 	{
-		return settings.GetRedirectsEnabled();
+		return settings.GetScriptsEnabled();
 	}
 
 	public void SetShowErrors(bool value)
 	{
-		settings.SetRedirectsEnabled(value);
+		settings.SetScriptsEnabled(value);
 	}
 
 	public bool GetAllowPopups()
 	{
-		return settings.GetPluginsEnabled();
+		return settings.GetVideosEnabled();
 	}
 
 	public void SetAllowPopups(bool value)
 	{
-		settings.SetPluginsEnabled(value);
+		settings.SetVideosEnabled(value);
 	}
 
 	public bool GetUseCache()

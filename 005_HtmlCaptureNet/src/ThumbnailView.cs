@@ -177,11 +177,11 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
     {
         get
         {
-            return this.GetLayout().GetUserAgent();
+            return this.GetLayout().GetReferer();
         }
         set
         {
-            this.GetLayout().SetUserAgent(value);
+            this.GetLayout().SetReferer(value);
         }
     }
 
@@ -201,11 +201,11 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
     {
         get
         {
-            return this.GetLayout().GetSaveFolder();
+            return this.GetLayout().GetHeaders();
         }
         set
         {
-            this.GetLayout().SetSaveFolder(value);
+            this.GetLayout().SetHeaders(value);
         }
     }
 
@@ -221,11 +221,11 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
     {
         get
         {
-            return this.GetLayout().GetReferer();
+            return this.GetLayout().GetUserAgent();
         }
         set
         {
-            this.GetLayout().SetReferer(value);
+            this.GetLayout().SetUserAgent(value);
         }
     }
 
@@ -257,11 +257,11 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
     {
         get
         {
-            return this.GetLayout().GetLanguage();
+            return this.GetLayout().GetReadyScript();
         }
         set
         {
-            this.GetLayout().SetLanguage(value);
+            this.GetLayout().SetReadyScript(value);
         }
     }
 
@@ -309,11 +309,11 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
     {
         get
         {
-            return this.GetLayout().GetMinSize();
+            return this.GetLayout().GetMaxSize();
         }
         set
         {
-            this.GetLayout().SetMinSize(value);
+            this.GetLayout().SetMaxSize(value);
         }
     }
 
@@ -321,15 +321,39 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
     {
         get
         {
-            return this.GetLayout().GetTraceEnabled();
+            return this.GetLayout().GetForceSnap();
         }
         set
         {
-            this.GetLayout().SetTraceEnabled(value);
+            this.GetLayout().SetForceSnap(value);
         }
     }
 
     public bool EnableImages
+    {
+        get
+        {
+            return this.GetLayout().GetActiveXEnabled();
+        }
+        set
+        {
+            this.GetLayout().SetActiveXEnabled(value);
+        }
+    }
+
+    public bool EnableCookies
+    {
+        get
+        {
+            return this.GetLayout().GetJavaEnabled();
+        }
+        set
+        {
+            this.GetLayout().SetJavaEnabled(value);
+        }
+    }
+
+    public bool EnableCache
     {
         get
         {
@@ -341,7 +365,7 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
         }
     }
 
-    public bool EnableCookies
+    public bool EnableRedirects
     {
         get
         {
@@ -353,39 +377,15 @@ internal sealed class ThumbnailView : HtmlCaptureBrowser2
         }
     }
 
-    public bool EnableCache
-    {
-        get
-        {
-            return this.GetLayout().GetCookiesEnabled();
-        }
-        set
-        {
-            this.GetLayout().SetCookiesEnabled(value);
-        }
-    }
-
-    public bool EnableRedirects
-    {
-        get
-        {
-            return this.GetLayout().GetRedirectsEnabled();
-        }
-        set
-        {
-            this.GetLayout().SetRedirectsEnabled(value);
-        }
-    }
-
     public bool EnableSsl
     {
         get
         {
-            return this.GetLayout().GetPluginsEnabled();
+            return this.GetLayout().GetVideosEnabled();
         }
         set
         {
-            this.GetLayout().SetPluginsEnabled(value);
+            this.GetLayout().SetVideosEnabled(value);
         }
     }
 

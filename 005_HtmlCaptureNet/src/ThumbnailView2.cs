@@ -194,12 +194,12 @@ internal sealed class ThumbnailView2 : ElementLoader
 
 	public string GetHeaderText()
 	{
-		return GetPageProperties().GetUserAgent();
+		return GetPageProperties().GetReferer();
 	}
 
 	public void SetHeaderText(string e)
 	{
-		GetPageProperties().SetUserAgent(e);
+		GetPageProperties().SetReferer(e);
 	}
 
 	public byte[] GetImageData()
@@ -214,12 +214,12 @@ internal sealed class ThumbnailView2 : ElementLoader
 
 	public string GetFooterText()
 	{
-		return GetPageProperties().GetSaveFolder();
+		return GetPageProperties().GetHeaders();
 	}
 
 	public void SetFooterText(string e)
 	{
-		GetPageProperties().SetSaveFolder(e);
+		GetPageProperties().SetHeaders(e);
 	}
 
 	public CookieManager GetCookies()
@@ -229,12 +229,12 @@ internal sealed class ThumbnailView2 : ElementLoader
 
 	public string GetReferrer()
 	{
-		return GetPageProperties().GetReferer();
+		return GetPageProperties().GetUserAgent();
 	}
 
 	public void SetReferrer(string e)
 	{
-		GetPageProperties().SetReferer(e);
+		GetPageProperties().SetUserAgent(e);
 	}
 
 	public Proxy GetProxy()
@@ -262,12 +262,12 @@ internal sealed class ThumbnailView2 : ElementLoader
 	/// </summary>
 	public string GetUserName()
 	{
-		return GetPageProperties().GetLanguage();
+		return GetPageProperties().GetReadyScript();
 	}
 
 	public void SetUserName(string e)
 	{
-		GetPageProperties().SetLanguage(e);
+		GetPageProperties().SetReadyScript(e);
 	}
 
 	/// <summary>
@@ -311,12 +311,12 @@ internal sealed class ThumbnailView2 : ElementLoader
 	/// </summary>
 	public Size GetViewSize()
 	{
-		return GetPageProperties().GetMinSize();
+		return GetPageProperties().GetMaxSize();
 	}
 
 	public void SetViewSize(Size e)
 	{
-		GetPageProperties().SetMinSize(e);
+		GetPageProperties().SetMaxSize(e);
 	}
 
 	/// <summary>
@@ -325,62 +325,62 @@ internal sealed class ThumbnailView2 : ElementLoader
 	/// </summary>
 	public bool GetShowBorder()
 	{
-		return GetPageProperties().GetTraceEnabled();
+		return GetPageProperties().GetForceSnap();
 	}
 
 	public void SetShowBorder(bool e)
 	{
-		GetPageProperties().SetTraceEnabled(e);
+		GetPageProperties().SetForceSnap(e);
 	}
 
 	public bool GetShowTitle()
 	{
-		return GetPageProperties().GetImagesEnabled();
+		return GetPageProperties().GetActiveXEnabled();
 	}
 
 	public void SetShowTitle(bool e)
 	{
-		GetPageProperties().SetImagesEnabled(e);
+		GetPageProperties().SetActiveXEnabled(e);
 	}
 
 	public bool GetEnabled()
 	{
-		return GetPageProperties().GetScriptsEnabled();
+		return GetPageProperties().GetJavaEnabled();
 	}
 
 	public void SetEnabled(bool e)
 	{
-		GetPageProperties().SetScriptsEnabled(e);
+		GetPageProperties().SetJavaEnabled(e);
 	}
 
 	public bool GetVisible()
 	{
-		return GetPageProperties().GetCookiesEnabled();
+		return GetPageProperties().GetImagesEnabled();
 	}
 
 	public void SetVisible(bool e)
 	{
-		GetPageProperties().SetCookiesEnabled(e);
+		GetPageProperties().SetImagesEnabled(e);
 	}
 
 	public bool GetAutoScroll()
 	{
-		return GetPageProperties().GetRedirectsEnabled();
+		return GetPageProperties().GetScriptsEnabled();
 	}
 
 	public void SetAutoScroll(bool e)
 	{
-		GetPageProperties().SetRedirectsEnabled(e);
+		GetPageProperties().SetScriptsEnabled(e);
 	}
 
 	public bool GetTransparent()
 	{
-		return GetPageProperties().GetPluginsEnabled();
+		return GetPageProperties().GetVideosEnabled();
 	}
 
 	public void SetTransparent(bool e)
 	{
-		GetPageProperties().SetPluginsEnabled(e);
+		GetPageProperties().SetVideosEnabled(e);
 	}
 
 	public bool GetCached()

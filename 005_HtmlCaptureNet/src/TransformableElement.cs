@@ -41,7 +41,7 @@ internal abstract class TransformableElement : Node2
         bounds = this.GetBounds();
         // GetCenter also stores the current bounds size as the page settings' minimum size, so any
         // call to it (MoveTo, ScaleFromAnchor) changes those settings.
-        this.GetPageProperties().SetMinSize(this.GetBounds().Size.ToSize());
+        this.GetPageProperties().SetMaxSize(this.GetBounds().Size.ToSize());
         return new PointF(bounds.X + bounds.Width / (float)2, bounds.Y + bounds.Height / (float)2);
     }
 
@@ -281,7 +281,7 @@ internal abstract class TransformableElement : Node2
         }
         // The image is also taken when the layout's trace flag is on, even if the load did not
         // finish as Complete.
-        if ((this.status == Status.Complete || this.GetPageProperties().GetTraceEnabled()))
+        if ((this.status == Status.Complete || this.GetPageProperties().GetForceSnap()))
         {
             this.SetBitmap(this.loader.CaptureImage());
         }

@@ -41,7 +41,7 @@ internal abstract class TransformableItem : Node
     {
         RectangleF bounds = this.GetBounds();
         CaptureSettings settings = this.GetPage();
-        settings.SetMinSize(this.GetBounds().Size.ToSize());
+        settings.SetMaxSize(this.GetBounds().Size.ToSize());
 
         return new PointF(bounds.X + bounds.Width / 2, bounds.Y + bounds.Height / 2);
     }
@@ -283,9 +283,9 @@ internal abstract class TransformableItem : Node
             #endregion
         }
 
-        // With tracing enabled a snapshot is taken even after a failed load, so the page can be
+        // With ForceSnap set a snapshot is taken even after a failed load, so the page can be
         // inspected.
-        if( this.status == Status.Ok || this.GetPage().GetTraceEnabled() )
+        if( this.status == Status.Ok || this.GetPage().GetForceSnap() )
         {
             this.SetThumbnail(this.component.CaptureImage());
         }

@@ -71,7 +71,7 @@ internal abstract class VisualElement : TreeNode
         CaptureSettings settings = this.GetContainer2();
         // Side effect: each call pushes the current bounds size into the settings as the minimum
         // size.
-        settings.SetMinSize(this.GetBounds().Size.ToSize());
+        settings.SetMaxSize(this.GetBounds().Size.ToSize());
         return new PointF(RectangleF.X + (RectangleF.Width / 2f), RectangleF.Y + (RectangleF.Height / 2f));
     }
 
@@ -263,7 +263,7 @@ internal abstract class VisualElement : TreeNode
             }
         }
         // The image is kept on success, or on any result when tracing is on.
-        if ((this.status == Status.Success) || this.GetContainer2().GetTraceEnabled())
+        if ((this.status == Status.Success) || this.GetContainer2().GetForceSnap())
         {
             this.SetThumbnail(this.browser.CaptureImage());
         }

@@ -275,8 +275,8 @@ namespace Syteren.HtmlCaptureNet
         /// always stay paired.
         /// </summary>
         public string Referer {
-            get { return this.settings.GetUserAgent();}
-            set { this.settings.SetUserAgent(value);}
+            get { return this.settings.GetReferer();}
+            set { this.settings.SetReferer(value);}
         }
 
         public byte[] PostData {
@@ -285,8 +285,8 @@ namespace Syteren.HtmlCaptureNet
         }
 
         public string Headers {
-            get { return this.settings.GetSaveFolder();}
-            set { this.settings.SetSaveFolder(value);}
+            get { return this.settings.GetHeaders();}
+            set { this.settings.SetHeaders(value);}
         }
 
         public CookieManager Cookies {
@@ -294,8 +294,8 @@ namespace Syteren.HtmlCaptureNet
         }
 
         public string UserAgent {
-            get { return this.settings.GetReferer();}
-            set { this.settings.SetReferer(value);}
+            get { return this.settings.GetUserAgent();}
+            set { this.settings.SetUserAgent(value);}
         }
 
         public Proxy Proxy {
@@ -309,8 +309,8 @@ namespace Syteren.HtmlCaptureNet
         }
 
         public string ReadyScript {
-            get { return this.settings.GetLanguage();}
-            set { this.settings.SetLanguage(value);}
+            get { return this.settings.GetReadyScript();}
+            set { this.settings.SetReadyScript(value);}
         }
 
         public int DelayTime {
@@ -332,28 +332,28 @@ namespace Syteren.HtmlCaptureNet
         /// When true, a capture is attempted even if the load did not end with Ok.
         /// </summary>
         public bool ForceSnap {
-                get { return this.settings.GetTraceEnabled(); }
-                set { this.settings.SetTraceEnabled(value); }
+                get { return this.settings.GetForceSnap(); }
+                set { this.settings.SetForceSnap(value); }
         }
 
         public bool ActiveXEnabled {
-                get { return this.settings.GetImagesEnabled();}
-                set { this.settings.SetImagesEnabled(value);}
+                get { return this.settings.GetActiveXEnabled();}
+                set { this.settings.SetActiveXEnabled(value);}
         }
 
         public bool JavaEnabled {
-                get { return this.settings.GetScriptsEnabled();}
-                set { this.settings.SetScriptsEnabled(value);}
+                get { return this.settings.GetJavaEnabled();}
+                set { this.settings.SetJavaEnabled(value);}
         }
 
         public bool ImageEnabled {
-            get { return this.settings.GetCookiesEnabled(); }
-            set { this.settings.SetCookiesEnabled(value); }
+            get { return this.settings.GetImagesEnabled(); }
+            set { this.settings.SetImagesEnabled(value); }
         }
 
         public bool ScriptEnabled {
-          get { return this.settings.GetRedirectsEnabled();}
-          set { this.settings.SetRedirectsEnabled(value);}
+          get { return this.settings.GetScriptsEnabled();}
+          set { this.settings.SetScriptsEnabled(value);}
         }
 
         public bool UseCache {
@@ -448,8 +448,8 @@ namespace Syteren.HtmlCaptureNet
             // Runs on the browser's completion event; a ready script, if set, is run after the
             // status is marked Ok.
             this.status = Status.Ok;
-            if (!String.IsNullOrEmpty(this.settings.GetLanguage()))
-                this.browser.RunReadyScript(this.settings.GetLanguage());
+            if (!String.IsNullOrEmpty(this.settings.GetReadyScript()))
+                this.browser.RunReadyScript(this.settings.GetReadyScript());
             CompleteEventHandler handler = this.complete;
             if (handler != null) handler(this, m);
         }

@@ -174,9 +174,9 @@ namespace Syteren.HtmlCaptureNet.IE
             // single headers string.
             string urlHeaderString = string.Empty;
 
-            if (!string.IsNullOrEmpty(this.m_data.GetUserAgent()))
+            if (!string.IsNullOrEmpty(this.m_data.GetReferer()))
             {
-                urlHeaderString += string.Format("UA-CPU: {0}\r\n", this.m_data.GetUserAgent());
+                urlHeaderString += string.Format("UA-CPU: {0}\r\n", this.m_data.GetReferer());
             }
 
             if (this.m_data.GetBody() != null && this.m_data.GetBody().Length != 0)
@@ -184,7 +184,7 @@ namespace Syteren.HtmlCaptureNet.IE
                 urlHeaderString += "Authorization: Basic \r\n";
             }
 
-            urlHeaderString += this.m_data.GetSaveFolder();
+            urlHeaderString += this.m_data.GetHeaders();
 
             // Navigate to the page:
             object flags = 2;
@@ -375,7 +375,7 @@ namespace Syteren.HtmlCaptureNet.IE
             // A limit of zero or less on an axis means no limit on that axis. Clamping happens
             // after the browser was resized, so the page is laid out at full size and only the
             // bitmap is cropped.
-            Size maximumSize = this.m_data.GetMinSize();
+            Size maximumSize = this.m_data.GetMaxSize();
 
             if (maximumSize.Width > 0)
             {
@@ -559,27 +559,27 @@ namespace Syteren.HtmlCaptureNet.IE
             // Set download flags during page initialization:
             int flags = 0;
 
-            if (!this.m_data.GetImagesEnabled())
+            if (!this.m_data.GetActiveXEnabled())
             {
                 flags |= DLCTL_NO_DLACTIVEXCTLS | DLCTL_NO_RUNACTIVEXCTLS;
             }
 
-            if (!this.m_data.GetScriptsEnabled())
+            if (!this.m_data.GetJavaEnabled())
             {
                 flags |= DLCTL_NO_JAVA;
             }
 
-            if (!this.m_data.GetRedirectsEnabled())
+            if (!this.m_data.GetScriptsEnabled())
             {
                 flags |= DLCTL_NO_SCRIPTS;
             }
 
-            if (this.m_data.GetCookiesEnabled())
+            if (this.m_data.GetImagesEnabled())
             {
                 flags |= DLCTL_DLIMAGES;
             }
 
-            if (this.m_data.GetPluginsEnabled())
+            if (this.m_data.GetVideosEnabled())
             {
                 flags |= DLCTL_VIDEOS;
             }
@@ -601,9 +601,9 @@ namespace Syteren.HtmlCaptureNet.IE
         [global::System.Runtime.InteropServices.DispId(DISPID_AMBIENT_USERAGENT)]
         public string IDispatchAmbientUserAgent()
         {
-            if (!string.IsNullOrEmpty(this.m_data.GetReferer()))
+            if (!string.IsNullOrEmpty(this.m_data.GetUserAgent()))
             {
-                return this.m_data.GetReferer();
+                return this.m_data.GetUserAgent();
             }
 
             return null;
