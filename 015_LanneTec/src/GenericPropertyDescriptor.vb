@@ -334,7 +334,7 @@ Public Class GlobalizedObjectAttribute
     Public Sub New()
     End Sub
 
-    Public Sub ap(ByVal name As String)
+    Public Sub SetTable(ByVal name As String)
         Me.resourceTable = name
     End Sub
 
