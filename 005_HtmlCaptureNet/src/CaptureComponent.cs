@@ -805,8 +805,8 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 	#endregion
 
 	/// <summary>
-	/// Each listed interface that this object implements is handed out from this object; any other request returns
-	/// E_NOINTERFACE with a zero pointer.
+	/// Each listed interface that this object implements is handed out from this object; any other
+	/// request returns E_NOINTERFACE with a zero pointer.
 	/// </summary>
 	int IServiceProvider.QueryService(ref Guid service, ref Guid riid, out IntPtr result)
 	{
