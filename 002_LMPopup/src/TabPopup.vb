@@ -263,6 +263,13 @@ Public Class TabPopup
         End Try
     End Sub
 
+    Private Sub TextMaxWidth_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextMaxWidth.KeyUp
+        If e.KeyCode = Keys.Enter Then TextMaxWidth_LostFocus(Nothing, Nothing)
+        If e.KeyCode = Keys.Escape Then
+            Me.TextMaxWidth.Text = Me.m_Popup.m_popopMaxSize.Width
+            Me.TextMaxWidth.SelectionStart = Me.TextMaxWidth.Text.Length
+        End If
+    End Sub
     ''' <summary>
     ''' Same compare-then-push rule as the other size boxes.
     ''' </summary>
