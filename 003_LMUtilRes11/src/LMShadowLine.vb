@@ -4,6 +4,7 @@ Public Class LMShadowLine
     Protected Overrides Sub OnResize(e As EventArgs)
         ' Any resize snaps the height back to two pixels, one row per tone.
         Height = 2
+        MyBase.OnResize(e)
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -15,6 +16,7 @@ Public Class LMShadowLine
 
         ' The rightmost column is drawn white over both rows.
         e.Graphics.DrawLine(pen, Width - 1, 0, Width - 1, 1)
+        pen.Dispose()
     End Sub
 
 End Class
