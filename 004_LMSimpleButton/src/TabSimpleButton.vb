@@ -482,7 +482,7 @@ Public Class TabSimpleButton
         IconSelectionComboBox.Items.Add(New IconSelection("fa-gittip", "184"))
         IconSelectionComboBox.Items.Add(New IconSelection("fa-sun-o", "185"))
         IconSelectionComboBox.Items.Add(New IconSelection("fa-moon-o", "186"))
-        IconSelectionComboBox.Items.Add(New IconSelection("fa-archivefor", "187"))
+        IconSelectionComboBox.Items.Add(New IconSelection("fa-archive", "187"))
         IconSelectionComboBox.Items.Add(New IconSelection("fa-bug", "188"))
         IconSelectionComboBox.Items.Add(New IconSelection("fa-vk", "189"))
         IconSelectionComboBox.Items.Add(New IconSelection("fa-weibo", "18a"))
@@ -725,6 +725,7 @@ Public Class TabSimpleButton
         afont = m_obj.m_textFont
         Dim fCfont As New FormChooseFont(m_kernel)
         fCfont.ChooseFontStr(afont.fontcolorStr)
+        fCfont.Dispose()
 
         m_obj.m_textFont = afont
         m_kernel.ReflectPropertyChange(m_objwrp.objectname)
@@ -748,6 +749,7 @@ Public Class TabSimpleButton
         If e.Index <> -1 Then
             e.Graphics.DrawString(IconSelectionComboBox.Items(e.Index).ToString(), fnt, Brushes.Black, e.Bounds.X, e.Bounds.Y + 2)
         End If
+        fnt.Dispose()
 
     End Sub
 
