@@ -77,6 +77,7 @@ Public Class CItemsEditor
 
         ' The duplicate is disposed on both paths. Value is returned unchanged because edits go
         ' straight into the menu object.
+        frm.Dispose()
         dupMenu.Dispose()
 
         Return value
