@@ -36,6 +36,7 @@ Public Class TabMenu
             m_menu.RecalcWH()
             kernel.ReflectSizeChange(m_menu.ObjectName)
         End If
+        frm.Dispose()
 
     End Sub
 
