@@ -12,7 +12,7 @@ Public Class ColorHelper
         Me.kernel = kernel
     End Sub
     ''' <summary>
-    ''' Returns two "color" declarations, rgba first and then rgb, with the same channels. In CSS
+    ''' Returns two "color" declarations, rgb first and then rgba, with the same channels. In CSS
     ''' the later declaration that a browser accepts is the one applied.
     ''' </summary>
     Public Function GetColorString(color1src As String, multiplyFactor As Single) As String
@@ -36,7 +36,7 @@ Public Class ColorHelper
         Dim color1 = $"rgba({lColor1Red}, {lColor1Green}, {lColor1Blue}, {lColor1A.ToString("N3", Globalization.CultureInfo.InvariantCulture)})"
         Dim color2 = $"rgb({lColor1Red}, {lColor1Green}, {lColor1Blue})"
 
-        Return $"color: {color1};" & "color:" & $"{color2};"
+        Return $"color: {color2};" & "color:" & $"{color1};"
     End Function
     ''' <summary>
     ''' Same scaling as GetColorString, but the result is a bare value with no "color:" prefix.
