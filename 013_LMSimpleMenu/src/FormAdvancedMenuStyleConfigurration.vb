@@ -35,6 +35,7 @@ Public Class FormAdvancedMenuStyleConfigurration
         presetStylesForm = New FormSelectPresetStyles(m_simplemenu, m_simplemenu.GetKernel())
         ' The style control is reloaded from m_simplemenu however the preset dialog was closed.
         presetStylesForm.ShowDialog()
+        presetStylesForm.Dispose()
         m_init = True
         InitForm()
         m_init = False
