@@ -46,7 +46,7 @@ Public Class MenuCSSBuilder
             height = menuConfiguration.Height - marginTop - marginBottom
         End If
 
-        Dim fontSize As Integer = menuConfiguration.PrimaryTextFont.CreateFont().Size
+        Dim fontSize As Integer = GetFontSize(menuConfiguration.PrimaryTextFont.CreateFont())
         Dim liBuffer As Integer = 0
 
         Dim minHeight As Integer = 20
@@ -230,35 +230,35 @@ Public Class MenuCSSBuilder
         ' quotes. Secondary names get double quotes, which the final Replace escapes.
         Dim Primary_FFamily As String = "font-family: '" & menuConfiguration.PrimaryTextFont.lfFaceName.Replace("~", " ") & "';"
 
-        Dim Primary_FSize As String = "font-size: " & menuConfiguration.PrimaryTextFont.CreateFont().Size & "px !important;"
+        Dim Primary_FSize As String = "font-size: " & GetFontSize(menuConfiguration.PrimaryTextFont.CreateFont()) & "px !important;"
         Dim Primary_FStyle As String = If(menuConfiguration.PrimaryTextFont.lfItalic = 1, "font-style: italic;", "font-style: normal;")
         Dim Primary_FDeco As String = If(menuConfiguration.PrimaryTextFont.lfUnderline = 1, "text-decoration: underline;", "text-decoration: none;")
 
         ' Line height is three times the font size, so size 12 gives 36px. !important lets it win
         ' over other line-height rules on the span.
-        Dim Primary_FHeigth As String = "line-height: " & (menuConfiguration.PrimaryTextFont.CreateFont().Size * 3) & "px !important;"
-        Dim Primary_FHeigth0 As String = (menuConfiguration.PrimaryTextFont.CreateFont().Size * 3) & "px"
+        Dim Primary_FHeigth As String = "line-height: " & (GetFontSize(menuConfiguration.PrimaryTextFont.CreateFont()) * 3) & "px !important;"
+        Dim Primary_FHeigth0 As String = (GetFontSize(menuConfiguration.PrimaryTextFont.CreateFont()) * 3) & "px"
 
 
         'Content section du lien primaire lorsque le lien est en hover
         Dim Primary_FHoverContent As String = "color: rgb(" & menuConfiguration.PrimaryHoverTextFont.col.R.ToString & ", " & menuConfiguration.PrimaryHoverTextFont.col.G.ToString & ", " & menuConfiguration.PrimaryHoverTextFont.col.B.ToString & ")" &
-                                            ";font-weight: " & menuConfiguration.PrimaryHoverTextFont.lfWeight & ";font-family: '" & menuConfiguration.PrimaryHoverTextFont.lfFaceName.Replace("~", " ") & "';font-size: " & menuConfiguration.PrimaryHoverTextFont.CreateFont().Size & "px !important;" &
+                                            ";font-weight: " & menuConfiguration.PrimaryHoverTextFont.lfWeight & ";font-family: '" & menuConfiguration.PrimaryHoverTextFont.lfFaceName.Replace("~", " ") & "';font-size: " & GetFontSize(menuConfiguration.PrimaryHoverTextFont.CreateFont()) & "px !important;" &
                                              If(menuConfiguration.PrimaryHoverTextFont.lfItalic = 1, "font-style: italic;", "font-style: normal;") & If(menuConfiguration.PrimaryHoverTextFont.lfUnderline = 1, "text-decoration: underline;", "text-decoration: none;")
 
         'Section du lien secondaire
         Dim Secondary_FWeight As String = "font-weight: " & menuConfiguration.SecondaryTextFont.lfWeight & ";"
         Dim Secondary_FFamily As String = "font-family: " & Chr(34) & menuConfiguration.SecondaryTextFont.lfFaceName.Replace("~", " ") & Chr(34) & ";"
-        Dim Secondary_FSize As String = "font-size: " & menuConfiguration.SecondaryTextFont.CreateFont().Size & "px !important;"
+        Dim Secondary_FSize As String = "font-size: " & GetFontSize(menuConfiguration.SecondaryTextFont.CreateFont()) & "px !important;"
         Dim Secondary_FStyle As String = If(menuConfiguration.SecondaryTextFont.lfItalic = 1, "font-style: italic;", "font-style: normal;")
         Dim Secondary_FDeco As String = If(menuConfiguration.SecondaryTextFont.lfUnderline = 1, "text-decoration: underline;", "text-decoration: none;")
 
-        Dim Secondary_FHeigth As String = "line-height: " & (menuConfiguration.SecondaryTextFont.CreateFont().Size * 3) & "px !important;"
-        Dim Secondary_FHeigth0 As String = (menuConfiguration.SecondaryTextFont.CreateFont().Size * 3) & "px"
+        Dim Secondary_FHeigth As String = "line-height: " & (GetFontSize(menuConfiguration.SecondaryTextFont.CreateFont()) * 3) & "px !important;"
+        Dim Secondary_FHeigth0 As String = (GetFontSize(menuConfiguration.SecondaryTextFont.CreateFont()) * 3) & "px"
 
 
         'Content section du lien secondaire lorsque le lien est en hover
         Dim Secondary_FHoverContent As String = "color: rgb(" & menuConfiguration.SecondaryHoverTextFont.col.R.ToString & ", " & menuConfiguration.SecondaryHoverTextFont.col.G.ToString & ", " & menuConfiguration.SecondaryHoverTextFont.col.B.ToString & ")" &
-                                             ";font-weight: " & menuConfiguration.SecondaryHoverTextFont.lfWeight & ";font-family: '" & menuConfiguration.SecondaryHoverTextFont.lfFaceName.Replace("~", " ") & "';font-size: " & menuConfiguration.SecondaryHoverTextFont.CreateFont().Size & "px !important;" &
+                                             ";font-weight: " & menuConfiguration.SecondaryHoverTextFont.lfWeight & ";font-family: '" & menuConfiguration.SecondaryHoverTextFont.lfFaceName.Replace("~", " ") & "';font-size: " & GetFontSize(menuConfiguration.SecondaryHoverTextFont.CreateFont()) & "px !important;" &
                                               If(menuConfiguration.SecondaryHoverTextFont.lfItalic = 1, "font-style: italic;", "font-style: normal;") & If(menuConfiguration.SecondaryHoverTextFont.lfUnderline = 1, "text-decoration: underline;", "text-decoration: none;")
 
         'Gestion de la largeur du menu
@@ -285,7 +285,7 @@ Public Class MenuCSSBuilder
         Dim widthCenter As Integer = width / 2
         Dim widthCenter2 As Integer = widthCenter - 4
 
-        Dim fontSize As Integer = menuConfiguration.PrimaryTextFont.CreateFont().Size
+        Dim fontSize As Integer = GetFontSize(menuConfiguration.PrimaryTextFont.CreateFont())
 
         'gestion du menu primaire
         Dim POY As String = "top:0px; position:absolute;" 'Декларирование по умолчанию
@@ -299,7 +299,7 @@ Public Class MenuCSSBuilder
             ' span rule is empty.
             POY = "margin-top:-" & Math.Floor(fontSize / 2).ToString & "px;"
 
-            POYHover = "margin-top:-" & Math.Floor(menuConfiguration.PrimaryHoverTextFont.CreateFont().Size / 2).ToString & "px;"
+            POYHover = "margin-top:-" & Math.Floor(GetFontSize(menuConfiguration.PrimaryHoverTextFont.CreateFont()) / 2).ToString & "px;"
         ElseIf PYPOS.Contains("bottom") Then
             POY = "bottom:0px; position:absolute;"
         End If
@@ -386,6 +386,7 @@ Public Class MenuCSSBuilder
         Select Case menuConfiguration.Type
             Case "vertical"
                 CSSScript += ".@ObjectName@ li.level0{margin-top:" & menuConfiguration.PrimarySpacing & "px; margin-bottom:" & menuConfiguration.PrimarySpacing & "px;}.@ObjectName@ li:not(.level0){margin-top:" & menuConfiguration.SecondarySpacing & "px; margin-bottom:" & menuConfiguration.SecondarySpacing & "px;}"
+                CSSScript += ".@ObjectName@ li.level0:first-child{margin-top:0;}.@ObjectName@ li.level0:last-child{margin-bottom:0;}"
                 CSSScript += GetBorderWidthCSSString(menuConfiguration)
                 CSSScript += GetBorderRadiusStyleCSSString(menuConfiguration)
 
@@ -664,6 +665,12 @@ Public Class MenuCSSBuilder
 
         Return css
 
+    End Function
+
+    Private Shared Function GetFontSize(font As System.Drawing.Font) As Single
+        Using font
+            Return font.Size
+        End Using
     End Function
 
 End Class
