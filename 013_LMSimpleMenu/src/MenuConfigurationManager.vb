@@ -195,8 +195,11 @@ Public Class MenuConfigurationManager
         ' order.
         Dim fio As IO.FileStream = File.Create(branchePath)
 
-        RecursiveSaveBranches(config.Elements, fio)
-        fio.Close()
+        Try
+            RecursiveSaveBranches(config.Elements, fio)
+        Finally
+            fio.Close()
+        End Try
 
         'Setting the cached version to be the same as the disk version
         cache(name) = JsonConvert.DeserializeObject(Of MenuConfiguration)(json)
@@ -254,8 +257,11 @@ Public Class MenuConfigurationManager
         End If
 
         Dim fio As IO.FileStream = File.OpenRead(branchePath)
-        RecursiveLoadBranches(element, config.Elements, fio, alreadyExists)
-        fio.Close()
+        Try
+            RecursiveLoadBranches(element, config.Elements, fio, alreadyExists)
+        Finally
+            fio.Close()
+        End Try
 
         If alreadyExists Then SaveConfigurationToFile(element.MenuInstance.Name, config)
         Return config
