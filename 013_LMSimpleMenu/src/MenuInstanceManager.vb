@@ -159,9 +159,8 @@ Public Class MenuInstanceManager
         menuConfigurationManager.UpdateConfiguration(name, element.MenuConfiguration)
         If updateAllInstances Then
 
-            ' Where is deferred, so Count and ElementAt inside the worker re-run it against
-            ' cacheInstances at that time.
-            Dim objectsOtherGroup = cacheInstances(name).Where(Function(e) e.ObjectName <> element.ObjectName)
+            ' The list is taken here, so the worker does not read cacheInstances.
+            Dim objectsOtherGroup = cacheInstances(name).Where(Function(e) e.ObjectName <> element.ObjectName).ToList()
             For Each o In objectsOtherGroup
                 o.MenuConfiguration = element.MenuConfiguration
                 If element.MenuConfiguration.KeepSameSizeInAllInstances Then
