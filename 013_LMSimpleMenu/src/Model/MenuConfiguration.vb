@@ -101,7 +101,7 @@ Namespace Model
 
 				' Values from a JSON dictionary arrive as Long, JObject and the like, so a JSON
 				' round trip turns them into the field's own type before setting it.
-				If value.[GetType]() IsNot mbr.FieldType Then
+				If value IsNot Nothing AndAlso value.[GetType]() IsNot mbr.FieldType Then
 					Dim serialiszedForAssem As String = JsonConvert.SerializeObject(value)
 					Dim objForAssem = JsonConvert.DeserializeObject(serialiszedForAssem, mbr.FieldType)
 					value = objForAssem
@@ -136,7 +136,7 @@ Namespace Model
 				Dim cur As Object = Me(vl.Key)
 				Dim other = vl.Value
 				Dim mbr As FieldInfo = Me.[GetType]().GetField(vl.Key)
-				If other.[GetType]() IsNot mbr.FieldType Then
+				If other IsNot Nothing AndAlso other.[GetType]() IsNot mbr.FieldType Then
 					Dim serialiszedForAssem As String = JsonConvert.SerializeObject(other)
 					Dim objForAssem = JsonConvert.DeserializeObject(serialiszedForAssem, mbr.FieldType)
 					other = objForAssem
