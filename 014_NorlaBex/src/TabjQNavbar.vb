@@ -217,9 +217,9 @@ Public Class TabjQNavbar
 		If UCase(Mid(b.LinkTo, 1, 11)) = "JAVASCRIPT:" Then tb.Text = b.LinkTo
 
 		If LanneTec.VBHelpers.IsExternalLink(b.LinkTo) Then tb.Text = b.LinkTo
-		If UCase(Mid(b.LinkTo, Len(b.LinkTo) - 3, 3)) = "PAG" Then tb.Text = b.LinkTo
-		If UCase(Mid(b.LinkTo, Len(b.LinkTo) - 3, 3)) = "EXE" Then tb.Text = b.LinkTo
-		If UCase(Mid(b.LinkTo, Len(b.LinkTo) - 3, 3)) = "COM" Then tb.Text = b.LinkTo
+		If UCase(Microsoft.VisualBasic.Strings.Right(b.LinkTo, 3)) = "PAG" Then tb.Text = b.LinkTo
+		If UCase(Microsoft.VisualBasic.Strings.Right(b.LinkTo, 3)) = "EXE" Then tb.Text = b.LinkTo
+		If UCase(Microsoft.VisualBasic.Strings.Right(b.LinkTo, 3)) = "COM" Then tb.Text = b.LinkTo
 
 		' Gadget links show the name found for GadgetID in the kernel's gadget list.
 		If UCase(Mid(b.LinkTo, 1, 6)) = "GADGET" And b.GadgetID > 0 Then
@@ -303,6 +303,7 @@ Public Class TabjQNavbar
 
 		Dim f As New LanneTec.FormChooseFont(m_kernel)
 		f.ChooseFontStr(fnt.fontcolorStr)
+		f.Dispose()
 		m_jQNavbar.m_textFontNormal = fnt
 
 		m_kernel.ReflectPropertyChange(m_objwrp.objectname)
@@ -310,13 +311,17 @@ Public Class TabjQNavbar
 	End Sub
 
 	Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+		m_kernel.PushUndoModifyObject(m_objwrp, False)
+
 		Dim fnt As New LMUtilRes11.CLogFont("", 0, 0)
 		fnt = m_jQNavbar.m_textFontActive
 
 		Dim f As New LanneTec.FormChooseFont(m_kernel)
 		f.ChooseFontStr(fnt.fontcolorStr)
+		f.Dispose()
 		m_jQNavbar.m_textFontActive = fnt
 
+		m_kernel.ReflectPropertyChange(m_objwrp.objectname)
 		m_jQNavbar.ReGenerate()
 	End Sub
 
