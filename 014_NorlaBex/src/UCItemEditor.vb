@@ -310,6 +310,9 @@ Public Class UCItemEditor
             Dim it As MIstruct = CutItem(root, e.Data.GetData(DataFormats.Text))
             If (it Is Nothing) Then
                 MsgBox("TODO: Item is nothing???")
+                dragOver = False
+                m_panel.Invalidate()
+                Exit Sub
             ElseIf (it.m_itemID <> e.Data.GetData(DataFormats.Text)) Then
                 MsgBox("TODO: Item does not match??? expected: " & m_itemID & " but got: " & e.Data.GetData(DataFormats.Text))
             End If
@@ -540,9 +543,9 @@ Public Class UCItemEditor
             If dw < 0 Then dw = 0
             If dh < 0 Then dh = 0
             If dw > 0 Then
-                m_editor.m_container.AutoScrollPosition = New Point(m_editor.Width, uipt.Y)
+                m_editor.m_container.AutoScrollPosition = New Point(m_editor.Width, -uipt.Y)
             ElseIf dh > 0 Then
-                m_editor.m_container.AutoScrollPosition = New Point(uipt.X, m_editor.Height)
+                m_editor.m_container.AutoScrollPosition = New Point(-uipt.X, m_editor.Height)
             End If
         End Sub
 
@@ -556,6 +559,7 @@ Public Class UCItemEditor
                 System.Drawing.Color.FromArgb(255, 255, 255), _
                 System.Drawing.Color.FromArgb(220, 220, 220))
             g.FillRectangle(b, 0, 0, m_panel.Width, m_panel.Height)
+            b.Dispose()
 
             Dim bActiveBack As System.Drawing.Brush = System.Drawing.SystemBrushes.Highlight
             Dim bFront As System.Drawing.Brush = System.Drawing.Brushes.Black
@@ -579,7 +583,9 @@ Public Class UCItemEditor
                 Dim bidonFront As Brush = System.Drawing.Brushes.Black
                 If m_editor.mis_over Is Me Then bidonFront = System.Drawing.Brushes.White
                 System.Windows.Forms.ControlPaint.DrawFocusRectangle(g, New Rectangle(3, 3, m_panel.Width - 6, m_panel.Height - 6))
-                g.DrawString(m_editor.ResMan.GetString("RES_ADDITEM"), New System.Drawing.Font(m_panel.Font, System.Drawing.FontStyle.Regular), bidonFront, 10, 8)
+                Using f As New System.Drawing.Font(m_panel.Font, System.Drawing.FontStyle.Regular)
+                    g.DrawString(m_editor.ResMan.GetString("RES_ADDITEM"), f, bidonFront, 10, 8)
+                End Using
             Else
                 Dim caption As String
                 ' An empty caption falls back to the row ID.
@@ -588,7 +594,9 @@ Public Class UCItemEditor
                 Else
                     caption = m_jQNavItem.m_caption
                 End If
-                g.DrawString(caption, New System.Drawing.Font(m_panel.Font, System.Drawing.FontStyle.Regular), bFront, 3, 8)
+                Using f As New System.Drawing.Font(m_panel.Font, System.Drawing.FontStyle.Regular)
+                    g.DrawString(caption, f, bFront, 3, 8)
+                End Using
             End If
 
             ' The bar at the top marks where the dragged row will land, just above this row.
@@ -612,10 +620,14 @@ Public Class UCItemEditor
                     g.FillRectangle(System.Drawing.SystemBrushes.Control, rDeleteButton)
                     If InsideDeleteButton() And mouseDown Then
                         System.Windows.Forms.ControlPaint.DrawBorder(g, rDeleteButton, System.Drawing.SystemColors.ControlLightLight, System.Windows.Forms.ButtonBorderStyle.Inset)
-                        g.DrawString("X", New System.Drawing.Font("MS Sans Serif", 8, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point), System.Drawing.Brushes.Red, m_panel.Width - 16, 10)
+                        Using f As New System.Drawing.Font("MS Sans Serif", 8, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point)
+                            g.DrawString("X", f, System.Drawing.Brushes.Red, m_panel.Width - 16, 10)
+                        End Using
                     Else
                         System.Windows.Forms.ControlPaint.DrawBorder(g, rDeleteButton, System.Drawing.SystemColors.ControlLightLight, System.Windows.Forms.ButtonBorderStyle.Outset)
-                        g.DrawString("X", New System.Drawing.Font("MS Sans Serif", 8, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point), System.Drawing.Brushes.Red, m_panel.Width - 17, 9)
+                        Using f As New System.Drawing.Font("MS Sans Serif", 8, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point)
+                            g.DrawString("X", f, System.Drawing.Brushes.Red, m_panel.Width - 17, 9)
+                        End Using
                     End If
                 End If
             End If
