@@ -716,9 +716,11 @@ Public Class CLinkEditor
 
         If browform.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-            ' Reuses the source link's rule, so gadget, mailto or empty links never keep the
-            ' new-window flag after the dialog closes.
-            If (l_link.IsCanOpenInNewWindow(l_branch.LinkTo) = False) Then
+            ' Applies the link rule to the edited copy, so gadget, mailto or empty links never keep
+            ' the new-window flag after the dialog closes.
+            Dim l_editedlink As CLink = New CLink
+            l_editedlink.branch = l_branch
+            If (l_editedlink.IsCanOpenInNewWindow(l_branch.LinkTo) = False) Then
                 l_branch.BrowserOpenInNewWindow = False
             End If
 
