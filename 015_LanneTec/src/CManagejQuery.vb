@@ -80,7 +80,7 @@ Public Class CManagejQuery
         Dim RepeatChar As String
         Dim idxcol As Integer
 
-        R = G = B = 0
+        R = 0 : G = 0 : B = 0
         Try
 
             idxcol = CountColorChar(strcolor)
@@ -287,9 +287,9 @@ Public Class CManagejQuery
         e = 4
         stride = bitmapData.Stride
         For i = 0 To heightShadow - 1
-            Dim dataSourcex As IntPtr = New IntPtr(dataDest.ToInt32() + i * stride)
+            Dim dataSourcex As IntPtr = New IntPtr(dataDest.ToInt64() + i * stride)
             For j = 0 To widthShadow - 1
-                ptrindex5 = New IntPtr(dataSourcex.ToInt32() + j * e)
+                ptrindex5 = New IntPtr(dataSourcex.ToInt64() + j * e)
 
                 ' Seeds are shadow-buffer pixels whose alpha equals Ashadow exactly. Anti-aliased
                 ' edge pixels have a lower alpha and are not seeds. Pixels this loop writes get
@@ -304,8 +304,8 @@ Public Class CManagejQuery
                             Continue For
                         End If
 
-                        Dim dataDestx As IntPtr = New IntPtr(dataDest.ToInt32() + iy * stride)
-                        Dim dataShapex As IntPtr = New IntPtr(dataShape.ToInt32() + iy * stride)
+                        Dim dataDestx As IntPtr = New IntPtr(dataDest.ToInt64() + iy * stride)
+                        Dim dataShapex As IntPtr = New IntPtr(dataShape.ToInt64() + iy * stride)
 
                         ' The row address for the neighbour row is already taken from iy, so iy is
                         ' reused here as the column offset. Keep the two address lines above this
@@ -321,14 +321,14 @@ Public Class CManagejQuery
                             If Not (ix = 0 And iy = 0) Then
                                 Try
                                     ' jump if point are on the shape
-                                    ptrindex5 = New IntPtr(dataShapex.ToInt32() + val * e)
+                                    ptrindex5 = New IntPtr(dataShapex.ToInt64() + val * e)
                                     ValueTotal = Marshal.ReadByte(ptrindex5, 3)
                                     If (ValueTotal = Ashadow) Then
                                         Continue For
                                     End If
 
                                     ' jump if point are already darker on shadow buffer
-                                    ptrindex5 = New IntPtr(dataDestx.ToInt32() + val * e)
+                                    ptrindex5 = New IntPtr(dataDestx.ToInt64() + val * e)
                                     ' Each pixel keeps the largest kernel value any seed gives it.
                                     ' A value is only raised, never lowered, so the visiting order
                                     ' does not change the result.
@@ -401,10 +401,12 @@ Public Class CManagejQuery
         ' This is the shape mask passed to Blur: the unshifted path, filled without anti-aliasing,
         ' so covered pixels carry exactly the shadow alpha.
         bitmapShadow = New Bitmap(wi, hi, PixelFormat.Format32bppArgb)
+        gcb.Dispose()
         gcb = Graphics.FromImage(bitmapShadow)
         gcb.FillPath(Shadow, gp)
         graphicsPath2 = gp.Clone()
         graphicsPath2.Transform(BlurMatrixCanvas)
+        bitmapdest.Dispose()
         bitmapdest = New Bitmap(wi, hi, PixelFormat.Format32bppArgb)
         ' This is the output: the shape shifted by the shadow offset and anti-aliased, then the
         ' unshifted shape is cut out with SourceCopy and a transparent brush, so the shadow never
@@ -419,6 +421,15 @@ Public Class CManagejQuery
         ' Blur spreads soft edges outward from fully covered shadow pixels and skips any pixel
         ' under the mask.
         Blur(bitmapShadow, bitmapdest, param.m_shadow_blur, param.m_shadowcolor.A, param.m_shadowcolor.R, param.m_shadowcolor.G, param.m_shadowcolor.B)
+
+        gcb.Dispose()
+        gc2.Dispose()
+        gp.Dispose()
+        graphicsPath2.Dispose()
+        bt.Dispose()
+        Shadow.Dispose()
+        BlurMatrixCanvas.Dispose()
+        bitmapShadow.Dispose()
 
         Return bitmapdest
     End Function
@@ -484,13 +495,16 @@ Public Class CManagejQuery
             AddRoundRect(gp, xi, yi, wi, hi, TmpV)
         End If
 
-        Dim br As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(0, hi), col4, col2a)
+        Dim br As LinearGradientBrush = New LinearGradientBrush(New Point(0, yi), New Point(0, yi + hi), col4, col2a)
         br.GammaCorrection = True
         Dim p As Pen = New Pen(col3a)
         With gc
             .FillPath(br, gp)
             .DrawPath(p, gp)
         End With
+        br.Dispose()
+        p.Dispose()
+        gp.Dispose()
 
         FontSize = 12
         If param.m_data_mini Then FontSize = 9
@@ -554,7 +568,9 @@ Public Class CManagejQuery
                 If (param.m_data_iconpos <> "notext") Then
                     If param.m_data_iconshadow Then
                         ' A light, half-transparent disc is drawn 1 px lower, behind the icon.
-                        gc.FillEllipse(New SolidBrush(Color.FromArgb(128, 200, 200, 200)), PosContenuX, PosContenuY + 1, param.m_Icon.Width, param.m_Icon.Height)
+                        Using eb As SolidBrush = New SolidBrush(Color.FromArgb(128, 200, 200, 200))
+                            gc.FillEllipse(eb, PosContenuX, PosContenuY + 1, param.m_Icon.Width, param.m_Icon.Height)
+                        End Using
                     End If
                 End If
                 gc.DrawImage(param.m_Icon, PosContenuX, PosContenuY)
@@ -572,6 +588,7 @@ Public Class CManagejQuery
             ' mnemonic.
             TextRenderer.DrawText(gc, param.m_label, font, New Point(xi + CInt((wi - sz.Width) / 2.0) - 2, PosTextY), col1, TextFormatFlags.NoPrefix Or TextFormatFlags.PreserveGraphicsClipping)
         End If
+        font.Dispose()
     End Sub
 
     Public Sub Draw(graf As Graphics, param As CjQueryDrawParameter, xi As Integer, yi As Integer, wi As Integer, hi As Integer)
@@ -580,9 +597,10 @@ Public Class CManagejQuery
             ' width paints the pixel at that column.
             Dim bitmapdest As Bitmap = BuildShadow(param, wi - 1, hi - 1)
 
-            Dim x As Integer = xi + param.m_shadow_hozizontal
-            Dim y As Integer = yi + param.m_shadow_vertical
+            Dim x As Integer = xi
+            Dim y As Integer = yi
             graf.DrawImage(bitmapdest, x, y)
+            bitmapdest.Dispose()
 
         End If
 
