@@ -302,7 +302,7 @@ End Class
 
                 ' Only colours from index 10 up ask for confirmation. Below 10 the name is
                 ' read-only through CPaletteColorPropertyDescriptor.
-                If m_colorIndex >= 10 And Not m_skipWarn AndAlso MsgBox(Me.m_ResMan.GetString("RES_USER_COLOR_CHANGE"), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Me.m_ResMan.GetString("RES_WARNING")) <> MsgBoxResult.Yes Then
+                If m_colorIndex >= 10 And Not m_skipWarn AndAlso MsgBox(Me.m_ResMan.GetString("RES_USER_COLOR_CHANGE"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Me.m_ResMan.GetString("RES_WARNING")) <> MsgBoxResult.Yes Then
                     m_skipWarn = True
                     ColorName = ColorName
                     m_skipWarn = False
@@ -397,7 +397,7 @@ Public Class CPaletteColorEditor
         Dim g As Integer = 0
         Dim b As Integer = 0
         ' Without a colour string the dialog starts at black (0, 0, 0).
-        If str IsNot Nothing Then
+        If str IsNot Nothing AndAlso str <> "" Then
             ' On isole les composantes
             Dim strSubs() As String
             strSubs = Split(str, ",")
@@ -462,6 +462,7 @@ Public Class CPaletteColorEditor
             b = CInt(strSubs(2))
             Dim cBrush As Brush = New SolidBrush(Color.FromArgb(r, g, b))
             e.Graphics.FillRectangle(cBrush, e.Bounds)
+            cBrush.Dispose()
 
             ' The number is drawn in the inverted colour so it contrasts with the swatch. For
             ' example, (200, 30, 0) gives text in (55, 225, 255).
@@ -475,6 +476,8 @@ Public Class CPaletteColorEditor
                 Dim f As New Font(Control.DefaultFont.FontFamily, 7, FontStyle.Regular, GraphicsUnit.Point)
                 ' The text is centred in the swatch both ways, with a 1-pixel shift to the right.
                 e.Graphics.DrawString(v, f, cBrush, e.Bounds.X + ((e.Bounds.Width - e.Graphics.MeasureString(v, f, New SizeF(e.Bounds.Width, e.Bounds.Height), StringFormat.GenericDefault, Len(v), 1).Width) / 2) + 1, e.Bounds.Y + ((e.Bounds.Height - e.Graphics.MeasureString(v, f, New SizeF(e.Bounds.Width, e.Bounds.Height), StringFormat.GenericDefault, Len(v), 1).Height) / 2))
+                cBrush.Dispose()
+                f.Dispose()
             End If
 
         End If
