@@ -359,6 +359,7 @@ Public Class ClassBasePropertiesObject
         End Get
 
         Set(ByVal Value As String)
+            Call m_kernel.UndoPropertyMarkBegin(True)
             m_kernel.PushUndoModifyObject(m_object, True)
 
             ' A string matching none of the three entries leaves floating unchanged, but the
@@ -376,8 +377,10 @@ Public Class ClassBasePropertiesObject
             ' m_ResAlign entry). IsChildsAlign does the reverse, setting every child's
             ' floating.
             If m_object.floating Then
+                m_kernel.PushUndoModifyObject(m_object.GetParentObject(), True)
                 m_object.GetParentObject().IsChildsAlign = 0
             End If
+            Call m_kernel.UndoPropertyMarkEnd(True)
             Call m_kernel.ReflectSizeChange(m_object.objectname)
             ' Called unconditionally, since turning floating off also needs the other floating
             ' boxes re-placed.
@@ -661,9 +664,9 @@ Public Class ClassBasePropertiesObject
             oldname = m_object.objectname
 
             m_kernel.PushUndoPropertyBSTR(oldname, "padding_top", m_object.padding_top, True)
-            Call m_kernel.ReflectPropertyChange(m_object.objectname)
             Try
                 m_object.padding_top = Value
+                Call m_kernel.ReflectPropertyChange(m_object.objectname)
                 If m_object.ChildCount() > 0 Then
                     Call m_kernel.PlaceFloatingBoxs()
                 End If
@@ -710,9 +713,9 @@ Public Class ClassBasePropertiesObject
             oldname = m_object.objectname
 
             m_kernel.PushUndoPropertyBSTR(oldname, "padding_bottom", m_object.padding_bottom, True)
-            Call m_kernel.ReflectPropertyChange(m_object.objectname)
             Try
                 m_object.padding_bottom = Value
+                Call m_kernel.ReflectPropertyChange(m_object.objectname)
                 If m_object.ChildCount() > 0 Then
                     Call m_kernel.PlaceFloatingBoxs()
                 End If
@@ -1073,8 +1076,9 @@ Public Class ClassBasePropertiesObject
                     m_object.prev_h = m_object.h
                     m_object.prev_w = m_object.w
                 Else
-                    ' In this branch x and y keep their default 0, so the element is placed at
-                    ' the origin with its saved width.
+                    ' In this branch x keeps its default 0 and y keeps the current position,
+                    ' with the saved width.
+                    y = m_object.y
                     w = m_object.prev_w
                 End If
 
