@@ -45,9 +45,9 @@ Public Class ClassLocalizeProject
         Return newStr
     End Function
     Private Sub LoadDatabase()
-        Dim cn As OleDbConnection
+        Dim cn As OleDbConnection = Nothing
         Dim cmd As OleDbCommand
-        Dim dataReader As OleDbDataReader
+        Dim dataReader As OleDbDataReader = Nothing
         Try
 
             Dim fminfo As New FileInfo(Application.ExecutablePath)
@@ -71,6 +71,9 @@ Public Class ClassLocalizeProject
 
 
         Catch exp As Exception
+        Finally
+            If dataReader IsNot Nothing Then dataReader.Close()
+            If cn IsNot Nothing Then cn.Close()
         End Try
     End Sub
 
