@@ -187,6 +187,7 @@ Public Class CRollOverEditor
 
                     If TypeOf (arrayobjects(i1)) Is ClassBasePropertiesObject Then
                         objetfunction = CType(arrayobjects(i1), ClassBasePropertiesObject)
+                        nominstance = ""
                     Else
                         Dim clk As CLink = CType(arrayobjects(i1), CLink)
                         objetfunction = clk.m_netobject
@@ -228,6 +229,7 @@ Public Class CRollOverEditor
 
 
         End If
+        ucrol.Dispose()
 
         Return value
 
@@ -307,6 +309,7 @@ Public Class CEventActionEditor
             objetfunction.m_kernel.UndoPropertyMarkEnd(True)
             objetfunction.m_kernel.ForceEventObjectModified()
         End If
+        ucea.Dispose()
 
         Return value
 
@@ -488,6 +491,7 @@ Public Class CColorEditor
 
                 Dim colorObj = New SolidBrush(System.Drawing.Color.FromArgb(rouge1, vert1, bleu1))
                 e.Graphics.FillRectangle(colorObj, e.Bounds)
+                colorObj.Dispose()
             End If
 
         End If
