@@ -109,8 +109,9 @@ Public Class FormAnchorChooser
                 If iHandles(i) = 0 Then
                     m_images.Add(Nothing)
                 Else
-                    Dim b As Bitmap = Image.FromHbitmap(New System.IntPtr(iHandles(i)))
-                    b = b.Clone
+                    Dim src As Bitmap = Image.FromHbitmap(New System.IntPtr(iHandles(i)))
+                    Dim b As Bitmap = CType(src.Clone, Bitmap)
+                    src.Dispose()
                     ' Magenta pixels in the icon become transparent so the selection highlight
                     ' shows through.
                     b.MakeTransparent(System.Drawing.Color.Magenta)
@@ -131,6 +132,7 @@ Public Class FormAnchorChooser
         lbObjects.Items.Clear()
         ' Collection indexes start at 1, so removing item 1 repeatedly empties it.
         While m_images.Count <> 0
+            If Not m_images(1) Is Nothing Then CType(m_images(1), Bitmap).Dispose()
             m_images.Remove(1)
         End While
     End Sub
@@ -154,6 +156,7 @@ Public Class FormAnchorChooser
                     'Dessine la couleur sous-jacente
                     Dim backBrush As SolidBrush = New SolidBrush(SystemColors.Highlight)
                     e.Graphics.FillRectangle(backBrush, e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+                    backBrush.Dispose()
                     crText = SystemColors.HighlightText
                 Else
                     e.DrawBackground()
@@ -200,6 +203,9 @@ Public Class FormAnchorChooser
                     y = e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2
                     e.Graphics.DrawString(ItemText, fontE, textBrush, x, y)
                 End If
+                textBrush.Dispose()
+                fontE.Dispose()
+                fontT.Dispose()
 
 
                 'Dessine les traits autour de l'item s'il a le focus
@@ -238,6 +244,7 @@ Public Class FormAnchorChooser
                     regkey.SetValue("X", Me.Location.X)
                     regkey.SetValue("Y", Me.Location.Y)
                 End If
+                regkey.Close()
             End If
         End If
     End Function
@@ -262,6 +269,7 @@ Public Class FormAnchorChooser
             Me.Height = CType(regkey.GetValue("Height", Me.Height), Integer)
             Me.Location = New Point(CType(regkey.GetValue("X", Me.Location.X), Integer), CType(regkey.GetValue("Y", Me.Location.Y), Integer))
             Me.WindowState = CType(regkey.GetValue("WindowState", FormWindowState.Normal), FormWindowState)
+            regkey.Close()
             ' This runs after every stored value has been applied, so it sees the final bounds.
             LanneTec.VBHelpers.ForceOnScreen(Me)
             m_loadingReg = False
@@ -284,6 +292,10 @@ Public Class FormAnchorChooser
         ' Passing Nothing releases any extra kernel and leaves m_activekernel Nothing, so DrawItem
         ' stops drawing items.
         SwitchActiveKernel(Nothing)
+        While m_images.Count <> 0
+            If Not m_images(1) Is Nothing Then CType(m_images(1), Bitmap).Dispose()
+            m_images.Remove(1)
+        End While
     End Sub
 
 #End Region
