@@ -122,7 +122,7 @@ Public Class FormLibComboParams
         Dim S5 As Double
         Dim S6 As Integer
 
-        If Me.colorlib.SelectedItem.ToString.StartsWith("ARGB:") Then
+        If Me.colorlib.SelectedItem IsNot Nothing AndAlso Me.colorlib.SelectedItem.ToString.StartsWith("ARGB:") Then
             ' Hit test for a 17-pixel strip at the list box's right edge, inside the frame and
             ' left of any vertical scroll bar. Only a click there opens the picker.
             checkBoxClientLocation.X = Me.colorlib.Width
@@ -171,6 +171,7 @@ Public Class FormLibComboParams
             lColor = 100 - CInt(S2 * 100)
 
             Dim b As New SolidBrush(Color.FromArgb(S3, S4, S5))
+            b.Dispose()
             Dim c As Color
 
             c = New Color
