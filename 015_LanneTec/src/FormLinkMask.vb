@@ -65,10 +65,11 @@ Public Class FormLinkMask
         Get
             Dim val As Integer = 0
             Try
-                ' Text that fails conversion, including a value too large for Integer, reads as 0,
-                ' so an empty box would pass the range check.
+                ' Text that fails conversion, including a value too large for Integer, reads as -1,
+                ' so the range check rejects it.
                 val = CInt(txtGreyValue.Text)
             Catch
+                val = -1
             End Try
             Return val
         End Get
