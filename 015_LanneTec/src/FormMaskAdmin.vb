@@ -33,6 +33,15 @@ Public Class FormMaskAdmin
     End Get
   End Property
 
+  Private Function GreyValueParses() As Boolean
+    Try
+      Dim v As Integer = CInt(txtGreyValue.Text)
+      Return True
+    Catch
+      Return False
+    End Try
+  End Function
+
   Property Source() As String
     Get
       If radImage.Checked Then
@@ -65,7 +74,7 @@ Public Class FormMaskAdmin
       MsgBox(ResMan.GetString("RES_MUST_SELECT_SOURCE_FILE"), MsgBoxStyle.Exclamation, ResMan.GetString("RES_ERROR"))
       Return
 
-    ElseIf radGreyValue.Checked AndAlso (GreyValue < 0 Or GreyValue > 255 Or txtGreyValue.Text = "") Then
+    ElseIf radGreyValue.Checked AndAlso (GreyValue < 0 Or GreyValue > 255 Or txtGreyValue.Text = "" Or Not GreyValueParses()) Then
       MsgBox(ResMan.GetString("RES_BAD_GREY_VALUE"), MsgBoxStyle.Exclamation, ResMan.GetString("RES_ERROR"))
       Return
 
