@@ -94,8 +94,9 @@ Public Class FormObjectChooser
                 If imwidth(ict) = 0 Then
                     m_images.Add(Nothing)
                 Else
-                    Dim bmp As Bitmap = Bitmap.FromHbitmap(New System.IntPtr(imwidth(ict)))
-                    bmp = bmp.Clone
+                    Dim src As Bitmap = Bitmap.FromHbitmap(New System.IntPtr(imwidth(ict)))
+                    Dim bmp As Bitmap = src.Clone
+                    src.Dispose()
                     ' Magenta pixels become transparent in the drawn icon.
                     bmp.MakeTransparent(System.Drawing.Color.Magenta)
                       m_images.Add(bmp)
@@ -112,10 +113,21 @@ Public Class FormObjectChooser
 
     Private Sub ClearElementsInList()
         lbObjects.Items.Clear()
+        ReleaseImages()
+    End Sub
+
+    Private Sub ReleaseImages()
         ' The Collection is 1-based, so removing entry 1 until the count is zero empties it.
         Do While m_images.Count > 0
+            If Not (m_images(1) Is Nothing) Then
+                CType(m_images(1), Bitmap).Dispose()
+            End If
             m_images.Remove(1)
         Loop
+    End Sub
+
+    Private Sub FormObjectChooser_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        ReleaseImages()
     End Sub
 
 
@@ -141,6 +153,7 @@ Public Class FormObjectChooser
         If e.State And DrawItemState.Selected Then
             bluebrush = New SolidBrush(SystemColors.Highlight)
             e.Graphics.FillRectangle(bluebrush, e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+            bluebrush.Dispose()
             forecolor = SystemColors.HighlightText
         Else
             e.DrawBackground()
@@ -192,6 +205,9 @@ Public Class FormObjectChooser
                 e.DrawFocusRectangle()
             End If
         End With
+        bluebrush.Dispose()
+        font.Dispose()
+        secondFont.Dispose()
     End Sub
 
     Protected Overloads Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
