@@ -5,7 +5,7 @@ Imports LMWebCreatorCommon
 ''' user under the kernel's registry base plus "Environnement\PageChooser".
 ''' </summary>
 Public Class FormPageChooser
-    Private m_loadingReg As Boolean = False
+    Private m_loadingReg As Boolean = True
     Private util As New Util
     <CLSCompliant(False)> Public m_apputil As New LMHypAppWRP11.CLMAppUtil
     <CLSCompliant(False)> Public Delegate Function NewPageActionDelegate(ByVal parent As System.Windows.Forms.Control, ByRef pagename As String, ByRef newPageWebExtension As String) As Boolean
@@ -22,6 +22,7 @@ Public Class FormPageChooser
         ' Runs before the selector is initialised. m_loadingReg stops the SizeChanged events
         ' raised while loading from writing the values back.
         LoadWindowState()
+        Me.m_loadingReg = False
 
         Me.UcPageSelection1.Init()
 
@@ -117,6 +118,7 @@ Public Class FormPageChooser
                 regkey.SetValue("X", Me.Location.X)
                 regkey.SetValue("Y", Me.Location.Y)
             End If
+            regkey.Close()
         End If
     End Sub
 
@@ -144,6 +146,7 @@ Public Class FormPageChooser
             Me.Location = New Point(CType(regkey.GetValue("X", Me.Location.X), Integer), _
                              CType(regkey.GetValue("Y", Me.Location.Y), Integer))
             Me.WindowState = DirectCast(regkey.GetValue("WindowState", FormWindowState.Normal), FormWindowState)
+            regkey.Close()
             ' Runs after all saved values are applied, so it sees the final bounds.
             LanneTec.VBHelpers.ForceOnScreen(Me)
             Me.m_loadingReg = False
