@@ -7,7 +7,7 @@ Imports LMHypKernelWrp11
 Public Class FormSelectImage
     Inherits System.Windows.Forms.Form
 
-    Private m_loadingReg As Boolean = False
+    Private m_loadingReg As Boolean = True
     Private NbLML As Integer
 
     Public Class Mask
@@ -59,6 +59,7 @@ Public Class FormSelectImage
         ' Runs in the constructor because StartPosition and Location only take effect before the
         ' form is shown.
         LoadWindowState()
+        m_loadingReg = False
 
         'Ajoutez une initialisation quelconque après l'appel InitializeComponent()
         VBHelpers.LMInitControls(Me.Controls)
@@ -192,7 +193,7 @@ Public Class FormSelectImage
         s = ficIn.ReadLine.Trim
         ' The last comma is used, so a file name may itself contain commas.
         pos = InStrRev(s, ",")
-        If pos <= 0 Then
+        If pos <= 0 OrElse Not IsNumeric(Mid$(s, pos + 1)) Then
             img.Filename = s
             img.Filename = PathUtilities.FileToAbsolutePath(m_apppath, img.Filename)
             Exit Sub
@@ -221,9 +222,10 @@ Public Class FormSelectImage
         Dim Thumbnail As String
         Dim read_only As Boolean
         Dim removable As Boolean
-        Dim cat As Categorie
+        Dim cat As Categorie = Nothing
         Dim img As LibImage
 
+        If Not File.Exists(libfilename) Then Exit Sub
         Dim ficIn As StreamReader = New StreamReader(libfilename, Encoding.UTF8)
 
         Try
@@ -302,6 +304,8 @@ Public Class FormSelectImage
                 End Try
             End While
         Catch ex As Exception
+            ' A partly read library is not rewritten on close.
+            If cat IsNot Nothing Then cat.read_only = True
         End Try
 
         ficIn.Close()
@@ -319,7 +323,7 @@ Public Class FormSelectImage
             For Each s As String In files
                 ' default.lml was already loaded above and is skipped here so it is not added
                 ' twice.
-                If Not s.ToLower.EndsWith("default.lml") Then
+                If Path.GetFileName(s).ToLower <> "default.lml" Then
                     LoadFile(s)
                 End If
             Next
@@ -406,14 +410,14 @@ Public Class FormSelectImage
         For Each cat In m_Categories
             ' Only writable libraries are rewritten, so "Read_Write" is always the flag written,
             ' and a Removable flag is not written back.
-            If cat.read_only Then Continue For
+            If cat.read_only OrElse Not File.Exists(cat.Filename) Then Continue For
 
             Dim ficOut As StreamWriter = New StreamWriter(cat.Filename, False, System.Text.Encoding.UTF8)
             ficOut.Write("Description {" & Chr(13) & Chr(10))
             ficOut.Write(cat.name & Chr(13) & Chr(10))
             ficOut.Write("Images" & Chr(13) & Chr(10))
             ficOut.Write("Read_Write" & Chr(13) & Chr(10))
-            ficOut.Write(cat.Thumbnail & Chr(13) & Chr(10))
+            ficOut.Write(PathUtilities.FileToRelatifPath(m_apppath, cat.Thumbnail) & Chr(13) & Chr(10))
             ficOut.Write("}" & Chr(13) & Chr(10))
             ' The loader skips forward to "Images {", so this blank line is allowed.
             ficOut.Write(Chr(13) & Chr(10))
@@ -454,7 +458,7 @@ Public Class FormSelectImage
             Exit Sub
         End If
         SaveWindowState()
-        Dim lvi As ListViewItem = ListView.FocusedItem
+        Dim lvi As ListViewItem = ListView.SelectedItems(0)
         If Not lvi Is Nothing Then
 
             Dim img As LibImage
@@ -584,6 +588,7 @@ Public Class FormSelectImage
             key.SetValue("Y", Me.Location.Y)
         End If
         key.SetValue("SplitPosition", Me.Splitter1.SplitPosition)
+        key.Close()
     End Sub
 
     Public Sub LoadWindowState()
@@ -612,6 +617,7 @@ Public Class FormSelectImage
         If split > 0 Then Me.Splitter1.SplitPosition = split
         ' Applied after the bounds so leaving the maximized state returns to the stored size.
         Me.WindowState = CInt(key.GetValue("WindowState", FormWindowState.Normal))
+        key.Close()
         VBHelpers.ForceOnScreen(Me)
         m_loadingReg = False
     End Sub
