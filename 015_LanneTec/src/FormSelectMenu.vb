@@ -7,7 +7,7 @@ Public Class FormSelectMenu
     Private m_initialFilename As String
     Private m_blnInitDone As Boolean = False
     Private m_ResMan As Resources.ResourceManager = New Resources.ResourceManager("LanneTec.strings", Me.GetType().Assembly)
-    Private m_loadingReg As Boolean = False
+    Private m_loadingReg As Boolean = True
 
     ''' <summary>
     ''' Full paths in the same order as the list items, so list index i maps to entry i + 1.
@@ -27,6 +27,7 @@ Public Class FormSelectMenu
 
         ' Restore the last window position/size
         LoadWindowState()
+        m_loadingReg = False
 
         butImport.Visible = False
 
@@ -133,7 +134,7 @@ Public Class FormSelectMenu
         ' too.
         If butDelete.Enabled Then
             For i As Integer = ListBoxMenus.SelectedIndices.Count() - 1 To 0 Step -1
-                Dim nResult As MsgBoxResult = MsgBox(m_ResMan.GetString("RES_DELETE_MENU"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, m_ResMan.GetString("RES_WARNING"))
+                Dim nResult As MsgBoxResult = MsgBox(m_ResMan.GetString("RES_DELETE_MENU"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, m_ResMan.GetString("RES_WARNING"))
                 If nResult <> MsgBoxResult.Yes Then
                     Exit For
                 End If
@@ -173,6 +174,7 @@ Public Class FormSelectMenu
             m_newNames.Add(frmMenuName.Filename)
             UpdateListBox()
         End If
+        frmMenuName.Dispose()
     End Sub
 
     Private Sub butDuplicate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butDuplicate.Click
@@ -187,6 +189,7 @@ Public Class FormSelectMenu
 
             UpdateListBox()
         End If
+        frmMenuName.Dispose()
     End Sub
 
     Private Sub ListBoxMenus_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxMenus.SelectedIndexChanged
@@ -258,6 +261,7 @@ Public Class FormSelectMenu
                 key.SetValue("X", Me.Location.X)
                 key.SetValue("Y", Me.Location.Y)
             End If
+            key.Close()
         End If
     End Sub
 
@@ -290,6 +294,7 @@ Public Class FormSelectMenu
             ' The window state is applied after the bounds, so those bounds act as the
             ' normal-state bounds.
             Me.WindowState = CInt(key.GetValue("WindowState", FormWindowState.Normal))
+            key.Close()
 
             VBHelpers.ForceOnScreen(Me)
 
