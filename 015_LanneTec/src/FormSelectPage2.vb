@@ -126,6 +126,7 @@ Public Class FormSelectPage2
             objRootKey.SetValue("X", Me.Location.X)
             objRootKey.SetValue("Y", Me.Location.Y)
         End If
+        objRootKey.Close()
     End Sub
     '////////////////////////////////////////////////////////////////////////////////////////
     ' Description : Loads window state info from the registry
@@ -156,6 +157,7 @@ Public Class FormSelectPage2
         Me.Height = objRootKey.GetValue("Height", Me.Height)
         Me.Location = New Point(objRootKey.GetValue("X", Me.Location.X), objRootKey.GetValue("Y", Me.Location.Y))
         Me.WindowState = objRootKey.GetValue("WindowState", FormWindowState.Normal)
+        objRootKey.Close()
         VBHelpers.ForceOnScreen(Me)
         m_loadingReg = False
     End Sub
