@@ -119,6 +119,7 @@ Public Class FormSelectPageMC
             objRootKey.SetValue("X", Me.Location.X)
             objRootKey.SetValue("Y", Me.Location.Y)
         End If
+        objRootKey.Close()
     End Sub
     '////////////////////////////////////////////////////////////////////////////////////////
     ' Description : Loads window state info from the registry
@@ -147,6 +148,7 @@ Public Class FormSelectPageMC
         Me.Height = objRootKey.GetValue("Height", Me.Height)
         Me.Location = New Point(objRootKey.GetValue("X", Me.Location.X), objRootKey.GetValue("Y", Me.Location.Y))
         Me.WindowState = objRootKey.GetValue("WindowState", FormWindowState.Normal)
+        objRootKey.Close()
         VBHelpers.ForceOnScreen(Me)
         m_loadingReg = False
     End Sub
