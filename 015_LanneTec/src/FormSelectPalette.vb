@@ -7,10 +7,11 @@ Public Class FormSelectPalette
     Public Sub New()
         MyBase.New
         m_ResMan = New Resources.ResourceManager("LanneTec.strings", Me.GetType().Assembly)
-        m_loadingReg = False
+        m_loadingReg = True
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
         LoadWindowState()
+        m_loadingReg = False
         If LMWebCreatorCommon.Context.CoreCtx.IsMobile Then
             Dim _fInfo As System.IO.FileInfo = New System.IO.FileInfo(Application.ExecutablePath)
             Me.Icon = New Icon(_fInfo.Directory.FullName & "\mobile.ico")
@@ -82,6 +83,7 @@ Public Class FormSelectPalette
             Call LMWebCreatorCommon.Context.AppCtx.Kernel.SaveTemplateColors(_PaletteName.Filename)
             UpdateListBox()
         End If
+        _PaletteName.Dispose()
     End Sub
     Private Sub butDuplicate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butDuplicate.Click
         Dim _ClrsOld As System.IO.FileInfo
@@ -94,6 +96,7 @@ Public Class FormSelectPalette
             _ClrsOld.CopyTo(_PaletteName.Filename)
             UpdateListBox()
         End If
+        _PaletteName.Dispose()
     End Sub
     Private Sub ListBoxPalettes_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxPalettes.SelectedIndexChanged
         If ListBoxPalettes.SelectedItems.Count = 0 Then
@@ -159,6 +162,7 @@ Public Class FormSelectPalette
             _RegKey.SetValue("X", Me.Location.X)
             _RegKey.SetValue("Y", Me.Location.Y)
         End If
+        _RegKey.Close()
     End Sub
     Public Sub LoadWindowState()
         Dim _KeyBase As String
@@ -188,6 +192,7 @@ Public Class FormSelectPalette
         Me.Height = CInt(_RegKey.GetValue("Height", Me.Height))
         Me.Location = New System.Drawing.Point(CInt(_RegKey.GetValue("X", Me.Location.X)), CInt(_RegKey.GetValue("Y", Me.Location.Y)))
         Me.WindowState = CInt(_RegKey.GetValue("WindowState", System.Windows.Forms.FormWindowState.Normal))
+        _RegKey.Close()
         Call VBHelpers.ForceOnScreen(Me)
         m_loadingReg = False
     End Sub
@@ -210,6 +215,7 @@ Public Class FormSelectPalette
         _PalFile = New System.IO.FileInfo(ListBoxPalettes.Items(e.Index))
         If _PalFile.Exists Then
             _StrReader = New System.IO.StreamReader(_PalFile.FullName, System.Text.Encoding.UTF8)
+            Try
             ' A palette file must start with "MASKCOLOR {". Each of the next four lines needs
             ' exactly five space-separated tokens, the last three being R, G and B. For example "A
             ' B 255 0 0" gives red. Each swatch is drawn only if all previous lines were well
@@ -244,7 +250,11 @@ Public Class FormSelectPalette
                     End If
                 End If
             End If
-            _StrReader.Close()
+            Catch ex As Exception
+                ' A malformed file leaves its remaining swatches undrawn.
+            Finally
+                _StrReader.Close()
+            End Try
         End If
         If (e.State And DrawItemState.Selected) <> 0 Then
             _Brush = SystemBrushes.HighlightText
@@ -289,11 +299,11 @@ Public Class FormSelectPalette
             Exit Sub
         End If
 
+        _PalFile = New System.IO.FileInfo(openFileDlg.FileName)
+
         ' A missing extension is added, with a case-insensitive check, so the palette folder scan
         ' (*.LMPAL) lists the file.
         If openFileDlg.FileName.ToUpper.EndsWith(".LMPAL") = False Then openFileDlg.FileName &= ".LMPAL"
-
-        _PalFile = New System.IO.FileInfo(openFileDlg.FileName)
 
 
         ' DirectoryName has no trailing separator, so the last character of ScnPath (its
@@ -302,7 +312,7 @@ Public Class FormSelectPalette
         ' copying.
         If _PalFile.DirectoryName.ToUpper <> Mid(LMWebCreatorCommon.Context.AppCtx.Kernel.ScnPath, 1, LMWebCreatorCommon.Context.AppCtx.Kernel.ScnPath.Length - 1).ToUpper Then
             ' The joined path assumes ScnPath ends with a separator.
-            openFileDlg.FileName = LMWebCreatorCommon.Context.AppCtx.Kernel.ScnPath & _PalFile.Name
+            openFileDlg.FileName = LMWebCreatorCommon.Context.AppCtx.Kernel.ScnPath & System.IO.Path.GetFileName(openFileDlg.FileName)
             _NewFile = New System.IO.FileInfo(openFileDlg.FileName)
             If _NewFile.Exists AndAlso MsgBox(m_ResMan.GetString("RES_REPLACE_PALETTE"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, m_ResMan.GetString("RES_WARNING")) <> MsgBoxResult.Yes Then
                 Exit Sub
