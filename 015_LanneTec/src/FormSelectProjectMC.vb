@@ -65,6 +65,10 @@ Public Class FormSelectProjectMC
 
         'Check if there is already a lwc or lmc file in the selected directory
 
+        If TextBoxFolder.Text.Trim() = "" Then
+            Exit Sub
+        End If
+
         di = New DirectoryInfo(TextBoxFolder.Text)
         ' Walks from the chosen folder up to the drive root, so a new project is refused if that
         ' folder or any ancestor already holds a .LWC or .LMC file. Projects are never nested
@@ -114,6 +118,16 @@ Public Class FormSelectProjectMC
             Exit Sub
         End If
 
+        Dim di2 = New System.IO.DirectoryInfo(srcDirectory)
+        Dim fis As FileInfo() = di2.GetFiles("*.lwc")
+        Dim fi2s As FileInfo() = di2.GetFiles("*.lmc")
+        ' The template folder may hold at most one .lwc and one .lmc. Otherwise its project file
+        ' is ambiguous.
+        If fis.Length > 1 Or fi2s.Length > 1 Then
+            MsgBox(m_ResMan.GetString("RES_TO_MUCH_PROJECT"), vbExclamation, m_ResMan.GetString("RES_ERROR"))
+            Exit Sub
+        End If
+
         Try
             System.IO.Directory.CreateDirectory(projectFolderPath)
         Catch ex As Exception
@@ -123,16 +137,6 @@ Public Class FormSelectProjectMC
 
         If Not System.IO.Directory.Exists(newdir) Then
             MsgBox(m_ResMan.GetString("RES_ERROR_CREATE_FOLDER"), vbExclamation, m_ResMan.GetString("RES_ERROR"))
-            Exit Sub
-        End If
-
-        Dim di2 = New System.IO.DirectoryInfo(srcDirectory)
-        Dim fis As FileInfo() = di2.GetFiles("*.lwc")
-        Dim fi2s As FileInfo() = di2.GetFiles("*.lmc")
-        ' The template folder may hold at most one .lwc and one .lmc. Otherwise its project file
-        ' is ambiguous.
-        If fis.Length > 1 Or fi2s.Length > 1 Then
-            MsgBox(m_ResMan.GetString("RES_TO_MUCH_PROJECT"), vbExclamation, m_ResMan.GetString("RES_ERROR"))
             Exit Sub
         End If
 
@@ -201,11 +205,11 @@ Public Class FormSelectProjectMC
         ' A template without a LIB_FROM block gets one appended at the end.
         If Not blnLibAdded Then
             filePrj = New FileInfo(cs.LibFilename)
-            sw.WriteLine("LIB_FROM {" + vbCrLf)
-            sw.WriteLine(filePrj.Name + vbCrLf)
-            sw.WriteLine(cs.Description + vbCrLf)
-            sw.WriteLine("NULL" + vbCrLf)
-            sw.WriteLine("}" + vbCrLf)
+            sw.Write("LIB_FROM {" + vbCrLf)
+            sw.Write(filePrj.Name + vbCrLf)
+            sw.Write(cs.Description + vbCrLf)
+            sw.Write("NULL" + vbCrLf)
+            sw.Write("}" + vbCrLf)
         End If
 
         sr.Close()
@@ -306,7 +310,11 @@ Public Class FormSelectProjectMC
     ''' </summary>
     Private Sub TextProjectName_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextProjectName.LostFocus
         Dim di As DirectoryInfo
-        di = New DirectoryInfo(TextBoxFolder.Text + "\" + TextProjectName.Text)
+        Try
+            di = New DirectoryInfo(TextBoxFolder.Text + "\" + TextProjectName.Text)
+        Catch ex As Exception
+            Exit Sub
+        End Try
 
         If di.Exists Then
             Dim fi() As FileInfo
@@ -364,6 +372,7 @@ Public Class FormSelectProjectMC
         Else
             'keep previously saved value
         End If
+        key.Close()
 
     End Sub
 
@@ -394,6 +403,7 @@ Public Class FormSelectProjectMC
         Me.Location = New System.Drawing.Point(CType(key.GetValue("X", Me.Location.X), Integer), CType(key.GetValue("Y", Location.Y), Integer))
         Me.WindowState = CType(key.GetValue("WindowState", FormWindowState.Normal), FormWindowState)
         VBHelpers.ForceOnScreen(Me)
+        key.Close()
         m_loadingReg = False
 
     End Sub
