@@ -49,7 +49,7 @@ Public Class FormSelectSound
     Private apppath As String
 
     Private m_ResMan As New System.Resources.ResourceManager("LanneTec.strings", Me.GetType().Assembly)
-    Private m_loadingReg As Boolean = False
+    Private m_loadingReg As Boolean = True
 
 #Region "Code généré par le Concepteur Windows Form "
 
@@ -60,6 +60,7 @@ Public Class FormSelectSound
         InitializeComponent()
         ' Runs before the form is shown, so the StartPosition read here still takes effect.
         LoadWindowState()
+        m_loadingReg = False
 
         If Context.CoreCtx.IsMobile Then
             Dim fic As New IO.FileInfo(Application.ExecutablePath)
@@ -155,6 +156,7 @@ Public Class FormSelectSound
         Dim strDesc As String
         Dim strThumb As String
 
+        If Not IO.File.Exists(libfilename) Then Return
         Dim iFile As New StreamReader(libfilename, System.Text.Encoding.UTF8)
 
         Try
@@ -274,7 +276,7 @@ Public Class FormSelectSound
         Try
             fs = IO.Directory.GetFiles(apppath & "Lib\", "*.lml")
             For Each f As String In fs
-                If Not f.ToLower().EndsWith("default.lml") Then
+                If IO.Path.GetFileName(f).ToLower() <> "default.lml" Then
                     LoadFile(f)
                 End If
             Next
@@ -297,7 +299,7 @@ Public Class FormSelectSound
             For Each Cat In Categories
                 ' Read-only categories are never rewritten. Written files always get "Read_Write"
                 ' and the same layout LoadFile expects.
-                If Not Cat.read_only Then
+                If Not Cat.read_only AndAlso IO.File.Exists(Cat.Filename) Then
                     Filename = Cat.Filename
 
                     Dim oFile As New StreamWriter(Filename, False, System.Text.Encoding.UTF8)
@@ -306,9 +308,9 @@ Public Class FormSelectSound
                     oFile.Write("Description {" & vbCrLf)
                     oFile.Write(Cat.name & vbCrLf)
                     oFile.Write("Sounds" + vbCrLf)
-                    oFile.Write("Read_Write" & vbCrLf)
+                    oFile.Write("Read_Write" & If(Cat.removable, " Removable", "") & vbCrLf)
 
-                    oFile.Write(Cat.Thumbnail & vbCrLf) ' Thumbnail
+                    oFile.Write(PathUtilities.FileToRelatifPath(apppath, Cat.Thumbnail) & vbCrLf) ' Thumbnail
                     oFile.Write("}" & vbCrLf & vbCrLf)
 
                     ' Header Object rep
@@ -356,7 +358,7 @@ Public Class FormSelectSound
         End If
 
         SaveWindowState()
-        Dim lvitem As ListViewItem = Me.ListView.FocusedItem
+        Dim lvitem As ListViewItem = Me.ListView.SelectedItems(0)
 
         If Not lvitem Is Nothing Then
             Dim libsnd As LibSound = CType(lvitem.Tag, LibSound)
@@ -407,7 +409,7 @@ Public Class FormSelectSound
     Private Sub butPlay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butPlay.Click
         If Me.ListView.SelectedItems.Count = 0 Then Exit Sub
 
-        Dim lvitem As ListViewItem = Me.ListView.FocusedItem
+        Dim lvitem As ListViewItem = Me.ListView.SelectedItems(0)
         If Not lvitem Is Nothing Then
             Dim libsnd As LibSound = CType(lvitem.Tag, LibSound)
             m_sound.LMPlaySound(libsnd.Filename)
@@ -469,8 +471,8 @@ Public Class FormSelectSound
 
     Public Sub SaveWindowState()
         If Context.AppCtx.Kernel Is Nothing Then Return
-        ' In LoadWindowState, setting Width or Height raises SizeChanged. Without this guard,
-        ' half-restored bounds would be written back.
+        ' In InitializeComponent and LoadWindowState, setting the size raises SizeChanged. Without
+        ' this guard, designer or half-restored bounds would be written back.
         If m_loadingReg = True Then Return
 
         'Sauvegarde de l'etat de la boite de dialogue
@@ -495,6 +497,7 @@ Public Class FormSelectSound
             regkey.SetValue("Y", Me.Location.Y)
         End If
         regkey.SetValue("SplitPosition", Me.Splitter1.SplitPosition)
+        regkey.Close()
 
     End Sub
 
@@ -529,6 +532,7 @@ Public Class FormSelectSound
         ' Applied last so the Normal bounds are already set before the form is maximized or
         ' minimized.
         Me.WindowState = CType(CInt(regkey.GetValue("WindowState", FormWindowState.Normal)), FormWindowState)
+        regkey.Close()
         m_loadingReg = False
     End Sub
 
