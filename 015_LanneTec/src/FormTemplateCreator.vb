@@ -4,6 +4,7 @@ Imports CefSharp.Handler
 Imports System.Web
 Imports LitJson
 Imports System.Net
+Imports System.Threading.Tasks
 
 
 Public Class FormTemplateCreator
@@ -252,15 +253,18 @@ Public Class FormTemplateCreator
             TCBrowser.GetCookieManager.DeleteCookies()
 
             'clean all caching
-            TCBrowser.GetDevToolsClient().Storage.ClearDataForOriginAsync("*", "all")
-            TCBrowser.GetDevToolsClient().Page.ResetNavigationHistoryAsync()
+            Using devTools = TCBrowser.GetDevToolsClient()
+                Task.Run(Async Function()
+                             Await devTools.Storage.ClearDataForOriginAsync("*", "all")
+                             Await devTools.Page.ResetNavigationHistoryAsync()
+                         End Function).Wait()
+            End Using
 
         End If
 
         If DialogResult <> DialogResult.OK Then
             Me.DialogResult = DialogResult.Cancel
             If IO.Directory.Exists(dest) Then
-                MsgBox(Me.DialogResult)
                 IO.Directory.Delete(dest, True)
             End If
         End If

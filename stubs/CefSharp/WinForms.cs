@@ -126,11 +126,15 @@ namespace CefSharp
 
 namespace CefSharp.DevTools
 {
-    /// <summary>The control keeps no storage or history, so these have nothing to clear.</summary>
-    public class DevToolsClient
+    /// <summary>The control keeps no storage or history, so these have nothing to clear, and a client holds nothing to release.</summary>
+    public class DevToolsClient : IDisposable
     {
         public StorageClient Storage { get; } = new StorageClient();
         public PageClient Page { get; } = new PageClient();
+
+        public void Dispose()
+        {
+        }
     }
 
     public class StorageClient
