@@ -474,11 +474,11 @@ Public Class EditorBorderFrameList
             ' entry must end with one. The three border lists are parallel arrays read at the
             ' same index.
             Dim nomfichierborder As String = lmobj.m_ListBorderPath(indice) & lmobj.m_ListBorderPhysName(indice) & ".jpg"
-            Dim bit As Bitmap = New Bitmap(nomfichierborder)
+            Using bit As Bitmap = New Bitmap(nomfichierborder)
             ' With no argument, the colour of the bottom-left pixel becomes transparent.
             bit.MakeTransparent()
             e.Graphics.DrawImage(bit, e.Bounds)
-            bit = Nothing
+            End Using
         End If
     End Sub
 
