@@ -135,8 +135,9 @@ Partial Public Class LM2CheckedListBox
         Else
             ' The Integer is taken as a GDI bitmap handle, and magenta pixels of the copy become
             ' transparent. A bitmap passed in bmp is used as is and wins over the handle.
-            Dim img As Bitmap = Bitmap.FromHbitmap(New IntPtr(lbitmap))
-            img = CType(img.Clone, Bitmap)
+            Dim src As Bitmap = Bitmap.FromHbitmap(New IntPtr(lbitmap))
+            Dim img As Bitmap = CType(src.Clone, Bitmap)
+            src.Dispose()
             img.MakeTransparent(Color.Magenta)
             m_images.Add((img))
         End If
@@ -191,8 +192,9 @@ Partial Public Class LM2CheckedListBox
         ElseIf (lbitmap = 0) Then
             m_images.Add((Nothing))
         Else
-            Dim img As Bitmap = Bitmap.FromHbitmap(New IntPtr(lbitmap))
-            img = CType(img.Clone, Bitmap)
+            Dim src As Bitmap = Bitmap.FromHbitmap(New IntPtr(lbitmap))
+            Dim img As Bitmap = CType(src.Clone, Bitmap)
+            src.Dispose()
             img.MakeTransparent(Color.Magenta)
             m_images.Add((img))
         End If
@@ -243,10 +245,11 @@ Partial Public Class LM2CheckedListBox
     Public Function GetCheckedItem1(ByVal count As Integer) As String
         Dim i As Integer
         Dim compte = 0
+        If m_checks1 Is Nothing Then Exit Function
         For i = 0 To UBound(m_checks1)
             If m_checks1(i) = 1 Then
                 If compte = count Then
-                    GetCheckedItem1 = m_names.Item(Items.Item(i) + 1)
+                    GetCheckedItem1 = m_names.Item(i + 1)
                     Exit For
                 End If
                 compte = compte + 1
@@ -256,10 +259,11 @@ Partial Public Class LM2CheckedListBox
     Public Function GetCheckedItem2(ByVal count As Integer) As String
         Dim i As Integer
         Dim compte = 0
+        If m_checks2 Is Nothing Then Exit Function
         For i = 0 To UBound(m_checks2)
             If m_checks2(i) = 1 Then
                 If compte = count Then
-                    GetCheckedItem2 = m_names.Item(Items.Item(i) + 1)
+                    GetCheckedItem2 = m_names.Item(i + 1)
                     Exit For
                 End If
                 compte = compte + 1
@@ -276,9 +280,9 @@ Partial Public Class LM2CheckedListBox
         Else
             m_checks1(Items.Item(index)) = 1
         End If
-        ' The Boolean is widened to Integer here, so True arrives as -1, whereas InvertCheckState1
-        ' passes 1. The index in both events is the visible row, not the slot.
-        RaiseEvent CheckedItems1Changed(index, check)
+        ' The stored state, 0 or 1, is passed, as InvertCheckState1 does. The index in both events
+        ' is the visible row, not the slot.
+        RaiseEvent CheckedItems1Changed(index, m_checks1(Items.Item(index)))
         Me.Refresh()
     End Sub
     Public Sub SetItemChecked2(ByVal index As Integer, ByVal check As Boolean)
@@ -290,7 +294,7 @@ Partial Public Class LM2CheckedListBox
         Else
             m_checks2(Items.Item(index)) = 1
         End If
-        RaiseEvent CheckedItems2Changed(index, check)
+        RaiseEvent CheckedItems2Changed(index, m_checks2(Items.Item(index)))
         Me.Refresh()
     End Sub
     Public Function GetNameItem(ByVal index As Integer) As String
@@ -390,6 +394,7 @@ Partial Public Class LM2CheckedListBox
                 i = i + ImageListPlusMinus.ImageSize.Width + 4
                 j = e.Bounds.Y + 1
                 font = New Font(m_kernel.GetEditFont(), 9, FontStyle.Bold)
+                brush.Dispose()
                 brush = New Drawing.SolidBrush(mycolor)
                 shortname = m_names.Item(Items.Item(e.Index) + 1)
                 e.Graphics.DrawString(shortname, font, brush, i, j)
@@ -439,6 +444,7 @@ Partial Public Class LM2CheckedListBox
                 j = e.Bounds.Y + 1
                 font = New Font(m_kernel.GetEditFont(), 9)
                 fontitalic = New Font(m_kernel.GetEditFont(), 8, FontStyle.Italic)
+                If Not (brush Is Nothing) Then brush.Dispose()
                 brush = New Drawing.SolidBrush(mycolor)
                 ' With a note, the name goes on top and the note below it in italic. Without one,
                 ' the name is drawn lower, at y + 10.
@@ -456,9 +462,11 @@ Partial Public Class LM2CheckedListBox
                 End If
             End If
 
+            brush.Dispose()
             ' Separator on the bottom pixel of every CLMObject row.
             pen = New Pen(Color.FromArgb(193, 193, 193), 1)
             e.Graphics.DrawLine(pen, 0, e.Bounds.Y + e.Bounds.Height - 1, e.Bounds.Width, e.Bounds.Y + e.Bounds.Height - 1)
+            pen.Dispose()
             If xval.IsGroup = False Then
                 If xval.GroupName <> "" Then
                     If dstate Then
@@ -482,7 +490,8 @@ Partial Public Class LM2CheckedListBox
                 End If
             End If
 
-            ' The last two rows get no toggles, and their hit-test positions are set to -1.
+            ' The last two rows get no toggles; their hit-test positions are still stored, and
+            ' MouseDown ignores toggle clicks on those rows.
             If e.Index < (Items.Count - 2) Then
                 ' The visibility toggle sits 55 px and the lock toggle 38 px left of the control's
                 ' right edge, both centred vertically and raised by one pixel.
@@ -498,7 +507,7 @@ Partial Public Class LM2CheckedListBox
                     e.Graphics.DrawImage(ImageListVisible.Images.Item(0), New Point(i, j))
                 End If
             Else
-                check1x = -1
+                check1x = e.Bounds.X + Me.Width - 55
             End If
 
             If e.Index < (Items.Count - 2) Then
@@ -511,7 +520,7 @@ Partial Public Class LM2CheckedListBox
                     e.Graphics.DrawImage(ImageListLockUnlock.Images.Item(0), New Point(i, j))
                 End If
             Else
-                check2x = -1
+                check2x = e.Bounds.X + Me.Width - 38
             End If
         Else
             If dstate Then
@@ -537,6 +546,7 @@ Partial Public Class LM2CheckedListBox
             j = e.Bounds.Y + 1
             font = New Font(m_kernel.GetEditFont(), 9)
             fontitalic = New Font(m_kernel.GetEditFont(), 8, FontStyle.Italic)
+            If Not (brush Is Nothing) Then brush.Dispose()
             brush = New Drawing.SolidBrush(mycolor)
             If m_infos.Item(Items.Item(e.Index) + 1) <> "" Then
                 j = e.Bounds.Y + 2
@@ -551,6 +561,10 @@ Partial Public Class LM2CheckedListBox
                 e.Graphics.DrawString(shortname, font, brush, i, j)
             End If
         End If
+
+        If Not (brush Is Nothing) Then brush.Dispose()
+        If Not (font Is Nothing) Then font.Dispose()
+        If Not (fontitalic Is Nothing) Then fontitalic.Dispose()
 
         ' The focus rectangle is drawn last so it stays on top of the row.
         wintabstate1 = e.State And System.Windows.Forms.DrawItemState.Focus
@@ -620,9 +634,9 @@ Partial Public Class LM2CheckedListBox
                 ' The lock toggle is tested with the size of the visibility image, so both image
                 ' lists need the same height. The visibility toggle is tested first and wins where
                 ' the two areas overlap.
-                If r1 >= check1x And r1 < (check1x + checkwh) And r2 >= d And r2 < (d + checkwh) Then
+                If index < (Items.Count - 2) And r1 >= check1x And r1 < (check1x + checkwh) And r2 >= d And r2 < (d + checkwh) Then
                     InvertCheckState1(index)
-                ElseIf r1 >= check2x And r1 < (check2x + checkwh) And r2 >= d And r2 < (d + checkwh) Then
+                ElseIf index < (Items.Count - 2) And r1 >= check2x And r1 < (check2x + checkwh) And r2 >= d And r2 < (d + checkwh) Then
                     InvertCheckState2(index)
                 End If
             End If
