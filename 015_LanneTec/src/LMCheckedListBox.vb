@@ -63,8 +63,9 @@ Public Class LMCheckedListBox
             m_images.Add(Nothing)
         Else
             Dim tmp_image As Bitmap
-            tmp_image = Image.FromHbitmap(New IntPtr(lbitmap))
-            tmp_image = tmp_image.Clone
+            Dim src_image As Bitmap = Image.FromHbitmap(New IntPtr(lbitmap))
+            tmp_image = src_image.Clone
+            src_image.Dispose()
             tmp_image.MakeTransparent(Color.Magenta)
             m_images.Add(tmp_image)
         End If
@@ -91,8 +92,9 @@ Public Class LMCheckedListBox
             m_images.Add(Nothing)
         Else
             Dim tmp_image As Bitmap
-            tmp_image = Image.FromHbitmap(New IntPtr(lbitmap))
-            tmp_image = tmp_image.Clone
+            Dim src_image As Bitmap = Image.FromHbitmap(New IntPtr(lbitmap))
+            tmp_image = src_image.Clone
+            src_image.Dispose()
             tmp_image.MakeTransparent(Color.Magenta)
             m_images.Add(tmp_image)
         End If
@@ -132,10 +134,11 @@ Public Class LMCheckedListBox
         Dim i As Integer, j As Object = 0
 
         With Me
+            If .m_checks Is Nothing Then Exit Function
             For i = 0 To UBound(.m_checks)
                 If .m_checks(i) Then
                     If j = count Then
-                        GetCheckedItem = CStr(.m_names.Items(.Items(i)))
+                        GetCheckedItem = CStr(.m_names.Items(i))
                         Exit For
                     End If
                     j = j + 1
@@ -182,6 +185,7 @@ Public Class LMCheckedListBox
             e.Graphics.FillRectangle(bkbrush, _
                         e.Bounds.X, e.Bounds.Y, _
                         e.Bounds.Width, e.Bounds.Height)
+            bkbrush.Dispose()
             fcolor = System.Drawing.SystemColors.HighlightText
         Else
             e.DrawBackground()
@@ -195,8 +199,8 @@ Public Class LMCheckedListBox
         ' Y+12.
         cx = e.Bounds.X + (cw - cwh) / 2
         cy = e.Bounds.Y + (e.Bounds.Height - cwh) / 2
-        ' Kept for the click hit test in WndProc; these fields hold the box of the most
-        ' recently drawn row.
+        ' Kept for the click hit test in WndProc, which takes the column and box size from
+        ' them; these fields hold the box of the most recently drawn row.
         Me.cx = cx
         Me.cy = cy
         Me.cwh = cwh
@@ -205,8 +209,11 @@ Public Class LMCheckedListBox
 
         bkbrush = New SolidBrush(SystemColors.Window)
         e.Graphics.FillRectangle(bkbrush, cx - 1, cy - 1, cwh + 3, cwh + 3)
+        bkbrush.Dispose()
 
-        e.Graphics.DrawRectangle(New Pen(Color.DarkGray), cx, cy, cwh, cwh)
+        Dim grayPen As New Pen(Color.DarkGray)
+        e.Graphics.DrawRectangle(grayPen, cx, cy, cwh, cwh)
+        grayPen.Dispose()
         If b_checked Then
             Dim blackPen As Object = New Pen(Color.Black, 1)
             ' Three parallel two-segment strokes, each one pixel lower, draw a
@@ -217,6 +224,7 @@ Public Class LMCheckedListBox
             e.Graphics.DrawLine(blackPen, cx + 4, cy + 8, cx + 8, cy + 4)
             e.Graphics.DrawLine(blackPen, cx + 2, cy + 7, cx + 4, cy + 9)
             e.Graphics.DrawLine(blackPen, cx + 4, cy + 9, cx + 8, cy + 5)
+            blackPen.Dispose()
 
         End If
 
@@ -253,6 +261,10 @@ Public Class LMCheckedListBox
             tname = m_names.Items(Items(e.Index))
             e.Graphics.DrawString(tname, fnames, brush, tw, ty)
         End If
+
+        fnames.Dispose()
+        finfo.Dispose()
+        brush.Dispose()
 
         If (e.State And DrawItemState.Focus) Then
             e.DrawFocusRectangle()
@@ -298,7 +310,8 @@ Public Class LMCheckedListBox
             If propCheckOnClick Then
                 InverteCheckState(index_item)
             Else
-                If vp.X >= cx And vp.X < cx + cwh And vp.Y >= cy And vp.Y < cy + cwh Then
+                Dim rowcy As Integer = index * ItemHeight + (ItemHeight - cwh) / 2
+                If vp.X >= cx And vp.X < cx + cwh And vp.Y >= rowcy And vp.Y < rowcy + cwh Then
                     InverteCheckState(index_item)
                 End If
             End If
