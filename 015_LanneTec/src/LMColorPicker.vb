@@ -91,6 +91,7 @@ Public Class LMColorPicker
         If Not fdp.DontShow Then
             fdp.ShowDialog()
         End If
+        fdp.Dispose()
 
         ' Other code can reach the open dialog through ColorPickerState while the base dialog
         ' runs.
@@ -115,6 +116,7 @@ Public Class LMColorPicker
         GetWindowRect(m_hwnd.ToInt32, windowRect)
         parentK.SetValue("ColorPickerX", windowRect.Left)
         parentK.SetValue("ColorPickerY", windowRect.Top)
+        parentK.Close()
     End Sub
 
     Sub LoadDialogPos()
@@ -129,6 +131,7 @@ Public Class LMColorPicker
         Dim top As Integer
         left = parentK.GetValue("ColorPickerX")
         top = parentK.GetValue("ColorPickerY")
+        parentK.Close()
         ' Missing values read as 0, so a zero on either axis is treated as no saved position.
         If left <> 0 And top <> 0 Then
             Dim windowRect As RECT
