@@ -106,7 +106,8 @@ Public Class LMTabGeneral
                 fini = False
 
                 ' Candidates are the prefix plus a counter, e.g. "Button1", "Button2". A candidate
-                ' is accepted only if it is a valid name, not already used and not "Page".
+                ' is accepted only if it is a valid name, not already used and not "Page". A prefix
+                ' that gives no valid name leaves the object unnamed.
                 Do While fini = False
 
                     nommable = defObjNamePrefix & compteur
@@ -117,10 +118,12 @@ Public Class LMTabGeneral
                         Else
                             compteur = compteur + 1
                         End If
+                    Else
+                        Exit Do
                     End If
 
                 Loop
-                .objectname = nommable
+                If fini Then .objectname = nommable
 
             End If
 
@@ -288,12 +291,14 @@ Public Class LMTabGeneral
                         bmp = New Bitmap(Address)
                         bmp.MakeTransparent()
                         e.Graphics.DrawImage(bmp, orbox)
+                        bmp.Dispose()
                         bmp = Nothing
                     End If
                 End If
 
 
                 Graph.DrawString(cboFrameBorder.Items(e.Index).Text, cboFrameBorder.Font, brush, orbox.X + orbox.Width + 5, orbox.Y + 1)
+                If sender.Enabled = False Then brush.Dispose()
 
             End If
         End If
@@ -342,8 +347,10 @@ Public Class LMTabGeneral
         ' Extracts the delay ant put it in the data member
         On Error GoTo bad_value
 
+        Dim newDelay = m_objet.DelayApp
+        newDelay = txtApparitionDelay.Text
         m_kernel.PushUndoModifyObject(m_objet, False)
-        m_objet.DelayApp = txtApparitionDelay.Text
+        m_objet.DelayApp = newDelay
         Exit Sub
 
 ' Cancel restores the text box's last edit and lets focus leave. OK keeps focus in the field.
@@ -368,8 +375,10 @@ bad_value:
         ' Extrait le délai et le met dans la propriété concernée
         On Error GoTo bad_value
 
+        Dim newDelay = m_objet.DelayDisp
+        newDelay = txtDisparitionDelay.Text
         m_kernel.PushUndoModifyObject(m_objet, False)
-        m_objet.DelayDisp = txtDisparitionDelay.Text
+        m_objet.DelayDisp = newDelay
         Exit Sub
 
 ' Cancel restores the text box's last edit and lets focus leave. OK keeps focus in the field.
