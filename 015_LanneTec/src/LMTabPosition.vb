@@ -212,7 +212,8 @@ Partial Public Class LMTabPosition
                     ' m_propWsurH 1.5 gives a height of 200. m_propWsurH must be nonzero whenever
                     ' m_proportionnal is set.
                     m_object.h = CInt(dummyw * 1 / m_propWsurH)
-                    txtPosHeight.Text = m_object.h
+                    m_object.CalculElementToFullSize(0, 0, 0, 0, dummya, dummyb, dummyw, dummyh)
+                    txtPosHeight.Text = dummyh
                 Else
                     m_object.w = dummyw
                 End If
@@ -237,7 +238,9 @@ Partial Public Class LMTabPosition
         If e.KeyCode = Keys.Escape Then
             ' Escape discards the typed text and restores the stored width without touching the
             ' object.
-            txtPosWidth.Text = m_object.w.ToString
+            Dim dummya, dummyb, dummyw, dummyh As Integer
+            m_object.CalculElementToFullSize(0, 0, 0, 0, dummya, dummyb, dummyw, dummyh)
+            txtPosWidth.Text = dummyw.ToString
             txtPosWidth.SelectionStart = txtPosWidth.Text.Length
         End If
     End Sub
@@ -260,7 +263,8 @@ Partial Public Class LMTabPosition
                     ' m_propWsurH 1.5 gives a width of 300.
                     m_object.w = CInt(dummyh * m_propWsurH)
                     m_object.h = dummyh
-                    txtPosWidth.Text = m_object.w
+                    m_object.CalculElementToFullSize(0, 0, 0, 0, dummya, dummyb, dummyw, dummyh)
+                    txtPosWidth.Text = dummyw
                 Else
                     m_object.h = dummyh
                 End If
@@ -281,7 +285,9 @@ Partial Public Class LMTabPosition
             txtPosHeight_LostFocus(Nothing, Nothing)
         End If
         If e.KeyCode = Keys.Escape Then
-            txtPosHeight.Text = m_object.h.ToString
+            Dim dummya, dummyb, dummyw, dummyh As Integer
+            m_object.CalculElementToFullSize(0, 0, 0, 0, dummya, dummyb, dummyw, dummyh)
+            txtPosHeight.Text = dummyh.ToString
             txtPosHeight.SelectionStart = txtPosHeight.Text.Length
         End If
     End Sub
@@ -342,14 +348,14 @@ Partial Public Class LMTabPosition
         ' is off.
         txtPosMinHeight.Enabled = m_enableAutoHeight And chkAutoHeight.Checked
 
-        ' This repeats the width rule from InitTP and runs after it, so the final enabled state of
-        ' txtPosLeft comes from this rule rather than from the XY rule.
+        ' This repeats the width rule from InitTP and runs after it. txtPosLeft also keeps the XY
+        ' rule, so it stays disabled when position editing is off or the object floats.
         If m_object.IsFullWidth And Not LMWebCreatorCommon.Context.CoreCtx.IsMobile Then
             txtPosWidth.Enabled = False
             txtPosLeft.Enabled = False
         Else
             txtPosWidth.Enabled = m_enableWidth
-            txtPosLeft.Enabled = m_enableWidth
+            txtPosLeft.Enabled = m_enableWidth And m_enableXY And m_object.floating = FLOAT.NONE
         End If
 
         If m_enableAutoHeight Then
