@@ -170,6 +170,7 @@ Public Class LMTabRollOver
             Me.lblTitreRollOVer.Text = m_textroolover + " " + m_object.objectname
 
             lbRollOver.ItemsClear()
+            lbRollOver.Enabled = True
 
             'Si des objects possibles
             If lbRollOver.Enabled = True Then
@@ -307,6 +308,11 @@ Public Class LMTabRollOver
 
         ' Ignores check changes until the list has been built from the script.
         If m_blnInitDone Then
+
+            ' Uses the current object name in case it was renamed after Init.
+            If m_ObjectName <> m_object.objectname Then
+                m_ObjectName = m_object.objectname
+            End If
 
             ' The script is pushed inside the undo mark before it is rewritten, so the whole
             ' change undoes as one step.
