@@ -88,7 +88,7 @@ Imports System.Resources
                 ' The suffix is taken off so the frame object can be looked up by its own name,
                 ' for example "Frame1Inner" becomes "Frame1".
                 If strNameFromWinName.EndsWith("Inner") Then
-                    strNameFromWinName = strNameFromWinName.Replace("Inner", "")
+                    strNameFromWinName = strNameFromWinName.Substring(0, strNameFromWinName.Length - "Inner".Length)
                 End If
 
                 m_kernel.GetObjectFromName(strNameFromWinName, objIFrameNameFromWindowName)
@@ -327,6 +327,7 @@ Imports System.Resources
             m_branch.LinkTo = dlg.PageName
             ManageControlStates()
         End If
+        dlg.Dispose()
 
     End Sub
 
@@ -395,6 +396,7 @@ Imports System.Resources
             m_branch.LinkTo = "GADGET : " & m_branch.GadgetID
             ManageControlStates()
         End If
+        dlg.Dispose()
 
     End Sub
 
@@ -836,7 +838,7 @@ Imports System.Resources
 
                     strNameFromWinName = m_branch.BrowserWindowName
                     If strNameFromWinName.EndsWith("Inner") Then
-                        strNameFromWinName = strNameFromWinName.Replace("Inner", "")
+                        strNameFromWinName = strNameFromWinName.Substring(0, strNameFromWinName.Length - "Inner".Length)
                     End If
                     If cboIFrameName.Items.Contains(strNameFromWinName) Then
                         cboIFrameName.Text = strNameFromWinName
@@ -914,10 +916,13 @@ Imports System.Resources
     End Sub
 
     Private Sub cboIFrameName_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboIFrameName.SelectedIndexChanged
-        If cboIFrameName.SelectedIndex <> -1 Then
+        If m_blnInitDone = True AndAlso cboIFrameName.SelectedIndex <> -1 Then
             ' The frame name is stored with the "Inner" suffix, the same way as in
             ' cboTarget_SelectedIndexChanged.
-            m_branch.BrowserWindowName = cboIFrameName.Text & "Inner"
+            If m_branch.BrowserWindowName <> cboIFrameName.Text & "Inner" Then
+                m_kernel.PushUndoLink(m_branch, False)
+                m_branch.BrowserWindowName = cboIFrameName.Text & "Inner"
+            End If
         End If
     End Sub
 
