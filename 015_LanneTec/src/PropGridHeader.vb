@@ -34,6 +34,7 @@ Partial Public Class PropGridHeader
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
         ' Height stays 26 whatever size the layout asks for.
         Me.Height = 26
