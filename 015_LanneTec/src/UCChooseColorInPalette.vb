@@ -48,11 +48,12 @@ Public Class UCChooseColorInPalette
             Return lTrans
         End If
 
+        Dim lName As String
         If (m_argbColor) Then
             ' Minus one because item 0 is the ARGB entry, not a palette colour.
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, lName)
         Else
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, lName)
         End If
 
         Dim lTransp As Integer
@@ -87,10 +88,11 @@ Public Class UCChooseColorInPalette
             Return lR
         End If
 
+        Dim lName As String
         If (m_argbColor) Then
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, lName)
         Else
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, lName)
         End If
         Return lR
     End Function
@@ -121,10 +123,11 @@ Public Class UCChooseColorInPalette
             Return lG
         End If
 
+        Dim lName As String
         If (m_argbColor) Then
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, lName)
         Else
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, lName)
         End If
 
         Return lG
@@ -156,10 +159,11 @@ Public Class UCChooseColorInPalette
         End If
 
 
+        Dim lName As String
         If (m_argbColor) Then
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, lName)
         Else
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, lName)
         End If
 
         Return lB
@@ -191,10 +195,11 @@ Public Class UCChooseColorInPalette
             Return lPercentTransparency2
         End If
 
+        Dim lName As String
         If (m_argbColor) Then
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex - 1, lR, lG, lB, lPercentTransparency, lName)
         Else
-            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, Me.Name)
+            Call m_kernel.GetMaskColorAt(Me.ListBoxPalette.SelectedIndex, lR, lG, lB, lPercentTransparency, lName)
         End If
         Return lPercentTransparency
     End Function
@@ -338,6 +343,7 @@ Public Class UCChooseColorInPalette
         g.DrawRectangle(Pens.Black, e.Bounds.X + 1, e.Bounds.Y + 1, 22, 12)
 
         g.FillRectangle(b, e.Bounds.X + 2, e.Bounds.Y + 2, 21, 11)
+        b.Dispose()
 
         ' Index 0 never shows a percentage, so the ARGB entry gets no label.
         If lpercentTransp <> 0 And Me.Enabled And e.Index > 0 Then
@@ -355,6 +361,8 @@ Public Class UCChooseColorInPalette
 
             ' This centres the text inside the 22x12 outline.
             e.Graphics.DrawString(lTransparencyInPercent, font, b, e.Bounds.X + 1 + (22 - textSize.Width) / 2 + 1, e.Bounds.Y + 1 + (12 - textSize.Height) / 2)
+            b.Dispose()
+            font.Dispose()
 
         End If
 
@@ -369,6 +377,7 @@ Public Class UCChooseColorInPalette
         End If
 
         g.DrawString(VBHelpers.ConvertColorName(lName), Me.ListBoxPalette.Font, b, e.Bounds.X + 24, e.Bounds.Y + 1)
+        If Not (Me.Enabled) Then b.Dispose()
 
 
         ' The ARGB entry gets a raised 17-pixel-wide button at the right edge, drawn with light
