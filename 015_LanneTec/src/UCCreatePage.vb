@@ -61,8 +61,8 @@ Public Class UCCreatePage
                     parentpanel.Focus()
                     MyBase.WndProc(m)
                 Case WM_SETFOCUS
-                    ' Focus arriving here is forwarded to the application kernel when one exists.
-                    If AppCtx.Kernel Is Nothing = False Then AppCtx.Kernel.SetFocus()
+                    ' Focus arriving here is forwarded to the hosted kernel when one exists.
+                    If m_kernel Is Nothing = False Then m_kernel.SetFocus()
                     MyBase.WndProc(m)
 
                 Case WM_GETDLGCODE
@@ -192,6 +192,7 @@ Public Class UCCreatePage
         Me.cboLanguage.Items.Add(New LangItem(Me, "French"))
         Me.cboLanguage.Items.Add(New LangItem(Me, "German"))
         Me.cboLanguage.Items.Add(New LangItem(Me, "Spanish"))
+        Me.cboLanguage.Items.Add(New LangItem(Me, "Vietnamese"))
 
         ' Library base name up to the first dot, so abc.lml gives abc. It is compared below with
         ' each style's file name cut the same way.
@@ -1263,9 +1264,12 @@ Public Class UCCreatePage
         ' and restored after it, so the preview page and its files land in the preview folder.
         workstr = AppCtx.Kernel.ScnPath
         AppCtx.Kernel.ScnPath = m_pathpreview
-        AppCtx.Kernel.SetupjQTempDir()
-        strfilename = CreatePage()
-        AppCtx.Kernel.ScnPath = workstr
+        Try
+            AppCtx.Kernel.SetupjQTempDir()
+            strfilename = CreatePage()
+        Finally
+            AppCtx.Kernel.ScnPath = workstr
+        End Try
         ' Runs after the project path is restored. It copies an existing project's *.LMPAL
         ' palettes into the preview folder; a new project skips this.
         If Not bNewProject Then CopyPalettes(AppCtx.Kernel.ScnPath, m_pathpreview)
@@ -1316,7 +1320,7 @@ Public Class UCCreatePage
         ' The palette control is bound to the new kernel only after the page has loaded.
         UcPalette1.Init(m_kernelPreview)
 
-        generateWaitingDialog.Hide()
+        generateWaitingDialog.Close()
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -1579,6 +1583,7 @@ Public Class UCCreatePage
             Dim transparentSelectionColor As Color = Color.FromArgb(150, SystemColors.Highlight.R, SystemColors.Highlight.G, SystemColors.Highlight.B)
             selectionBrush = New System.Drawing.SolidBrush(transparentSelectionColor)
             graph.FillRectangle(selectionBrush, e.Bounds)
+            selectionBrush.Dispose()
         Else
             brushfont = SystemBrushes.WindowText
         End If
@@ -1645,7 +1650,7 @@ Public Class UCCreatePage
             If Me.ListViewPage.SelectedItems.Count > 0 Then
                 ' Remembers the page per style so FillListViewPage can restore it. A deselection
                 ' leaves the stored index alone.
-                curstyle.IndexPageSelect = Me.ListViewPage.SelectedItems(0).Index
+                curstyle.IndexPageSelect = Me.ListViewPage.SelectedItems(0).ImageIndex
             End If
         Catch ex As Exception
 
@@ -1824,7 +1829,7 @@ Public Class UCCreatePage
             thumb = AppCtx.Kernel.ScnPath & path & "~tn_" & lstr & ".png"
             ' The thumbnail extension follows the destination. It is .png only when a .png
             ' thumbnail for this name is already there, otherwise .gif. The template thumbnail
-            ' with the same extension is the one copied below.
+            ' with the same extension is copied below, or its .png one when it has no .gif.
             If IO.File.Exists(thumb) Then
                 tnextension = ".png"
             Else
@@ -1854,7 +1859,12 @@ Public Class UCCreatePage
         Try
             ' File.Copy does not overwrite, so an existing thumbnail is kept. That failure and a
             ' missing template thumbnail are both ignored.
-            IO.File.Copy(finf.DirectoryName & "\" & "~tn_" & Mid(finf.Name, 1, Len(finf.Name) - Len(finf.Extension)) & tnextension, thumb)
+            Dim srcthumb As String = finf.DirectoryName & "\" & "~tn_" & Mid(finf.Name, 1, Len(finf.Name) - Len(finf.Extension))
+            If tnextension = ".gif" AndAlso Not IO.File.Exists(srcthumb & ".gif") AndAlso IO.File.Exists(srcthumb & ".png") Then
+                tnextension = ".png"
+                thumb = thumb.Substring(0, thumb.Length - 4) & ".png"
+            End If
+            IO.File.Copy(srcthumb & tnextension, thumb)
         Catch ex As Exception
 
         End Try
@@ -1895,6 +1905,7 @@ Public Class UCCreatePage
         ' the project's Images folder.
         If path <> "" Then asubstitute = "."
 
+        Try
         While Not trd.EndOfStream
             str = trd.ReadLine()
             If InStr(str, ".\TH") Then
@@ -1952,7 +1963,9 @@ Public Class UCCreatePage
                 lstrdone = lstrdone & str & vbCrLf
             End If
         End While
-        trd.Close()
+        Finally
+            trd.Close()
+        End Try
         Dim trw As System.IO.StreamWriter
         ' The page is rewritten in full from the buffered text, with CRLF line ends.
         trw = New System.IO.StreamWriter(strpage, False, System.Text.Encoding.UTF8)
