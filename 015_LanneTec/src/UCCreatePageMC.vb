@@ -34,6 +34,7 @@ Public Class UCCreatePageMC
         cboLanguage.Items.Add(New LangItem(Me, "French"))
         cboLanguage.Items.Add(New LangItem(Me, "German"))
         cboLanguage.Items.Add(New LangItem(Me, "Spanish"))
+        cboLanguage.Items.Add(New LangItem(Me, "Vietnamese"))
 
         Kernel.GetApplicationData("LMLFilename", m_fromlib)
         ' Cuts the library name at its first ".", e.g. "mc-shop.lml" becomes "mc-shop". Style file
@@ -695,8 +696,12 @@ Public Class UCCreatePageMC
         ' and the page lands there. It must be restored before CopyPalettes, which uses the real
         ' project folder as its source.
         Kernel.ScnPath = m_pathpreview
-        Dim pagename As String = CreatePage()
-        Kernel.ScnPath = sav_scnpath
+        Dim pagename As String
+        Try
+            pagename = CreatePage()
+        Finally
+            Kernel.ScnPath = sav_scnpath
+        End Try
 
 
         If bNewProject = False Then
@@ -775,6 +780,7 @@ Public Class UCCreatePageMC
         UcPalette1.Init(m_kernelPreview)
 
         form.Hide()
+        form.Close()
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub DestroyPreview()
@@ -959,6 +965,7 @@ Public Class UCCreatePageMC
             Dim rgbColor As Color = Color.FromArgb(150, System.Drawing.SystemColors.Highlight.R, System.Drawing.SystemColors.Highlight.G, System.Drawing.SystemColors.Highlight.B)
             Dim backColor As SolidBrush = New SolidBrush(rgbColor)
             g.FillRectangle(backColor, e.Bounds)
+            backColor.Dispose()
         Else
             textBrush = SystemBrushes.WindowText
         End If
@@ -1143,9 +1150,14 @@ Public Class UCCreatePageMC
             Try
 
                 ' The source is the template's own thumbnail, e.g. template "P\contact.pag" gives
-                ' "P\~tn_contact.gif". File.Copy does not overwrite, so an existing thumbnail is
-                ' kept and the error is ignored.
-                System.IO.File.Copy(f.DirectoryName + "\" + "~tn_" + Mid(f.Name, 1, Len(f.Name) - Len(f.Extension)) + thumbext, thumbname)
+                ' "P\~tn_contact.gif", or its .png one when it has no .gif. File.Copy does not
+                ' overwrite, so an existing thumbnail is kept and the error is ignored.
+                Dim srcthumb As String = f.DirectoryName + "\" + "~tn_" + Mid(f.Name, 1, Len(f.Name) - Len(f.Extension))
+                If thumbext = ".gif" AndAlso Not System.IO.File.Exists(srcthumb + ".gif") AndAlso System.IO.File.Exists(srcthumb + ".png") Then
+                    thumbext = ".png"
+                    thumbname = thumbname.Substring(0, thumbname.Length - 4) + ".png"
+                End If
+                System.IO.File.Copy(srcthumb + thumbext, thumbname)
             Catch ex As Exception
             End Try
         End If
