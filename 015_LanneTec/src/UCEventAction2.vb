@@ -364,10 +364,16 @@ Public Class UCEventAction2
             End If
             lo.GetActionsName(actname)
             If IsNothing(actname) Then Exit Sub
+            Dim actdesc() As String
+            lo.GetActionsDescription(actdesc)
+            If IsNothing(actdesc) Then Exit Sub
+            Dim actind As Integer
+            actind = Array.IndexOf(actdesc, CStr(lbEAActions.SelectedItem))
+            If actind < 0 Or actind > UBound(actname) Then Exit Sub
             Dim strtmp As String
             ' The event name is taken by the combo index. This works because the combo was filled
             ' from m_ListEventsDescription in the same order as m_ListEventsName.
-            strtmp = m_ListEventsName(cbEAEvents.SelectedIndex) + " : " + lo.objectname + "." + actname(lbEAActions.SelectedIndex)
+            strtmp = m_ListEventsName(cbEAEvents.SelectedIndex) + " : " + lo.objectname + "." + actname(actind)
             ' The same pair is never listed twice.
             If Not CheckIsAlreadyInList(strtmp) Then
                 lbEventAction.Items.Add(strtmp)
