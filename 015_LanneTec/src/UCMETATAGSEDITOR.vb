@@ -55,5 +55,6 @@ Public Class UCMetatagsEditor
         If Metagenerator.blnOkPressed = True Then
             Txt.Text = Metagenerator.generatedtexte
         End If
+        Metagenerator.Dispose()
     End Sub
 End Class
