@@ -335,12 +335,16 @@ Partial Public Class UCPalette
                 ' as 15x32, 15x7 and 15x7 at y offsets 1, 34 and 42.
                 sb = New SolidBrush(Color.FromArgb(ps.r(0), ps.g(0), ps.b(0)))
                 g.FillRectangle(sb, e.Bounds.X + 1, e.Bounds.Y + 1, 32, 48)
+                sb.Dispose()
                 sb = New SolidBrush(Color.FromArgb(ps.r(1), ps.g(1), ps.b(1)))
                 g.FillRectangle(sb, e.Bounds.X + 1 + 33, e.Bounds.Y + 1, 15, 32)
+                sb.Dispose()
                 sb = New SolidBrush(Color.FromArgb(ps.r(2), ps.g(2), ps.b(2)))
                 g.FillRectangle(sb, e.Bounds.X + 1 + 33, e.Bounds.Y + 1 + 33, 15, 7)
+                sb.Dispose()
                 sb = New SolidBrush(Color.FromArgb(ps.r(3), ps.g(3), ps.b(3)))
                 g.FillRectangle(sb, e.Bounds.X + 1 + 33, e.Bounds.Y + 1 + 41, 15, 7)
+                sb.Dispose()
             End If
         Catch
         End Try
@@ -356,6 +360,7 @@ Partial Public Class UCPalette
         End If
         ' The text starts at x+55, to the right of the 49-pixel swatch.
         g.DrawString(cboStyles.Items(e.Index), cboStyles.Font, sb, e.Bounds.X + 55, e.Bounds.Y + 18)
+        If Not Me.Enabled Then sb.Dispose()
     End Sub
 
 #End Region
@@ -374,6 +379,7 @@ Partial Public Class UCPalette
                 RefreshColors()
                 m_kernel.RegenerateObjects()
             End If
+            frmP.Dispose()
         End If
     End Sub
 
@@ -447,8 +453,9 @@ Partial Public Class UCPalette
                 line = PathUtilities.FileToAbsolutePath(apppath, line)
                 Try
                     If IO.File.Exists(line) Then
-                        Dim bm As Bitmap = Bitmap.FromFile(line)
-                        Me.ImageListStyleThumbs.Images.Add(bm)
+                        Using bm As Bitmap = Bitmap.FromFile(line)
+                            Me.ImageListStyleThumbs.Images.Add(New Bitmap(bm))
+                        End Using
                         ps.tnIdx = Me.ImageListStyleThumbs.Images.Count - 1
                     Else
                         line = ""
