@@ -32,13 +32,13 @@ Public Class UCjQueryCSSSwatchs
         End If
         ' Index 0 is the fallback when itemsel matches no item value. This throws if GetSwatchs
         ' returned no items. Since init is already flagged done, this raises SelectionChanged.
-        ComboTheme.SelectedIndex = 0
         For Each item As CManagejQuery.cItem In ComboTheme.Items
             If item.value = itemsel Then
                 ComboTheme.SelectedItem = item
                 Exit Sub
             End If
         Next
+        ComboTheme.SelectedIndex = 0
     End Sub
 
     Public Property Label As String
