@@ -109,7 +109,7 @@ Public Class UCjQueryIcon
 
 			' The disabled grey overrides the selection colour.
 			If Me.Enabled = False Then
-				Couleur = New SolidBrush(System.Drawing.Color.FromArgb(255, 192, 192, 192))
+				Couleur = Brushes.Silver
 			End If
 
 			Dim itm As cItem = ComboIcon.Items(e.Index)
