@@ -79,7 +79,7 @@ Public Class Util
 
     Function GetNewPageFromLibrairie(ByVal parent As Control, ByRef pagename As String, ByRef newPageWebExtension As String) As Boolean
         If Context.CoreCtx.IsMobile = False Then
-            Dim formLibrairie As New FormSelectPage2
+            Using formLibrairie As New FormSelectPage2
             Dim parentform As System.Windows.Forms.Form
             ' The dialog owner is the first open form, not parent. At least one form must be open.
             parentform = Application.OpenForms.Item(0)
@@ -91,8 +91,9 @@ Public Class Util
             newPageWebExtension = formLibrairie.UCCreatePage.cboExtention.Text
             ' The kernel is notified only after the user confirms a page.
             Context.AppCtx.Kernel.SendEventSave(pagename)
+            End Using
         Else
-            Dim formLibrairie As New FormSelectPageMC
+            Using formLibrairie As New FormSelectPageMC
             Dim parentform As System.Windows.Forms.Form
             parentform = Application.OpenForms.Item(0)
             If formLibrairie.ShowDialog(parentform) <> Windows.Forms.DialogResult.OK Then
@@ -103,7 +104,7 @@ Public Class Util
             newPageWebExtension = formLibrairie.UCCreatePageMC.cboExtention.Text
             Context.AppCtx.Kernel.SendEventSave(pagename)
 
-
+            End Using
         End If
 
 
@@ -113,7 +114,7 @@ Public Class Util
     Function GetNewProjectFromLibrairie(ByVal parent As Control, ByVal kernel As LMHypKernelWrp11.CLMKernel, ByRef projectname As String, ByRef ext As String, ByVal lang As String, ByVal slang As String, ByRef justOpenProject As Boolean, ByRef TemplateCreatorPicked As Boolean) As Boolean
         Dim ret As Windows.Forms.DialogResult
         If Context.CoreCtx.IsMobile = False Then
-            Dim formLibrairie As New FormSelectProject3(kernel)
+            Using formLibrairie As New FormSelectProject3(kernel)
             Dim parentform As System.Windows.Forms.Form
             parentform = Application.OpenForms.Item(0)
             ret = formLibrairie.ShowDialog(parentform)
@@ -130,8 +131,9 @@ Public Class Util
             ' Only the desktop branch sets justOpenProject. The mobile branch leaves it and
             ' TemplateCreatorPicked unchanged.
             justOpenProject = formLibrairie.GetOnlyCopiedProject
+            End Using
         Else
-            Dim formLibrairie As New FormSelectProjectMC(kernel)
+            Using formLibrairie As New FormSelectProjectMC(kernel)
             Dim parentform As System.Windows.Forms.Form
             parentform = Application.OpenForms.Item(0)
             ret = formLibrairie.ShowDialog(parentform)
@@ -142,6 +144,7 @@ Public Class Util
 
             projectname = formLibrairie.GetProjectFilename()
             ext = formLibrairie.UCCreatePageMC.cboExtention.Text
+            End Using
         End If
 
         Return True
@@ -149,7 +152,7 @@ Public Class Util
 
 
     Function GetSoundFromLibrairie(ByVal parent As Control, ByRef soundname As String) As Boolean
-        Dim formLibrairie As New FormSelectSound
+        Using formLibrairie As New FormSelectSound
         Dim parentform As System.Windows.Forms.Form
         parentform = Application.OpenForms.Item(0)
         If formLibrairie.ShowDialog(parentform) <> Windows.Forms.DialogResult.OK Then
@@ -163,10 +166,11 @@ Public Class Util
             End If
             Return True
         End If
+        End Using
     End Function
 
     Function GetImageTileFromLibrairie(ByVal parent As Control, ByRef libimage As FormSelectImage.LibImage) As Boolean
-        Dim formLibrairie As New FormSelectImage
+        Using formLibrairie As New FormSelectImage
         formLibrairie.m_Tile = True
         Dim parentform As System.Windows.Forms.Form
         parentform = Application.OpenForms.Item(0)
@@ -181,6 +185,7 @@ Public Class Util
             End If
             Return True
         End If
+        End Using
     End Function
 
     ''' <summary>
