@@ -111,13 +111,15 @@ Imports System.Text
     End Function
 
     Public Function ChooseFont(ByVal kernel As CLMKernel, ByRef logfontstr As String) As Boolean
-        Dim FormChooseFont As New FormChooseFont(kernel)
-        Return FormChooseFont.ChooseFontStr(logfontstr)
+        Using FormChooseFont As New FormChooseFont(kernel)
+            Return FormChooseFont.ChooseFontStr(logfontstr)
+        End Using
     End Function
 
     Public Function ChooseFontNoColor(ByVal kernel As CLMKernel, ByRef logfontstr As String) As Boolean
-        Dim FormChooseFont As New FormChooseFont(kernel)
-        Return FormChooseFont.ChooseFontNoColorStr(logfontstr)
+        Using FormChooseFont As New FormChooseFont(kernel)
+            Return FormChooseFont.ChooseFontNoColorStr(logfontstr)
+        End Using
     End Function
 
     Public Shared Function ConvertColorName(ByVal name As String) As String
@@ -202,9 +204,10 @@ Imports System.Text
             filenamedest = filenamedest & finfoSrc.Name
             FileCopy(filenamesrc, filenamedest)
         Catch e As Exception
+            If Not File.Exists(filenamedest) Then Return False
         End Try
-        ' True is returned whenever the dialog was not cancelled, even if creating the folder or
-        ' copying threw. If CreateDirectory throws, filenamedest holds only the folder path.
+        ' False is returned if creating the folder or copying threw and no copy is in place, as
+        ' when CreateDirectory throws and filenamedest holds only the folder path.
         Return True
     End Function
 
@@ -292,19 +295,28 @@ Imports System.Text
                                     ByVal RefFontSize As Single) As Single
         Dim tbref As New Windows.Forms.TextBox
         Dim tbtest As New Windows.Forms.TextBox
-        tbref.Font = New Font(RefFont, RefFontSize)
+        Dim fRef As New Font(RefFont, RefFontSize)
+        Dim fTest As Font = Nothing
+        tbref.Font = fRef
         ' Steps down from 20 pt by 0.75 (20, 19.25, 18.5, ...) until a TextBox in EditFont is no
         ' taller than one in RefFont at RefFontSize.
         Dim i As Single = 20
         ' If even 1.25 pt is too tall, the loop ends with i at 0.5.
         While i >= 1
-            tbtest.Font = New Font(EditFont, i)
+            Dim fNew As New Font(EditFont, i)
+            tbtest.Font = fNew
+            If fTest IsNot Nothing Then fTest.Dispose()
+            fTest = fNew
             If tbtest.Height <= tbref.Height Then
                 Exit While
             End If
             i = i - 0.75F
         End While
         GetEditFontSize = i + 0.0000001F
+        tbtest.Dispose()
+        tbref.Dispose()
+        fRef.Dispose()
+        If fTest IsNot Nothing Then fTest.Dispose()
     End Function
 
     Public Shared Sub WriteInitLogMessage(ByVal msg As String, Optional ByVal reset As Boolean = False)
@@ -388,7 +400,7 @@ Imports System.Text
         Dim val1, val2 As Integer
         Dim byteCount As Integer = CType(Value.Length / 2, Integer)
         Dim sr As StringReader = New StringReader(Value)
-        Dim arrReturn(byteCount) As Byte
+        Dim arrReturn(byteCount - 1) As Byte
         Dim i As Integer = 0
         Dim j As Integer = 0
         Try
