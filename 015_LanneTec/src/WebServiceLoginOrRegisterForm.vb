@@ -25,12 +25,16 @@ Public Class WebServiceLoginOrRegisterForm
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         End If
+        f.Dispose()
     End Sub
 
     Private Sub RegisterButton_Click(sender As Object, e As EventArgs) Handles RegisterButton.Click
         ' This form closes whatever the registration dialog returns, and no OK is set on this
         ' path.
-        Dim registerResult As Integer = New WebServiceRegisterForm(webServicesManager, "", "").ShowDialog()
+        Dim registerResult As Integer
+        Using registerForm As New WebServiceRegisterForm(webServicesManager, "", "")
+            registerResult = registerForm.ShowDialog()
+        End Using
         Me.Close()
     End Sub
 End Class
