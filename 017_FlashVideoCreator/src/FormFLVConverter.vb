@@ -308,6 +308,7 @@ Public Class FormFLVConverter
 
         Dim fi As New FileInfo(filename)
         Dim act_path As String
+        Dim copied As Boolean = False
 
         exe_path = fileinfo.Directory.FullName + "\lmplayer.swf"
         ' The player is copied next to the video so that "file=" with a bare name resolves
@@ -316,6 +317,7 @@ Public Class FormFLVConverter
 
         Try
             File.Copy(exe_path, act_path)
+            copied = True
         Catch
         End Try
 
@@ -324,9 +326,9 @@ Public Class FormFLVConverter
         Catch ex As Exception
         End Try
 
-        ' The file at act_path is deleted by the next ResetPlayer or on close, whether or not
+        ' The file at act_path is deleted by the next ResetPlayer or on close, only if
         ' this call copied it.
-        fi_ToRemove = New FileInfo(act_path)
+        If copied Then fi_ToRemove = New FileInfo(act_path)
     End Sub
 
     Private Sub ButClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButClose.Click
@@ -346,6 +348,7 @@ Public Class FormFLVConverter
             Dim strInput As String
             Input(fileno, strInput)
             Input(fileno, strInput)
+            FileClose(fileno)
 
             ' Only the second input item is used, from its sixth character on. For example,
             ' "lang=fr-CA" gives "fr-CA". If the file is missing or unreadable, "en-CA" stays.
