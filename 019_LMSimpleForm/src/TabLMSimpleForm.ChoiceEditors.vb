@@ -252,6 +252,7 @@ Partial Public Class TabLMSimpleForm
     Dim selElt As Integer
 
     If EditSelectNewChoice.Text <> "" Then
+      PushUndo()
       ' The new choice is appended at the end of the array.
       m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Add(EditSelectNewChoice.Text)
       EditSelectNewChoice.Text = ""
@@ -432,6 +433,7 @@ Partial Public Class TabLMSimpleForm
   Private Sub FillCheckboxDefaultChoiceComboBox()
     Dim numoptions As Integer
     Dim txtItem As String
+    Dim wasInitializing As Boolean = panelInitializing
 
     EditCheckboxDefaultChoice.Items.Clear()
 
@@ -442,6 +444,7 @@ Partial Public Class TabLMSimpleForm
 
     ' For checkboxes, defaultValue is a JSON array, not a string. Each item is compared with every
     ' stored default, and the last matching item ends up selected, since the combo shows only one.
+    panelInitializing = True
     For i = 0 To EditCheckboxDefaultChoice.Items.Count - 1
       txtItem = EditCheckboxDefaultChoice.Items.Item(i).ToString
 
@@ -451,6 +454,7 @@ Partial Public Class TabLMSimpleForm
         End If
       Next
     Next
+    panelInitializing = wasInitializing
   End Sub
 
   Private Sub EditSelectDefaultChoice_SelectedIndexChanged(sender As Object, e As EventArgs) Handles EditSelectDefaultChoice.SelectedIndexChanged
@@ -605,6 +609,7 @@ Partial Public Class TabLMSimpleForm
     Dim selElt As Integer
 
     If EditRadioNewChoice.Text <> "" Then
+      PushUndo()
       m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Add(EditRadioNewChoice.Text)
       EditRadioNewChoice.Text = ""
       EditRadioNewChoice.Focus()
@@ -773,6 +778,7 @@ Partial Public Class TabLMSimpleForm
     Dim selElt As Integer
 
     If EditCheckboxNewChoice.Text <> "" Then
+      PushUndo()
       m_form.m_content("elements")(ElementsListbox.SelectedIndex)("choices").Add(EditCheckboxNewChoice.Text)
       EditCheckboxNewChoice.Text = ""
       EditCheckboxNewChoice.Focus()
