@@ -221,6 +221,7 @@ Public Class ItemStyleConfigurationUserControl
             font.fontcolorStr = fontStr
             RegenerateObject()
         End If
+        formFont.Dispose()
     End Sub
     Private Sub HoverFontButton_Click(sender As Object, e As EventArgs) Handles HoverFontButton.Click
         Dim formFont As New FormChooseFont(m_simpleMenu.GetKernel())
@@ -231,6 +232,7 @@ Public Class ItemStyleConfigurationUserControl
             font.fontcolorStr = fontStr
             RegenerateObject()
         End If
+        formFont.Dispose()
     End Sub
     Private Sub GradientComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles GradientComboBox.SelectedIndexChanged
         If m_init Then
