@@ -30,6 +30,7 @@ Partial Public Class TabLMSimpleForm
         logFont.fontcolorStr = m_form.m_content("config")("textfontcolorStr").ToString()
         Dim fc As New LanneTec.FormChooseFont(m_kernel)
         fc.ChooseFontStr(logFont.fontcolorStr)
+        fc.Dispose()
         m_form.m_content("config")("textfontcolorStr") = logFont.fontcolorStr
         m_kernel.ReflectPropertyChange(m_objwrp.objectname)
         m_form.ReGenerate()
@@ -43,6 +44,7 @@ Partial Public Class TabLMSimpleForm
         logFont.fontcolorStr = m_form.m_content("config")("submitfontcolorStr").ToString()
         Dim fc As New LanneTec.FormChooseFont(m_kernel)
         fc.ChooseFontStr(logFont.fontcolorStr)
+        fc.Dispose()
         m_form.m_content("config")("submitfontcolorStr") = logFont.fontcolorStr
         m_kernel.ReflectPropertyChange(m_objwrp.objectname)
         m_form.ReGenerate()
