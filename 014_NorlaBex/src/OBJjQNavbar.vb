@@ -271,7 +271,9 @@ Public Class OBJjQNavbar
 		ls_button_font = "color: rgb(" & (OriginalfontColor.R) & ", " & (OriginalfontColor.G) & ", " & (OriginalfontColor.B) & ") !important; text-shadow: 0 0px;" 'NORMAL
 		ls_button_fontName = "font-weight: " & font_theme.lfWeight & ";"
 		ls_button_fontFamily = "font-family: """ & font_theme.lfFaceName.Replace("~", " ") & """;"
-		ls_button_fontSize = "font-size: " & font_theme.CreateFont().Size & "px !important;"
+		Using fnt As Font = font_theme.CreateFont()
+			ls_button_fontSize = "font-size: " & fnt.Size & "px !important;"
+		End Using
 		If (font_theme.lfItalic = 1) Then ls_button_fontStyle = "font-style: italic;" '' bizzare la forme lettre penché derriere les cotes me deplait
 		If (font_theme.lfUnderline = 1) Then ls_button_fontDecoration = "text-decoration: underline;" '' bizzare la ligne passent devant et pas derriere le texte
 		' Buildup
