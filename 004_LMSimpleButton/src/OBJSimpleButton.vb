@@ -444,7 +444,9 @@ Public Class OBJSimpleButton
         style.Add("font-weight", m_textFont.lfWeight)
         ' Tildes in the face name become spaces, and the whole name is quoted for CSS.
         style.Add("font-family", String.Concat("""", m_textFont.lfFaceName.Replace("~", " "), """"))
-        style.Add("font-size", m_textFont.CreateFont().Size & "px !important")
+        Using fnt As System.Drawing.Font = m_textFont.CreateFont()
+            style.Add("font-size", fnt.Size & "px !important")
+        End Using
         style.Add("color", "rgb(" + m_textFont.col.R.ToString() + ", " + m_textFont.col.G.ToString() + ", " + m_textFont.col.B.ToString() + "); text-shadow: 0 0px")
 
         strCSSObj = updateStrCSSObj(strCSSObj, style, Nothing) & vbCrLf
