@@ -293,6 +293,7 @@ Public Class TabSimpleMenu
             m_simplemenu.MenuConfiguration = configElementsForm.GetMenuConfiguration()
             m_simplemenu.HasChanged(True)
         End If
+        configElementsForm.Dispose()
     End Sub
 
     Private Sub ConfigureStyleButton_Click(sender As System.Object, e As System.EventArgs) Handles ConfigureStyleButton.Click
@@ -303,6 +304,7 @@ Public Class TabSimpleMenu
         If result = DialogResult.Yes Then
             m_simplemenu.HasChanged(True)
         End If
+        configStyleForm.Dispose()
     End Sub
 
 End Class
