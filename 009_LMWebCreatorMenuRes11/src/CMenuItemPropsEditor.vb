@@ -221,7 +221,9 @@ Public Class CMenuItemLinkEditor
         If f.ShowDialog = DialogResult.OK Then
             ' The new-window flag is cleared when the link target cannot open in a new window.
             ' This is done before copying, so no item receives that combination.
-            If Not lk.IsCanOpenInNewWindow(branch.LinkTo) Then
+            Dim edited As New CLink
+            edited.branch = branch
+            If Not edited.IsCanOpenInNewWindow(branch.LinkTo) Then
                 branch.BrowserOpenInNewWindow = False
             End If
             If TypeOf context.Instance Is Array Then
