@@ -91,6 +91,7 @@ Public Class CMenuItemRollOverEditor
             End If
         End If
 
+        sr.Dispose()
         Return (value)
     End Function
 
@@ -142,6 +143,7 @@ Public Class CMenuItemEventActionEditor
 
         End If
 
+        sr.Dispose()
         Return (value)
     End Function
 
