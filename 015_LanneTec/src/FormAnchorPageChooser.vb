@@ -207,8 +207,9 @@ Public Class FormAnchorPageChooser
             If images(u) = 0 Then
                 m_images.Add(Nothing)
             Else
-                Dim bmp As System.Drawing.Bitmap = System.Drawing.Image.FromHbitmap(New System.IntPtr(images(u)))
-                bmp = bmp.Clone()
+                Dim src As System.Drawing.Bitmap = System.Drawing.Image.FromHbitmap(New System.IntPtr(images(u)))
+                Dim bmp As System.Drawing.Bitmap = CType(src.Clone(), System.Drawing.Bitmap)
+                src.Dispose()
                 ' Magenta pixels become transparent so the list background shows through.
                 bmp.MakeTransparent(System.Drawing.Color.Magenta) 'on se met en transparent sur cette couleur 
                 m_images.Add(bmp)
@@ -227,6 +228,7 @@ Public Class FormAnchorPageChooser
         ' Removes the first entry until the Collection is empty, keeping it in step with the
         ' cleared Items.
         While m_images.Count()
+            If Not m_images(1) Is Nothing Then CType(m_images(1), System.Drawing.Bitmap).Dispose()
             m_images.Remove(1)
         End While
     End Sub
@@ -253,6 +255,7 @@ Public Class FormAnchorPageChooser
         If (e.State And DrawItemState.Selected) <> 0 Then
             rectBrush = New SolidBrush(SystemColors.Highlight)
             e.Graphics.FillRectangle(rectBrush, e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+            rectBrush.Dispose()
             col = SystemColors.HighlightText
         Else
             e.DrawBackground()
@@ -302,6 +305,9 @@ Public Class FormAnchorPageChooser
             y = e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2
             e.Graphics.DrawString(thename, normalFont, rectBrush, x, y)
         End If
+        rectBrush.Dispose()
+        normalFont.Dispose()
+        ItalicFont.Dispose()
         If (e.State And DrawItemState.Focus) <> 0 Then
             e.DrawFocusRectangle()
         End If
@@ -333,6 +339,7 @@ Public Class FormAnchorPageChooser
                 hklm.SetValue("Y", Me.Location.Y)
             End If
             hklm.SetValue("SplitPosition", Splitter1.SplitPosition)
+            hklm.Close()
         End If
     End Sub
     Public Sub LoadWindowState()
@@ -363,6 +370,7 @@ Public Class FormAnchorPageChooser
             ' WindowState is applied after the bounds, so the restored size stays the one saved in
             ' Normal state.
             Me.WindowState = CType(hklm.GetValue("WindowState", FormWindowState.Normal), FormWindowState)
+            hklm.Close()
 
             VBHelpers.ForceOnScreen(Me)
 
@@ -410,6 +418,10 @@ Public Class FormAnchorPageChooser
 
         ' fermeture de la window
         SwitchActiveKernel(Nothing)
+        While m_images.Count <> 0
+            If Not m_images(1) Is Nothing Then CType(m_images(1), System.Drawing.Bitmap).Dispose()
+            m_images.Remove(1)
+        End While
     End Sub
 
     Private Sub lbObjects_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbObjects.DoubleClick
