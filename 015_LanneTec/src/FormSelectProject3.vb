@@ -234,6 +234,18 @@ Public Class FormSelectProject3
                 Exit Sub
             Else
 
+                'aggiunto
+                Dim libdirInfo As New System.IO.DirectoryInfo(LibPath)
+                Dim lwcfiles As System.IO.FileInfo() = libdirInfo.GetFiles("*.lwc")
+                Dim LMCfiles As System.IO.FileInfo() = libdirInfo.GetFiles("*.lmc")
+                ' The style's folder may hold at most one .lwc and one .lmc file. This is checked
+                ' before the new project folder is created, so none stays behind on this exit.
+                If lwcfiles.Length > 1 Or LMCfiles.Length > 1 Then
+                    MsgBox(m_ResMan.GetString("RES_TO_MUCH_PROJECT"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
+                    Exit Sub 'troppi progetti nel percorso
+                End If
+                'end aggiunto
+
                 Try
                     System.IO.Directory.CreateDirectory(destProjectPath)
                 Catch ex As Exception
@@ -246,19 +258,6 @@ Public Class FormSelectProject3
                     MsgBox(m_ResMan.GetString("RES_ERROR_CREATE_FOLDER"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
                     Exit Sub
                 Else
-
-                    'aggiunto
-                    Dim libdirInfo As New System.IO.DirectoryInfo(LibPath)
-                    Dim lwcfiles As System.IO.FileInfo() = libdirInfo.GetFiles("*.lwc")
-                    Dim LMCfiles As System.IO.FileInfo() = libdirInfo.GetFiles("*.lmc")
-                    ' The style's folder may hold at most one .lwc and one .lmc file. The new
-                    ' project folder already exists at this point and stays behind on this exit.
-                    If lwcfiles.Length > 1 Or LMCfiles.Length > 1 Then
-                        MsgBox(m_ResMan.GetString("RES_TO_MUCH_PROJECT"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
-                        Exit Sub 'troppi progetti nel percorso
-                    End If
-                    'end aggiunto
-
 
                     ButtonNext.Enabled = False
 
@@ -341,11 +340,11 @@ Public Class FormSelectProject3
                     ' Appends a LIB_FROM block when the style file has none.
                     If Not libWritten Then
                         libInfo = New System.IO.FileInfo(CurStyle.LibFilename)
-                        ws.WriteLine("LIB_FROM {" & vbCrLf)
-                        ws.WriteLine(libInfo.Name & vbCrLf)
-                        ws.WriteLine(CurStyle.Description & vbCrLf)
-                        ws.WriteLine(CurTheme.Theme & vbCrLf)
-                        ws.WriteLine("}" & vbCrLf)
+                        ws.Write("LIB_FROM {" & vbCrLf)
+                        ws.Write(libInfo.Name & vbCrLf)
+                        ws.Write(CurStyle.Description & vbCrLf)
+                        ws.Write(CurTheme.Theme & vbCrLf)
+                        ws.Write("}" & vbCrLf)
                     End If
                     sr.Close()
 
