@@ -31,7 +31,8 @@ Public Class UCManageNameAndAlt
         m_objet = obj
         m_kernel = kernel
         ' Tries prefix1, prefix2 and so on, and keeps the first valid name that is not taken and
-        ' is not "Page". With prefix "Image" and "Image1" taken, this gives "Image2".
+        ' is not "Page". With prefix "Image" and "Image1" taken, this gives "Image2". A prefix
+        ' that gives no valid name leaves the object unnamed.
         If m_objet.objectname = "" Then
             '-- Impose a default object name
             Dim i As Integer = 1
@@ -46,9 +47,11 @@ Public Class UCManageNameAndAlt
                     Else
                         i = i + 1
                     End If
+                Else
+                    Exit Do
                 End If
             Loop
-            m_objet.objectname = nameImg
+            If blnok Then m_objet.objectname = nameImg
         End If
         FillControls()
 
