@@ -320,6 +320,11 @@ Public Class LMTabAction
 
         ' Check changes made while ActivateForm fills the list from the script are ignored.
         If Not m_blnInitDone Then Exit Sub
+        ' Uses the current object name in case it was renamed after Init, as OK does.
+        If m_ObjectName <> m_object.objectname Then
+            RenameObjectNameInTab(m_object.objectname)
+            m_ObjectName = m_object.objectname
+        End If
         ' The undo mark and script snapshot are taken before the script is rewritten, so one check
         ' change is undone as a single step.
         m_kernel.UndoPropertyMarkBegin(False)
