@@ -93,7 +93,7 @@ Public Class LMTabjQBranch
                     ' it gives back the object name to look up in the kernel.
                     WinName = m_branch.BrowserWindowName
                     If WinName.EndsWith("Inner") Then
-                        WinName = WinName.Replace("Inner", "")
+                        WinName = WinName.Substring(0, WinName.Length - "Inner".Length)
                     End If
 
                     m_kernel.GetObjectFromName(WinName, Element)
@@ -843,7 +843,7 @@ Public Class LMTabjQBranch
 
                         w = m_branch.BrowserWindowName
                         If w.EndsWith("Inner") Then
-                            w = w.Replace("Inner", "")
+                            w = w.Substring(0, w.Length - "Inner".Length)
                         End If
 
                         If cboIFrameName.Items.Contains(w) Then
