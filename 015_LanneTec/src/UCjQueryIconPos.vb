@@ -91,7 +91,7 @@ Public Class UCjQueryIconPos
 			End If
 
 			If Me.Enabled = False Then
-				Couleur = New SolidBrush(System.Drawing.Color.FromArgb(255, 192, 192, 192))
+				Couleur = Brushes.Silver
 			End If
 
 			Try
