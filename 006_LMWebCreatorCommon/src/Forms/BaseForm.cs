@@ -105,23 +105,29 @@ namespace LMWebCreatorCommon.Forms
     {
       using (var txtRef = new TextBox())
       using (var txtEdit = new TextBox())
+      using (var refFont = new Font(RefFont, RefFontSize))
       {
-        txtRef.Font = new Font(RefFont, RefFontSize);
+        txtRef.Font = refFont;
 
         const float maxSearch = 20;
         const float step = 0.75f;
         const float epsilon = 0.0000001f;
 
         float size = maxSearch;
+        Font editFont = null;
 
         for (; size >= 1; size -= step)
         {
-          txtEdit.Font = new Font(EditFont, size);
+          var newFont = new Font(EditFont, size);
+          txtEdit.Font = newFont;
+          editFont?.Dispose();
+          editFont = newFont;
 
           if (txtEdit.Height <= txtRef.Height)
             break;
 
         }
+        editFont?.Dispose();
         // Epsilon is added to the size that the loop stopped on.
         return size + epsilon;
       }
