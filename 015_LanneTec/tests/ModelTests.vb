@@ -37,6 +37,10 @@ Public Class ModelTests
         Assert.Equal(0, m_line1.clear)
         m_kernel.Undo()
         Assert.Equal(10, m_line1.x)
+        m_line1.y = 70
+        props.IsFullWidth = True
+        props.IsFullWidth = False
+        Assert.Equal({0, 70, 300}, {m_line1.x, m_line1.y, m_line1.w})
     End Sub
 
     <Fact>

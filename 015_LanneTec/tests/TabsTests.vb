@@ -51,6 +51,18 @@ Public Class TabsTests
         again.SetKernel(m_kernel)
         m_line1.ManageObject.SetTabActions(again)
         Assert.Contains("OnClick : LMLINE2.Hide();", Find(Of ListBox)(again, "lbEventAction").Items.Cast(Of Object).Select(Function(o) o.ToString()))
+
+        ' With two objects checked, only their shared actions are listed, and each object gets the chosen one.
+        m_line2.SetActionsNameDescription({"Play();", "Show();", "Hide();"}, {"Play", "Show", "Hide"})
+        ea = Find(Of UCEventAction2)(again, "UcEventAction21")
+        elements = Find(Of LMCheckedListBox)(ea, "lbElements")
+        For i = 0 To elements.Items.Count - 1
+            elements.SetItemChecked(i, True)
+        Next
+        Find(Of ComboBox)(ea, "cbEAEvents").SelectedIndex = 1
+        Find(Of ListBox)(ea, "lbEAActions").SelectedIndex = 1
+        Raise(ea, "ButAddAction_Click", EventArgs.Empty)
+        Assert.Contains("OnMouseOver : LMLINE2.Hide();", Find(Of ListBox)(again, "lbEventAction").Items.Cast(Of Object).Select(Function(o) o.ToString()))
     End Sub
 
     <Fact>
