@@ -209,6 +209,15 @@ Public Class SimpleFormTests
         Dim html = File.ReadAllText(m_kernel.ExportPage())
         Assert.Contains("type=""radio"" name=""Radio caption"" id=""LMSimpleForm1_Radio caption-2"" value=""Option 5"" checked=""checked""/>", html)
         Assert.Contains("type=""checkbox"" name=""Checkbox caption[]"" id=""LMSimpleForm1_Checkbox caption-2"" value=""Option 5"" checked=""checked""/>", html)
+
+        ' Adding a choice keeps a checkbox's several defaults, and undo takes just that choice back out.
+        form.m_content("elements")(7)("defaultValue").Add("Option 2")
+        Find(Of TextBox)(t, "EditCheckboxNewChoice").Text = "Option 6"
+        Find(Of Button)(t, "EditCheckboxChoiceAdd").PerformClick()
+        Assert.Equal(2, form.m_content("elements")(7)("defaultValue").Count)
+        Assert.True(m_kernel.Undo())
+        Assert.Equal(4, form.m_content("elements")(7)("choices").Count)
+        Assert.Equal(2, form.m_content("elements")(7)("defaultValue").Count)
     End Sub
 
     <Fact>
