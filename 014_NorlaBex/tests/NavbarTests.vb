@@ -133,7 +133,10 @@ Public Class NavbarTests
     Public Sub ChoosingTheActiveItemClearsTheOthers()
         Dim bar = ThreeItems()
         Dim t = Tab(bar)
-        Find(Of UCItemEditor)(t, "UcItemEditor1").mis_edit = Row(1)
+        ' A short relative link shows in the link box too.
+        Row(1).m_jQNavItem.m_branch.LinkTo = "faq"
+        Raise(Row(1).m_panel, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Assert.Equal("faq", Find(Of TextBox)(t, "txtLink").Text)
         Find(Of CheckBox)(t, "CheckActive").Checked = True
         Assert.Equal({True, False, False}, bar.m_items.Cast(Of jQNavItem)().Select(Function(i) i.m_active).ToArray())
     End Sub
