@@ -392,27 +392,27 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 	{
 	}
 
-	void IBrowser.AddFrameEventHandler(MmEventCallback handler)
+	void IBrowser.AddFrameEventHandler(FrameEventCallback handler)
 	{
 	}
 
-	void IBrowser.RemoveFrameEventHandler(MmEventCallback handler)
+	void IBrowser.RemoveFrameEventHandler(FrameEventCallback handler)
 	{
 	}
 
-	void IBrowser.AddRedirectHandler(JcEventCallback handler)
+	void IBrowser.AddRedirectHandler(RedirectCallback handler)
 	{
 	}
 
-	void IBrowser.RemoveRedirectHandler(JcEventCallback handler)
+	void IBrowser.RemoveRedirectHandler(RedirectCallback handler)
 	{
 	}
 
-	void IBrowser.AddDownloadHandler(DkEventCallback handler)
+	void IBrowser.AddDownloadHandler(DownloadCallback handler)
 	{
 	}
 
-	void IBrowser.RemoveDownloadHandler(DkEventCallback handler)
+	void IBrowser.RemoveDownloadHandler(DownloadCallback handler)
 	{
 	}
 

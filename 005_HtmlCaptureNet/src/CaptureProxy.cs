@@ -29,13 +29,13 @@ internal sealed class CaptureProxy : IDisposable, IBrowser
     private NavigateErrorCallback mNavigateErrorHandler;
 
     // Chain frame event
-    private MmEventCallback mFrameEventHandler;
+    private FrameEventCallback mFrameEventHandler;
 
     // Chain redirect event
-    private JcEventCallback mRedirectHandler;
+    private RedirectCallback mRedirectHandler;
 
     // Chain download event
-    private DkEventCallback mDownloadHandler;
+    private DownloadCallback mDownloadHandler;
 
     #endregion
 
@@ -62,14 +62,14 @@ internal sealed class CaptureProxy : IDisposable, IBrowser
         // events are forwarded once.
         mBackend.RemoveCompleteHandler(new CompleteEventHandler(OnComplete));
         mBackend.RemoveNavigateErrorHandler(new NavigateErrorCallback(OnNavigateError));
-        mBackend.RemoveFrameEventHandler(new MmEventCallback(OnFrameEvent));
-        mBackend.RemoveRedirectHandler(new JcEventCallback(OnRedirect));
-        mBackend.RemoveDownloadHandler(new DkEventCallback(OnDownload));
+        mBackend.RemoveFrameEventHandler(new FrameEventCallback(OnFrameEvent));
+        mBackend.RemoveRedirectHandler(new RedirectCallback(OnRedirect));
+        mBackend.RemoveDownloadHandler(new DownloadCallback(OnDownload));
         mBackend.AddCompleteHandler(new CompleteEventHandler(OnComplete));
         mBackend.AddNavigateErrorHandler(new NavigateErrorCallback(OnNavigateError));
-        mBackend.AddFrameEventHandler(new MmEventCallback(OnFrameEvent));
-        mBackend.AddRedirectHandler(new JcEventCallback(OnRedirect));
-        mBackend.AddDownloadHandler(new DkEventCallback(OnDownload));
+        mBackend.AddFrameEventHandler(new FrameEventCallback(OnFrameEvent));
+        mBackend.AddRedirectHandler(new RedirectCallback(OnRedirect));
+        mBackend.AddDownloadHandler(new DownloadCallback(OnDownload));
         // Blocks until the settings have been applied on the synchronizing thread.
         Invoke(new System.Action<CaptureSettings>(mBackend.ApplySettings), new object[] { args });
     }
@@ -178,86 +178,86 @@ internal sealed class CaptureProxy : IDisposable, IBrowser
         while (value != comparand);
     }
 
-    public void AddFrameEventHandler(MmEventCallback handler)
+    public void AddFrameEventHandler(FrameEventCallback handler)
     {
-        MmEventCallback xchg;
-        MmEventCallback value = mFrameEventHandler;
-        MmEventCallback comparand;
+        FrameEventCallback xchg;
+        FrameEventCallback value = mFrameEventHandler;
+        FrameEventCallback comparand;
         do
         {
             comparand = value;
-            xchg = (MmEventCallback)Delegate.Combine(comparand, handler);
-            value = Interlocked.CompareExchange<MmEventCallback>(ref mFrameEventHandler, xchg, comparand);
+            xchg = (FrameEventCallback)Delegate.Combine(comparand, handler);
+            value = Interlocked.CompareExchange<FrameEventCallback>(ref mFrameEventHandler, xchg, comparand);
         }
         while (value != comparand);
     }
 
-    public void RemoveFrameEventHandler(MmEventCallback handler)
+    public void RemoveFrameEventHandler(FrameEventCallback handler)
     {
-        MmEventCallback xchg;
-        MmEventCallback value = mFrameEventHandler;
-        MmEventCallback comparand;
+        FrameEventCallback xchg;
+        FrameEventCallback value = mFrameEventHandler;
+        FrameEventCallback comparand;
         do
         {
             comparand = value;
-            xchg = (MmEventCallback)Delegate.Remove(comparand, handler);
-            value = Interlocked.CompareExchange<MmEventCallback>(ref mFrameEventHandler, xchg, comparand);
+            xchg = (FrameEventCallback)Delegate.Remove(comparand, handler);
+            value = Interlocked.CompareExchange<FrameEventCallback>(ref mFrameEventHandler, xchg, comparand);
         }
         while (value != comparand);
     }
 
-    public void AddRedirectHandler(JcEventCallback handler)
+    public void AddRedirectHandler(RedirectCallback handler)
     {
-        JcEventCallback xchg;
-        JcEventCallback value = mRedirectHandler;
-        JcEventCallback comparand;
+        RedirectCallback xchg;
+        RedirectCallback value = mRedirectHandler;
+        RedirectCallback comparand;
         do
         {
             comparand = value;
-            xchg = (JcEventCallback)Delegate.Combine(comparand, handler);
-            value = Interlocked.CompareExchange<JcEventCallback>(ref mRedirectHandler, xchg, comparand);
+            xchg = (RedirectCallback)Delegate.Combine(comparand, handler);
+            value = Interlocked.CompareExchange<RedirectCallback>(ref mRedirectHandler, xchg, comparand);
         }
         while (value != comparand);
     }
 
-    public void RemoveRedirectHandler(JcEventCallback handler)
+    public void RemoveRedirectHandler(RedirectCallback handler)
     {
-        JcEventCallback xchg;
-        JcEventCallback value = mRedirectHandler;
-        JcEventCallback comparand;
+        RedirectCallback xchg;
+        RedirectCallback value = mRedirectHandler;
+        RedirectCallback comparand;
         do
         {
             comparand = value;
-            xchg = (JcEventCallback)Delegate.Remove(comparand, handler);
-            value = Interlocked.CompareExchange<JcEventCallback>(ref mRedirectHandler, xchg, comparand);
+            xchg = (RedirectCallback)Delegate.Remove(comparand, handler);
+            value = Interlocked.CompareExchange<RedirectCallback>(ref mRedirectHandler, xchg, comparand);
         }
         while (value != comparand);
     }
 
-    public void AddDownloadHandler(DkEventCallback handler)
+    public void AddDownloadHandler(DownloadCallback handler)
     {
-        DkEventCallback xchg;
-        DkEventCallback value = mDownloadHandler;
-        DkEventCallback comparand;
+        DownloadCallback xchg;
+        DownloadCallback value = mDownloadHandler;
+        DownloadCallback comparand;
         do
         {
             comparand = value;
-            xchg = (DkEventCallback)Delegate.Combine(comparand, handler);
-            value = Interlocked.CompareExchange<DkEventCallback>(ref mDownloadHandler, xchg, comparand);
+            xchg = (DownloadCallback)Delegate.Combine(comparand, handler);
+            value = Interlocked.CompareExchange<DownloadCallback>(ref mDownloadHandler, xchg, comparand);
         }
         while (value != comparand);
     }
 
-    public void RemoveDownloadHandler(DkEventCallback handler)
+    public void RemoveDownloadHandler(DownloadCallback handler)
     {
-        DkEventCallback xchg;
-        DkEventCallback value = mDownloadHandler;
-        DkEventCallback comparand;
+        DownloadCallback xchg;
+        DownloadCallback value = mDownloadHandler;
+        DownloadCallback comparand;
         do
         {
             comparand = value;
-            xchg = (DkEventCallback)Delegate.Remove(comparand, handler);
-            value = Interlocked.CompareExchange<DkEventCallback>(ref mDownloadHandler, xchg, comparand);
+            xchg = (DownloadCallback)Delegate.Remove(comparand, handler);
+            value = Interlocked.CompareExchange<DownloadCallback>(ref mDownloadHandler, xchg, comparand);
         }
         while (value != comparand);
     }

@@ -426,29 +426,29 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
     {
     }
 
-    void IBrowser.AddFrameEventHandler(MmEventCallback handler)
+    void IBrowser.AddFrameEventHandler(FrameEventCallback handler)
     {
     }
 
-    void IBrowser.RemoveFrameEventHandler(MmEventCallback handler)
+    void IBrowser.RemoveFrameEventHandler(FrameEventCallback handler)
     {
     }
 
-    void IBrowser.AddRedirectHandler(JcEventCallback handler)
+    void IBrowser.AddRedirectHandler(RedirectCallback handler)
     {
     }
 
     void IBrowser.RemoveRedirectHandler
-        (JcEventCallback handler)
+        (RedirectCallback handler)
     {
     }
 
-    void IBrowser.AddDownloadHandler(DkEventCallback handler)
+    void IBrowser.AddDownloadHandler(DownloadCallback handler)
     {
     }
 
     void IBrowser.RemoveDownloadHandler
-        (DkEventCallback handler)
+        (DownloadCallback handler)
     {
     }
 

@@ -322,22 +322,22 @@ internal class HtmlCaptureBrowser : VisualElement, IDisposable, IBrowser, DWebBr
     void IBrowser.RemoveNavigateErrorHandler(NavigateErrorCallback handler)
     {
     }
-    void IBrowser.AddFrameEventHandler(MmEventCallback handler)
+    void IBrowser.AddFrameEventHandler(FrameEventCallback handler)
     {
     }
-    void IBrowser.RemoveFrameEventHandler(MmEventCallback handler)
+    void IBrowser.RemoveFrameEventHandler(FrameEventCallback handler)
     {
     }
-    void IBrowser.AddRedirectHandler(JcEventCallback handler)
+    void IBrowser.AddRedirectHandler(RedirectCallback handler)
     {
     }
-    void IBrowser.RemoveRedirectHandler(JcEventCallback handler)
+    void IBrowser.RemoveRedirectHandler(RedirectCallback handler)
     {
     }
-    void IBrowser.AddDownloadHandler(DkEventCallback handler)
+    void IBrowser.AddDownloadHandler(DownloadCallback handler)
     {
     }
-    void IBrowser.RemoveDownloadHandler(DkEventCallback handler)
+    void IBrowser.RemoveDownloadHandler(DownloadCallback handler)
     {
     }
     #endregion

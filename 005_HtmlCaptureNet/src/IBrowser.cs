@@ -22,10 +22,10 @@ internal interface IBrowser : System.IDisposable {
     void RemoveCompleteHandler(Syteren.HtmlCaptureNet.CompleteEventHandler p0);
     void AddNavigateErrorHandler(NavigateErrorCallback p0);
     void RemoveNavigateErrorHandler(NavigateErrorCallback p0);
-    void AddFrameEventHandler(MmEventCallback p0);
-    void RemoveFrameEventHandler(MmEventCallback p0);
-    void AddRedirectHandler(JcEventCallback p0);
-    void RemoveRedirectHandler(JcEventCallback p0);
-    void AddDownloadHandler(DkEventCallback p0);
-    void RemoveDownloadHandler(DkEventCallback p0);
+    void AddFrameEventHandler(FrameEventCallback p0);
+    void RemoveFrameEventHandler(FrameEventCallback p0);
+    void AddRedirectHandler(RedirectCallback p0);
+    void RemoveRedirectHandler(RedirectCallback p0);
+    void AddDownloadHandler(DownloadCallback p0);
+    void RemoveDownloadHandler(DownloadCallback p0);
 }

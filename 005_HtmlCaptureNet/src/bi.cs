@@ -5,9 +5,9 @@ internal delegate void DoubleCallbackD(double p0);
 /// <summary>
 /// Event callbacks for downloads, redirects and frame events registered on IBrowser.
 /// </summary>
-internal delegate void DkEventCallback(object p0, RenderEventArgs p1);
+internal delegate void DownloadCallback(object p0, RenderEventArgs p1);
 internal delegate void DoubleCallbackE(double p0);
-internal delegate void JcEventCallback(object p0, TextEventArgs p1);
+internal delegate void RedirectCallback(object p0, TextEventArgs p1);
 /// <summary>
 /// Callback with no argument that returns a T0.
 /// </summary>
@@ -18,4 +18,4 @@ internal delegate void MvCallback(SceneView p0);
 internal delegate void VoidCallback();
 internal delegate void DoubleCallbackC(double p0);
 internal delegate void GgVetoCallback(SceneView p0, ref bool p1);
-internal delegate void MmEventCallback(object p0, IndexEventArgs p1);
+internal delegate void FrameEventCallback(object p0, IndexEventArgs p1);

@@ -120,12 +120,12 @@ public class SnapShooterTests
         public void RemoveCompleteHandler(CompleteEventHandler handler) { }
         public void AddNavigateErrorHandler(NavigateErrorCallback handler) { }
         public void RemoveNavigateErrorHandler(NavigateErrorCallback handler) { }
-        public void AddFrameEventHandler(MmEventCallback handler) { }
-        public void RemoveFrameEventHandler(MmEventCallback handler) { }
-        public void AddRedirectHandler(JcEventCallback handler) { }
-        public void RemoveRedirectHandler(JcEventCallback handler) { }
-        public void AddDownloadHandler(DkEventCallback handler) { }
-        public void RemoveDownloadHandler(DkEventCallback handler) { }
+        public void AddFrameEventHandler(FrameEventCallback handler) { }
+        public void RemoveFrameEventHandler(FrameEventCallback handler) { }
+        public void AddRedirectHandler(RedirectCallback handler) { }
+        public void RemoveRedirectHandler(RedirectCallback handler) { }
+        public void AddDownloadHandler(DownloadCallback handler) { }
+        public void RemoveDownloadHandler(DownloadCallback handler) { }
         public void Dispose() { }
     }
 

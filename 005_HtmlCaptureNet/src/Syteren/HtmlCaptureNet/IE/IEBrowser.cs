@@ -460,32 +460,32 @@ namespace Syteren.HtmlCaptureNet.IE
             this.m_events.RemoveHandler(EventNavigateError, handler);
         }
 
-        void IBrowser.AddFrameEventHandler(MmEventCallback handler)
+        void IBrowser.AddFrameEventHandler(FrameEventCallback handler)
         {
             this.m_events.AddHandler(EventProgress, handler);
         }
 
-        void IBrowser.RemoveFrameEventHandler(MmEventCallback handler)
+        void IBrowser.RemoveFrameEventHandler(FrameEventCallback handler)
         {
             this.m_events.RemoveHandler(EventProgress, handler);
         }
 
-        void IBrowser.AddRedirectHandler(JcEventCallback handler)
+        void IBrowser.AddRedirectHandler(RedirectCallback handler)
         {
             this.m_events.AddHandler(EventStatus, handler);
         }
 
-        void IBrowser.RemoveRedirectHandler(JcEventCallback handler)
+        void IBrowser.RemoveRedirectHandler(RedirectCallback handler)
         {
             this.m_events.RemoveHandler(EventStatus, handler);
         }
 
-        void IBrowser.AddDownloadHandler(DkEventCallback handler)
+        void IBrowser.AddDownloadHandler(DownloadCallback handler)
         {
             this.m_events.AddHandler(EventBitmapPrepared, handler);
         }
 
-        void IBrowser.RemoveDownloadHandler(DkEventCallback handler)
+        void IBrowser.RemoveDownloadHandler(DownloadCallback handler)
         {
             this.m_events.RemoveHandler(EventBitmapPrepared, handler);
         }
@@ -1559,21 +1559,21 @@ namespace Syteren.HtmlCaptureNet.IE
 
         private void OnProgress(IndexEventArgs args)
         {
-            MmEventCallback handler = this.m_events[EventProgress] as MmEventCallback;
+            FrameEventCallback handler = this.m_events[EventProgress] as FrameEventCallback;
 
             handler?.Invoke(this, args);
         }
 
         private void OnStatus(TextEventArgs args)
         {
-            JcEventCallback handler = this.m_events[EventStatus] as JcEventCallback;
+            RedirectCallback handler = this.m_events[EventStatus] as RedirectCallback;
 
             handler?.Invoke(this, args);
         }
 
         private void OnBitmapPrepared(RenderEventArgs args)
         {
-            DkEventCallback handler = this.m_events[EventBitmapPrepared] as DkEventCallback;
+            DownloadCallback handler = this.m_events[EventBitmapPrepared] as DownloadCallback;
 
             handler?.Invoke(this, args);
         }
