@@ -9,7 +9,7 @@ using System.Windows.Forms;
 internal class BufferedPanel : Panel
 {
 	protected CaptureSurface rootElement;
-	private DoubleCallbackA m_RenderSurfaceChanged;
+	private BufferedPanelRenderedCallback m_RenderSurfaceChanged;
 	private Bitmap m_imgDouble;
 	private bool m_bEnableTextAntialias = true;
 	public BufferedPanel()
@@ -26,7 +26,7 @@ internal class BufferedPanel : Panel
 		this.rootElement = value;
 		if (this.rootElement != null)
 		{
-			this.rootElement.AddRefreshed(new SingleNdCallback(this.OnRootChanged));
+			this.rootElement.AddRefreshed(new DokumentListeRefreshedCallback(this.OnRootChanged));
 		}
 	}
 	public bool GetRedrawNeeded()
@@ -39,13 +39,13 @@ internal class BufferedPanel : Panel
 	{
 		this.m_bEnableTextAntialias = value;
 	}
-	public void AddRenderedHandler(DoubleCallbackA value)
+	public void AddRenderedHandler(BufferedPanelRenderedCallback value)
 	{
-		this.m_RenderSurfaceChanged = (DoubleCallbackA)Delegate.Combine(this.m_RenderSurfaceChanged, value);
+		this.m_RenderSurfaceChanged = (BufferedPanelRenderedCallback)Delegate.Combine(this.m_RenderSurfaceChanged, value);
 	}
-	public void RemoveRenderedHandler(DoubleCallbackA value)
+	public void RemoveRenderedHandler(BufferedPanelRenderedCallback value)
 	{
-		this.m_RenderSurfaceChanged = (DoubleCallbackA)Delegate.Remove(this.m_RenderSurfaceChanged, value);
+		this.m_RenderSurfaceChanged = (BufferedPanelRenderedCallback)Delegate.Remove(this.m_RenderSurfaceChanged, value);
 	}
 	public virtual void OnRootChanged(CaptureSurface dc)
 	{

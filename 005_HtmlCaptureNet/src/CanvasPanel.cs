@@ -12,7 +12,7 @@ internal class CanvasPanel : Panel
 	/// </summary>
 	protected PageCache content;
 	
-	private DoubleCallbackE paintHandlers;
+	private CanvasPanelPaintCallback paintHandlers;
 	
 	private Bitmap bitmapBuffer;
 	
@@ -46,7 +46,7 @@ internal class CanvasPanel : Panel
 		if (content != null) {
 			// The handler is added to the new content only; content attached before is never
 			// detached and keeps calling ProcessContent.
-			content.AddChangedHandler (new CzCallback (ProcessContent));
+			content.AddChangedHandler (new PageCacheChangedCallback (ProcessContent));
 		}
 	}
 	
@@ -69,17 +69,17 @@ internal class CanvasPanel : Panel
 	/// <summary>
 	/// Add a handler that receives the paint time.
 	/// </summary>
-	public void AddHandler (DoubleCallbackE handler)
+	public void AddHandler (CanvasPanelPaintCallback handler)
 	{
-		paintHandlers = (DoubleCallbackE)Delegate.Combine (paintHandlers, handler);
+		paintHandlers = (CanvasPanelPaintCallback)Delegate.Combine (paintHandlers, handler);
 	}
 	
 	/// <summary>
 	/// Remove a handler that receives the paint time.
 	/// </summary>
-	public void RemoveHandler (DoubleCallbackE handler)
+	public void RemoveHandler (CanvasPanelPaintCallback handler)
 	{
-		paintHandlers = (DoubleCallbackE)Delegate.Remove (paintHandlers, handler);
+		paintHandlers = (CanvasPanelPaintCallback)Delegate.Remove (paintHandlers, handler);
 	}
 	
 	/// <summary>

@@ -14,12 +14,12 @@ internal sealed class CaptureDocument : ElementSettings
 	/// <summary>
 	/// Событие изменения состояния.
 	/// </summary>
-	protected DpCallback Refreshed;
+	protected CaptureDocumentRefreshedCallback Refreshed;
 
 	/// <summary>
 	/// Событие запроса на прекращение выполнения.
 	/// </summary>
-	protected DpVetoCallback Validating;
+	protected CaptureDocumentValidatingCallback Validating;
 
 	/// <summary>
 	/// Флаг актуальности списка корневых слоёв.
@@ -60,7 +60,7 @@ internal sealed class CaptureDocument : ElementSettings
 	/// Добавление обработчика изменения состояния.
 	/// </summary>
 	/// <param name="handler">Обработчик, вызываемый при изменении состояния.</param>
-	public void AddRefreshedHandler(DpCallback handler)
+	public void AddRefreshedHandler(CaptureDocumentRefreshedCallback handler)
 	{
 		Refreshed += handler;
 	}
@@ -69,7 +69,7 @@ internal sealed class CaptureDocument : ElementSettings
 	/// Удаление обработчика изменения состояния.
 	/// </summary>
 	/// <param name="handler">Ранее примененный обработчик.</param>
-	public void RemoveRefreshedHandler(DpCallback handler)
+	public void RemoveRefreshedHandler(CaptureDocumentRefreshedCallback handler)
 	{
 		Refreshed -= handler;
 	}
@@ -78,7 +78,7 @@ internal sealed class CaptureDocument : ElementSettings
 	/// Добавление обработчика запроса на прекращение выполнения.
 	/// </summary>
 	/// <param name="handler">Обработчик, вызываемый при запросе на прекращение выполнения.</param>
-	public void AddValidatingHandler(DpVetoCallback handler)
+	public void AddValidatingHandler(CaptureDocumentValidatingCallback handler)
 	{
 		Validating += handler;
 	}
@@ -87,7 +87,7 @@ internal sealed class CaptureDocument : ElementSettings
 	/// Удаление обработчика запроса на прекращение выполнения.
 	/// </summary>
 	/// <param name="handler">Ранее примененный обработчик.</param>
-	public void RemoveValidatingHandler(DpVetoCallback handler)
+	public void RemoveValidatingHandler(CaptureDocumentValidatingCallback handler)
 	{
 		Validating -= handler;
 	}

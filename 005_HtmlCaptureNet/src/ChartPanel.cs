@@ -8,7 +8,7 @@ using System.Windows.Forms;
 internal class ChartPanel : Panel
 {
 	protected Document3 root;
-	private DoubleCallbackC m_RenderSurfaceChanged;
+	private ChartPanelRenderedCallback m_RenderSurfaceChanged;
 	private Bitmap m_imgDouble;
 	private bool m_bEnableTextAntialias = true;
 	public ChartPanel()
@@ -25,7 +25,7 @@ internal class ChartPanel : Panel
 		this.root = value;
 		if (this.root != null)
 		{
-			this.root.AddValidated(new MjCallback(this.OnChartRootChanged));
+			this.root.AddValidated(new Document3ValidatedCallback(this.OnChartRootChanged));
 		}
 	}
 	public bool GetChartRedrawNeeded()
@@ -36,13 +36,13 @@ internal class ChartPanel : Panel
 	{
 		this.m_bEnableTextAntialias = value;
 	}
-	public void AddChartRenderedHandler(DoubleCallbackC value)
+	public void AddChartRenderedHandler(ChartPanelRenderedCallback value)
 	{
-		this.m_RenderSurfaceChanged = (DoubleCallbackC)Delegate.Combine(this.m_RenderSurfaceChanged, value);
+		this.m_RenderSurfaceChanged = (ChartPanelRenderedCallback)Delegate.Combine(this.m_RenderSurfaceChanged, value);
 	}
-	public void RemoveChartRenderedHandler(DoubleCallbackC value)
+	public void RemoveChartRenderedHandler(ChartPanelRenderedCallback value)
 	{
-		this.m_RenderSurfaceChanged = (DoubleCallbackC)Delegate.Remove(this.m_RenderSurfaceChanged, value);
+		this.m_RenderSurfaceChanged = (ChartPanelRenderedCallback)Delegate.Remove(this.m_RenderSurfaceChanged, value);
 	}
 	public virtual void OnChartRootChanged(Document3 dc)
 	{

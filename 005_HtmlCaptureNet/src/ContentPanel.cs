@@ -5,7 +5,7 @@ using System.Drawing;
 internal class ContentPanel: Panel
 {
 	protected Diagram content;
-	DoubleCallbackB notifyHandler;
+	ContentPanelNotifyCallback notifyHandler;
 	Bitmap doubleBuffer;
 	bool renderEnabled = true;
 
@@ -29,7 +29,7 @@ internal class ContentPanel: Panel
 	{
 		this.content = content;
 		if (this.content != null)
-			this.content.AddChanged (new GgCallback (OnContentChanged));
+			this.content.AddChanged (new DiagramChangedCallback (OnContentChanged));
 	}
 	
 	public bool IsRenderEnabled ()
@@ -42,12 +42,12 @@ internal class ContentPanel: Panel
 		renderEnabled = value;
 	}
 	
-	public void AddNotifyHandler (DoubleCallbackB handler)
+	public void AddNotifyHandler (ContentPanelNotifyCallback handler)
 	{
 		notifyHandler += handler;
 	}
 	
-	public void RemoveNotifyHandler (DoubleCallbackB handler)
+	public void RemoveNotifyHandler (ContentPanelNotifyCallback handler)
 	{
 		notifyHandler -= handler;
 	}

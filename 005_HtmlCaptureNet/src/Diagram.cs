@@ -15,8 +15,8 @@ using System.Xml;
 /// </summary>
 internal sealed class Diagram : Surface
 {
-  protected GgCallback Changed;
-  protected GgVetoCallback Validating;
+  protected DiagramChangedCallback Changed;
+  protected DiagramValidatingCallback Validating;
   protected bool Loaded;
   protected List<PageCapture> Items = new List<PageCapture>();
   protected List<ContentPanel> Components = new List<ContentPanel>();
@@ -28,22 +28,22 @@ internal sealed class Diagram : Surface
     Owner = this;
   }
 
-  public void AddChanged(GgCallback handler)
+  public void AddChanged(DiagramChangedCallback handler)
   {
     Changed += handler;
   }
 
-  public void RemoveChanged(GgCallback handler)
+  public void RemoveChanged(DiagramChangedCallback handler)
   {
     Changed -= handler;
   }
 
-  public void AddValidating(GgVetoCallback handler)
+  public void AddValidating(DiagramValidatingCallback handler)
   {
     Validating += handler;
   }
 
-  public void RemoveValidating(GgVetoCallback handler)
+  public void RemoveValidating(DiagramValidatingCallback handler)
   {
     Validating -= handler;
   }

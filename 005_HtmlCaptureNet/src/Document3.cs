@@ -4,9 +4,9 @@
 /// </summary>
 internal sealed class Document3 : StyledElement
 {
-    protected MjCallback Validated;
+    protected Document3ValidatedCallback Validated;
 
-    protected MjVetoCallback Validating;
+    protected Document3ValidatingCallback Validating;
 
     /// <summary>
     /// Cleared by the add, remove, move and reset hooks so that the next GetEntries call rebuilds
@@ -37,24 +37,24 @@ internal sealed class Document3 : StyledElement
         this.context = this;
     }
 
-    public void AddValidated(MjCallback callback)
+    public void AddValidated(Document3ValidatedCallback callback)
     {
-        this.Validated = ((MjCallback)(object)System.Delegate.Combine(this.Validated, callback));
+        this.Validated = ((Document3ValidatedCallback)(object)System.Delegate.Combine(this.Validated, callback));
     }
 
-    public void RemoveValidated(MjCallback callback)
+    public void RemoveValidated(Document3ValidatedCallback callback)
     {
-        this.Validated = ((MjCallback)(object)System.Delegate.Remove(this.Validated, callback));
+        this.Validated = ((Document3ValidatedCallback)(object)System.Delegate.Remove(this.Validated, callback));
     }
 
-    public void AddValidating(MjVetoCallback callback)
+    public void AddValidating(Document3ValidatingCallback callback)
     {
-        this.Validating = ((MjVetoCallback)(object)System.Delegate.Combine(this.Validating, callback));
+        this.Validating = ((Document3ValidatingCallback)(object)System.Delegate.Combine(this.Validating, callback));
     }
 
-    public void RemoveValidating(MjVetoCallback callback)
+    public void RemoveValidating(Document3ValidatingCallback callback)
     {
-        this.Validating = ((MjVetoCallback)(object)System.Delegate.Remove(this.Validating, callback));
+        this.Validating = ((Document3ValidatingCallback)(object)System.Delegate.Remove(this.Validating, callback));
     }
 
     public System.Collections.Generic.List<ChartPanel> GetViews()

@@ -33,10 +33,10 @@ internal abstract class DocumentNode
     /// <summary>
     /// Handlers are added and removed through the lock-free Add/Remove methods below.
     /// </summary>
-    private AhCallback changed;
-    private AhTripleCallback inserted;
-    private AhTripleCallbackB removed;
-    private AhQuadCallback moved;
+    private DocumentNodeChangedCallback changed;
+    private DocumentNodeInsertedCallback inserted;
+    private DocumentNodeRemovedCallback removed;
+    private DocumentNodeMovedCallback moved;
 
 
 
@@ -494,16 +494,16 @@ internal abstract class DocumentNode
     /// Adds a handler without locking: retries until no other thread changed the delegate between
     /// read and swap. The Remove and other Add methods follow the same pattern.
     /// </summary>
-    public void AddChanged(AhCallback d)
+    public void AddChanged(DocumentNodeChangedCallback d)
     {
         for (;;)
         {
-            AhCallback z;
+            DocumentNodeChangedCallback z;
 
-            AhCallback y = changed;
+            DocumentNodeChangedCallback y = changed;
 
             z = y;
-            y = (AhCallback)Delegate.Combine(y, d);
+            y = (DocumentNodeChangedCallback)Delegate.Combine(y, d);
 
             // CompareExchange returns the value it found; a mismatch means another thread won, so
             // the loop repeats with fresh state.
@@ -517,16 +517,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void RemoveChanged(AhCallback d)
+    public void RemoveChanged(DocumentNodeChangedCallback d)
     {
         for (;;)
         {
-            AhCallback z;
+            DocumentNodeChangedCallback z;
 
-            AhCallback y = changed;
+            DocumentNodeChangedCallback y = changed;
 
             z = y;
-            y = (AhCallback)Delegate.Remove(y, d);
+            y = (DocumentNodeChangedCallback)Delegate.Remove(y, d);
 
             y = Interlocked.CompareExchange(ref changed, y, z);
             if ((object)y != (object)z)
@@ -538,16 +538,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void AddInserted(AhTripleCallback d)
+    public void AddInserted(DocumentNodeInsertedCallback d)
     {
         for (;;)
         {
-            AhTripleCallback z;
+            DocumentNodeInsertedCallback z;
 
-            AhTripleCallback y = inserted;
+            DocumentNodeInsertedCallback y = inserted;
 
             z = y;
-            y = (AhTripleCallback)Delegate.Combine(y, d);
+            y = (DocumentNodeInsertedCallback)Delegate.Combine(y, d);
 
             y = Interlocked.CompareExchange(ref inserted, y, z);
             if ((object)y != (object)z)
@@ -559,16 +559,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void RemoveInserted(AhTripleCallback d)
+    public void RemoveInserted(DocumentNodeInsertedCallback d)
     {
         for (;;)
         {
-            AhTripleCallback z;
+            DocumentNodeInsertedCallback z;
 
-            AhTripleCallback y = inserted;
+            DocumentNodeInsertedCallback y = inserted;
 
             z = y;
-            y = (AhTripleCallback)Delegate.Remove(y, d);
+            y = (DocumentNodeInsertedCallback)Delegate.Remove(y, d);
 
             y = Interlocked.CompareExchange(ref inserted, y, z);
             if ((object)y != (object)z)
@@ -580,16 +580,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void AddRemoved(AhTripleCallbackB d)
+    public void AddRemoved(DocumentNodeRemovedCallback d)
     {
         for (;;)
         {
-            AhTripleCallbackB z;
+            DocumentNodeRemovedCallback z;
 
-            AhTripleCallbackB y = removed;
+            DocumentNodeRemovedCallback y = removed;
 
             z = y;
-            y = (AhTripleCallbackB)Delegate.Combine(y, d);
+            y = (DocumentNodeRemovedCallback)Delegate.Combine(y, d);
 
             y = Interlocked.CompareExchange(ref removed, y, z);
             if ((object)y != (object)z)
@@ -601,16 +601,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void RemoveRemoved(AhTripleCallbackB d)
+    public void RemoveRemoved(DocumentNodeRemovedCallback d)
     {
         for (;;)
         {
-            AhTripleCallbackB z;
+            DocumentNodeRemovedCallback z;
 
-            AhTripleCallbackB y = removed;
+            DocumentNodeRemovedCallback y = removed;
 
             z = y;
-            y = (AhTripleCallbackB)Delegate.Remove(y, d);
+            y = (DocumentNodeRemovedCallback)Delegate.Remove(y, d);
 
             y = Interlocked.CompareExchange(ref removed, y, z);
             if ((object)y != (object)z)
@@ -622,16 +622,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void AddMoved(AhQuadCallback d)
+    public void AddMoved(DocumentNodeMovedCallback d)
     {
         for (;;)
         {
-            AhQuadCallback z;
+            DocumentNodeMovedCallback z;
 
-            AhQuadCallback y = moved;
+            DocumentNodeMovedCallback y = moved;
 
             z = y;
-            y = (AhQuadCallback)Delegate.Combine(y, d);
+            y = (DocumentNodeMovedCallback)Delegate.Combine(y, d);
 
             y = Interlocked.CompareExchange(ref moved, y, z);
             if ((object)y != (object)z)
@@ -643,16 +643,16 @@ internal abstract class DocumentNode
         }
     }
 
-    public void RemoveMoved(AhQuadCallback d)
+    public void RemoveMoved(DocumentNodeMovedCallback d)
     {
         for (;;)
         {
-            AhQuadCallback z;
+            DocumentNodeMovedCallback z;
 
-            AhQuadCallback y = moved;
+            DocumentNodeMovedCallback y = moved;
 
             z = y;
-            y = (AhQuadCallback)Delegate.Remove(y, d);
+            y = (DocumentNodeMovedCallback)Delegate.Remove(y, d);
 
             y = Interlocked.CompareExchange(ref moved, y, z);
             if ((object)y != (object)z)

@@ -76,8 +76,8 @@ internal struct CaptureOptions
 
 internal sealed class CaptureSurface : DocumentSettings
 {
-  protected SingleNdCallback refreshed;
-  protected NdVetoCallback validating;
+  protected DokumentListeRefreshedCallback refreshed;
+  protected DokumentListeValidatingCallback validating;
   protected bool pagesBuilt;
   protected List<CaptureNode> pages = new List<CaptureNode>();
   protected List<BufferedPanel> layers = new List<BufferedPanel>();
@@ -91,24 +91,24 @@ internal sealed class CaptureSurface : DocumentSettings
     Context = this;
   }
 
-  public void AddRefreshed(SingleNdCallback e)
+  public void AddRefreshed(DokumentListeRefreshedCallback e)
   {
-    refreshed = (SingleNdCallback)Delegate.Combine(refreshed, e);
+    refreshed = (DokumentListeRefreshedCallback)Delegate.Combine(refreshed, e);
   }
 
-  public void RemoveRefreshed(SingleNdCallback e)
+  public void RemoveRefreshed(DokumentListeRefreshedCallback e)
   {
-    refreshed = (SingleNdCallback)Delegate.Remove(refreshed, e);
+    refreshed = (DokumentListeRefreshedCallback)Delegate.Remove(refreshed, e);
   }
 
-  public void AddValidating(NdVetoCallback e)
+  public void AddValidating(DokumentListeValidatingCallback e)
   {
-    validating = (NdVetoCallback)Delegate.Combine(validating, e);
+    validating = (DokumentListeValidatingCallback)Delegate.Combine(validating, e);
   }
 
-  public void RemoveValidating(NdVetoCallback e)
+  public void RemoveValidating(DokumentListeValidatingCallback e)
   {
-    validating = (NdVetoCallback)Delegate.Remove(validating, e);
+    validating = (DokumentListeValidatingCallback)Delegate.Remove(validating, e);
   }
   public List<BufferedPanel> GetLayers()
   {

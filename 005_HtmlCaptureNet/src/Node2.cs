@@ -15,10 +15,10 @@ internal abstract class Node2
     protected Node2 LastChild;
     protected Node2 NextSibling;
     protected string Text;
-    private NkCallback changed;
-    private NkTripleCallbackB childInserted;
-    private NkTripleCallback childRemoved;
-    private NkQuadCallback childMoved;
+    private Node2ChangedCallback changed;
+    private Node2ChildInsertedCallback childInserted;
+    private Node2ChildRemovedCallback childRemoved;
+    private Node2ChildMovedCallback childMoved;
 
     public abstract ElementKind2 GetNodeKind();
     protected Node2()
@@ -457,100 +457,100 @@ internal abstract class Node2
     /// The lock-free add and remove loops retry until no other thread has replaced the delegate
     /// between the read and the swap, so concurrent subscribers are not lost.
     /// </summary>
-    public void AddChanged(NkCallback handler)
+    public void AddChanged(Node2ChangedCallback handler)
     {
-        NkCallback current = this.changed;
-        NkCallback comparand;
+        Node2ChangedCallback current = this.changed;
+        Node2ChangedCallback comparand;
 
         do
         {
             comparand = current;
-            NkCallback value = (NkCallback)Delegate.Combine(comparand, handler);
-            current = Interlocked.CompareExchange<NkCallback>(ref this.changed, value, comparand);
+            Node2ChangedCallback value = (Node2ChangedCallback)Delegate.Combine(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChangedCallback>(ref this.changed, value, comparand);
         } while (current != comparand);
     }
-    public void RemoveChanged(NkCallback handler)
+    public void RemoveChanged(Node2ChangedCallback handler)
     {
-        NkCallback current = this.changed;
-        NkCallback comparand;
+        Node2ChangedCallback current = this.changed;
+        Node2ChangedCallback comparand;
 
         do
         {
             comparand = current;
-            NkCallback value = (NkCallback)Delegate.Remove(comparand, handler);
-            current = Interlocked.CompareExchange<NkCallback>(ref this.changed, value, comparand);
+            Node2ChangedCallback value = (Node2ChangedCallback)Delegate.Remove(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChangedCallback>(ref this.changed, value, comparand);
         } while (current != comparand);
     }
-    public void AddChildInserted(NkTripleCallbackB handler)
+    public void AddChildInserted(Node2ChildInsertedCallback handler)
     {
-        NkTripleCallbackB current = this.childInserted;
-        NkTripleCallbackB comparand;
+        Node2ChildInsertedCallback current = this.childInserted;
+        Node2ChildInsertedCallback comparand;
 
         do
         {
             comparand = current;
-            NkTripleCallbackB value = (NkTripleCallbackB)Delegate.Combine(comparand, handler);
-            current = Interlocked.CompareExchange<NkTripleCallbackB>(ref this.childInserted, value, comparand);
+            Node2ChildInsertedCallback value = (Node2ChildInsertedCallback)Delegate.Combine(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChildInsertedCallback>(ref this.childInserted, value, comparand);
         } while (current != comparand);
     }
-    public void RemoveChildInserted(NkTripleCallbackB handler)
+    public void RemoveChildInserted(Node2ChildInsertedCallback handler)
     {
-        NkTripleCallbackB current = this.childInserted;
-        NkTripleCallbackB comparand;
+        Node2ChildInsertedCallback current = this.childInserted;
+        Node2ChildInsertedCallback comparand;
 
         do
         {
             comparand = current;
-            NkTripleCallbackB value = (NkTripleCallbackB)Delegate.Remove(comparand, handler);
-            current = Interlocked.CompareExchange<NkTripleCallbackB>(ref this.childInserted, value, comparand);
+            Node2ChildInsertedCallback value = (Node2ChildInsertedCallback)Delegate.Remove(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChildInsertedCallback>(ref this.childInserted, value, comparand);
         } while (current != comparand);
     }
-    public void AddChildRemoved(NkTripleCallback handler)
+    public void AddChildRemoved(Node2ChildRemovedCallback handler)
     {
-        NkTripleCallback current = this.childRemoved;
-        NkTripleCallback comparand;
+        Node2ChildRemovedCallback current = this.childRemoved;
+        Node2ChildRemovedCallback comparand;
 
         do
         {
             comparand = current;
-            NkTripleCallback value = (NkTripleCallback)Delegate.Combine(comparand, handler);
-            current = Interlocked.CompareExchange<NkTripleCallback>(ref this.childRemoved, value, comparand);
+            Node2ChildRemovedCallback value = (Node2ChildRemovedCallback)Delegate.Combine(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChildRemovedCallback>(ref this.childRemoved, value, comparand);
         } while (current != comparand);
     }
-    public void RemoveChildRemoved(NkTripleCallback handler)
+    public void RemoveChildRemoved(Node2ChildRemovedCallback handler)
     {
-        NkTripleCallback current = this.childRemoved;
-        NkTripleCallback comparand;
+        Node2ChildRemovedCallback current = this.childRemoved;
+        Node2ChildRemovedCallback comparand;
 
         do
         {
             comparand = current;
-            NkTripleCallback value = (NkTripleCallback)Delegate.Remove(comparand, handler);
-            current = Interlocked.CompareExchange<NkTripleCallback>(ref this.childRemoved, value, comparand);
+            Node2ChildRemovedCallback value = (Node2ChildRemovedCallback)Delegate.Remove(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChildRemovedCallback>(ref this.childRemoved, value, comparand);
         } while (current != comparand);
     }
-    public void AddChildMoved(NkQuadCallback handler)
+    public void AddChildMoved(Node2ChildMovedCallback handler)
     {
-        NkQuadCallback current = this.childMoved;
-        NkQuadCallback comparand;
+        Node2ChildMovedCallback current = this.childMoved;
+        Node2ChildMovedCallback comparand;
 
         do
         {
             comparand = current;
-            NkQuadCallback value = (NkQuadCallback)Delegate.Combine(comparand, handler);
-            current = Interlocked.CompareExchange<NkQuadCallback>(ref this.childMoved, value, comparand);
+            Node2ChildMovedCallback value = (Node2ChildMovedCallback)Delegate.Combine(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChildMovedCallback>(ref this.childMoved, value, comparand);
         } while (current != comparand);
     }
-    public void RemoveChildMoved(NkQuadCallback handler)
+    public void RemoveChildMoved(Node2ChildMovedCallback handler)
     {
-        NkQuadCallback current = this.childMoved;
-        NkQuadCallback comparand;
+        Node2ChildMovedCallback current = this.childMoved;
+        Node2ChildMovedCallback comparand;
 
         do
         {
             comparand = current;
-            NkQuadCallback value = (NkQuadCallback)Delegate.Remove(comparand, handler);
-            current = Interlocked.CompareExchange<NkQuadCallback>(ref this.childMoved, value, comparand);
+            Node2ChildMovedCallback value = (Node2ChildMovedCallback)Delegate.Remove(comparand, handler);
+            current = Interlocked.CompareExchange<Node2ChildMovedCallback>(ref this.childMoved, value, comparand);
         } while (current != comparand);
     }
 }

@@ -15,11 +15,11 @@ sealed class PageCache : StyledElement2
 {
     //================================ Data Members ================================
 
-    protected CzCallback Changed;
+    protected PageCacheChangedCallback Changed;
     /// <summary>
     /// Handlers can set the flag to cancel the clear that RaiseChanged2 would otherwise perform.
     /// </summary>
-    protected CzVetoCallback Validating;
+    protected PageCacheValidatingCallback Validating;
     /// <summary>
     /// False means Pages is stale and GetPages rebuilds it from the child nodes; insert, remove,
     /// move and ClearNodes all reset it.
@@ -45,22 +45,22 @@ sealed class PageCache : StyledElement2
         Owner = this;
     }
 
-    public void AddChangedHandler(CzCallback e)
+    public void AddChangedHandler(PageCacheChangedCallback e)
     {
         Changed += e;
     }
 
-    public void RemoveChangedHandler(CzCallback e)
+    public void RemoveChangedHandler(PageCacheChangedCallback e)
     {
         Changed -= e;
     }
 
-    public void AddValidatingHandler(CzVetoCallback e)
+    public void AddValidatingHandler(PageCacheValidatingCallback e)
     {
         Validating += e;
     }
 
-    public void RemoveValidatingHandler(CzVetoCallback e)
+    public void RemoveValidatingHandler(PageCacheValidatingCallback e)
     {
         Validating -= e;
     }

@@ -7,7 +7,7 @@ using Syteren.HtmlCaptureNet;
 internal class ScenePanel : System.Windows.Forms.Panel
 {
   protected SceneView scene;
-  private DoubleCallbackF contentChanged;
+  private ScenePanelContentChangedCallback contentChanged;
   private System.Drawing.Bitmap buffer;
   private bool showGrid = true;
   public ScenePanel()
@@ -45,15 +45,15 @@ internal class ScenePanel : System.Windows.Forms.Panel
     return;
   }
 
-  public void AddContentChanged(DoubleCallbackF handler)
+  public void AddContentChanged(ScenePanelContentChangedCallback handler)
   {
-    this.contentChanged = (DoubleCallbackF)System.Delegate.Combine(this.contentChanged, handler);
+    this.contentChanged = (ScenePanelContentChangedCallback)System.Delegate.Combine(this.contentChanged, handler);
     return;
   }
 
-  public void RemoveContentChanged(DoubleCallbackF handler)
+  public void RemoveContentChanged(ScenePanelContentChangedCallback handler)
   {
-    this.contentChanged = (DoubleCallbackF)System.Delegate.Remove(this.contentChanged, handler);
+    this.contentChanged = (ScenePanelContentChangedCallback)System.Delegate.Remove(this.contentChanged, handler);
     return;
   }
 

@@ -14,9 +14,9 @@ namespace Syteren.HtmlCaptureNet;
 /// </summary>
 internal sealed class SceneView : FillableItem
 {
-	protected MvCallback Changed;
+	protected SceneViewChangedCallback Changed;
 
-	protected MvVetoCallback Validating;
+	protected SceneViewValidatingCallback Validating;
 
 	protected bool isBuilt;
 
@@ -36,27 +36,27 @@ internal sealed class SceneView : FillableItem
 	/// <summary>
 	/// Register a callback function to respond to change events.
 	/// </summary>
-	public void AddChanged(MvCallback value)
+	public void AddChanged(SceneViewChangedCallback value)
 	{
-		Changed = (MvCallback)Delegate.Combine(Changed,value);
+		Changed = (SceneViewChangedCallback)Delegate.Combine(Changed,value);
 	}
 
 	/// <summary>
 	/// Remove a callback function previously registered with this object.
 	/// </summary>
-	public void RemoveChanged(MvCallback value)
+	public void RemoveChanged(SceneViewChangedCallback value)
 	{
-		Changed = (MvCallback)Delegate.Remove(Changed,value);
+		Changed = (SceneViewChangedCallback)Delegate.Remove(Changed,value);
 	}
 
-	public void AddValidating(MvVetoCallback value)
+	public void AddValidating(SceneViewValidatingCallback value)
 	{
-		Validating = (MvVetoCallback)Delegate.Combine(Validating,value);
+		Validating = (SceneViewValidatingCallback)Delegate.Combine(Validating,value);
 	}
 
-	public void RemoveValidating(MvVetoCallback value)
+	public void RemoveValidating(SceneViewValidatingCallback value)
 	{
-		Validating = (MvVetoCallback)Delegate.Remove(Validating,value);
+		Validating = (SceneViewValidatingCallback)Delegate.Remove(Validating,value);
 	}
 
 	public List<ScenePanel> GetViews()

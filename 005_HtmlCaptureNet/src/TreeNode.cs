@@ -6,10 +6,10 @@ internal abstract class TreeNode
 	protected TreeNode LastChild;
 	protected TreeNode NextSibling;
 	protected string Value;
-	private BvCallback changed;
-	private BvTripleCallback moved;
-	private BvTripleCallbackB removed;
-	private BvQuadCallback replaced;
+	private TreeNodeChangedCallback changed;
+	private TreeNodeMovedCallback moved;
+	private TreeNodeRemovedCallback removed;
+	private TreeNodeReplacedCallback replaced;
 	public abstract NodeKind GetKind();
 	protected TreeNode()
 	{
@@ -237,7 +237,7 @@ internal abstract class TreeNode
 	{
 		// A local copy is taken so that a handler removed on another thread cannot leave a null
 		// reference between the check and the call.
-		BvCallback handler = this.changed;
+		TreeNodeChangedCallback handler = this.changed;
 		if (handler != null)
 		{
 			handler(this);
@@ -415,100 +415,100 @@ internal abstract class TreeNode
 	/// compare-exchange retries if another thread changed the field in the meantime. The Remove and
 	/// other Add methods below work the same way.
 	/// </summary>
-	public void AddChanged(BvCallback handler)
+	public void AddChanged(TreeNodeChangedCallback handler)
 	{
-		BvCallback original;
-		BvCallback combined;
+		TreeNodeChangedCallback original;
+		TreeNodeChangedCallback combined;
 		do
 		{
 			original = this.changed;
 			combined = original;
-			combined = (BvCallback)System.Delegate.Combine(combined, handler);
+			combined = (TreeNodeChangedCallback)System.Delegate.Combine(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvCallback>(ref this.changed, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeChangedCallback>(ref this.changed, combined, original) != original);
 	}
-	public void RemoveChanged(BvCallback handler)
+	public void RemoveChanged(TreeNodeChangedCallback handler)
 	{
-		BvCallback original;
-		BvCallback combined;
+		TreeNodeChangedCallback original;
+		TreeNodeChangedCallback combined;
 		do
 		{
 			original = this.changed;
 			combined = original;
-			combined = (BvCallback)System.Delegate.Remove(combined, handler);
+			combined = (TreeNodeChangedCallback)System.Delegate.Remove(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvCallback>(ref this.changed, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeChangedCallback>(ref this.changed, combined, original) != original);
 	}
-	public void AddMoved(BvTripleCallback handler)
+	public void AddMoved(TreeNodeMovedCallback handler)
 	{
-		BvTripleCallback original;
-		BvTripleCallback combined;
+		TreeNodeMovedCallback original;
+		TreeNodeMovedCallback combined;
 		do
 		{
 			original = this.moved;
 			combined = original;
-			combined = (BvTripleCallback)System.Delegate.Combine(combined, handler);
+			combined = (TreeNodeMovedCallback)System.Delegate.Combine(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvTripleCallback>(ref this.moved, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeMovedCallback>(ref this.moved, combined, original) != original);
 	}
-	public void RemoveMoved(BvTripleCallback handler)
+	public void RemoveMoved(TreeNodeMovedCallback handler)
 	{
-		BvTripleCallback original;
-		BvTripleCallback combined;
+		TreeNodeMovedCallback original;
+		TreeNodeMovedCallback combined;
 		do
 		{
 			original = this.moved;
 			combined = original;
-			combined = (BvTripleCallback)System.Delegate.Remove(combined, handler);
+			combined = (TreeNodeMovedCallback)System.Delegate.Remove(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvTripleCallback>(ref this.moved, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeMovedCallback>(ref this.moved, combined, original) != original);
 	}
-	public void AddRemoved(BvTripleCallbackB handler)
+	public void AddRemoved(TreeNodeRemovedCallback handler)
 	{
-		BvTripleCallbackB original;
-		BvTripleCallbackB combined;
+		TreeNodeRemovedCallback original;
+		TreeNodeRemovedCallback combined;
 		do
 		{
 			original = this.removed;
 			combined = original;
-			combined = (BvTripleCallbackB)System.Delegate.Combine(combined, handler);
+			combined = (TreeNodeRemovedCallback)System.Delegate.Combine(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvTripleCallbackB>(ref this.removed, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeRemovedCallback>(ref this.removed, combined, original) != original);
 	}
-	public void RemoveRemoved(BvTripleCallbackB handler)
+	public void RemoveRemoved(TreeNodeRemovedCallback handler)
 	{
-		BvTripleCallbackB original;
-		BvTripleCallbackB combined;
+		TreeNodeRemovedCallback original;
+		TreeNodeRemovedCallback combined;
 		do
 		{
 			original = this.removed;
 			combined = original;
-			combined = (BvTripleCallbackB)System.Delegate.Remove(combined, handler);
+			combined = (TreeNodeRemovedCallback)System.Delegate.Remove(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvTripleCallbackB>(ref this.removed, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeRemovedCallback>(ref this.removed, combined, original) != original);
 	}
-	public void AddReplaced(BvQuadCallback handler)
+	public void AddReplaced(TreeNodeReplacedCallback handler)
 	{
-		BvQuadCallback original;
-		BvQuadCallback combined;
+		TreeNodeReplacedCallback original;
+		TreeNodeReplacedCallback combined;
 		do
 		{
 			original = this.replaced;
 			combined = original;
-			combined = (BvQuadCallback)System.Delegate.Combine(combined, handler);
+			combined = (TreeNodeReplacedCallback)System.Delegate.Combine(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvQuadCallback>(ref this.replaced, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeReplacedCallback>(ref this.replaced, combined, original) != original);
 	}
-	public void RemoveReplaced(BvQuadCallback handler)
+	public void RemoveReplaced(TreeNodeReplacedCallback handler)
 	{
-		BvQuadCallback original;
-		BvQuadCallback combined;
+		TreeNodeReplacedCallback original;
+		TreeNodeReplacedCallback combined;
 		do
 		{
 			original = this.replaced;
 			combined = original;
-			combined = (BvQuadCallback)System.Delegate.Remove(combined, handler);
+			combined = (TreeNodeReplacedCallback)System.Delegate.Remove(combined, handler);
 		}
-		while (System.Threading.Interlocked.CompareExchange<BvQuadCallback>(ref this.replaced, combined, original) != original);
+		while (System.Threading.Interlocked.CompareExchange<TreeNodeReplacedCallback>(ref this.replaced, combined, original) != original);
 	}
 }

@@ -10,10 +10,10 @@ protected XmlNodeBase FirstChild;
 protected XmlNodeBase LastChild;
 protected XmlNodeBase NextSibling;
 protected string text;
-private AgCallback changed;
-private AgTripleCallbackB childAdded;
-private AgTripleCallback childRemoved;
-private AgQuadCallback childMoved;
+private XmlNodeBaseChangedCallback changed;
+private XmlNodeBaseChildAddedCallback childAdded;
+private XmlNodeBaseChildRemovedCallback childRemoved;
+private XmlNodeBaseChildMovedCallback childMoved;
 public abstract ElementKind3 GetKind();
 protected XmlNodeBase()
 {
@@ -361,98 +361,98 @@ OnChanged();
 /// Handlers are added with a compare-and-swap loop, so concurrent add or remove calls do not lose
 /// one another; the loop retries until the field has not changed underneath.
 /// </summary>
-public void AddChanged(AgCallback e)
+public void AddChanged(XmlNodeBaseChangedCallback e)
 {
-AgCallback m = changed;
-AgCallback v;
+XmlNodeBaseChangedCallback m = changed;
+XmlNodeBaseChangedCallback v;
 do
 {
 v = m;
-AgCallback x = (AgCallback)Delegate.Combine(v, e);
+XmlNodeBaseChangedCallback x = (XmlNodeBaseChangedCallback)Delegate.Combine(v, e);
 m = Interlocked.CompareExchange(ref changed, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void RemoveChanged(AgCallback e)
+public void RemoveChanged(XmlNodeBaseChangedCallback e)
 {
-AgCallback m = changed;
-AgCallback v;
+XmlNodeBaseChangedCallback m = changed;
+XmlNodeBaseChangedCallback v;
 do
 {
 v = m;
-AgCallback x = (AgCallback)Delegate.Remove(v, e);
+XmlNodeBaseChangedCallback x = (XmlNodeBaseChangedCallback)Delegate.Remove(v, e);
 m = Interlocked.CompareExchange(ref changed, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void AddChildAdded(AgTripleCallbackB e)
+public void AddChildAdded(XmlNodeBaseChildAddedCallback e)
 {
-AgTripleCallbackB m = childAdded;
-AgTripleCallbackB v;
+XmlNodeBaseChildAddedCallback m = childAdded;
+XmlNodeBaseChildAddedCallback v;
 do
 {
 v = m;
-AgTripleCallbackB x = (AgTripleCallbackB)Delegate.Combine(v, e);
+XmlNodeBaseChildAddedCallback x = (XmlNodeBaseChildAddedCallback)Delegate.Combine(v, e);
 m = Interlocked.CompareExchange(ref childAdded, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void RemoveChildAdded(AgTripleCallbackB e)
+public void RemoveChildAdded(XmlNodeBaseChildAddedCallback e)
 {
-AgTripleCallbackB m = childAdded;
-AgTripleCallbackB v;
+XmlNodeBaseChildAddedCallback m = childAdded;
+XmlNodeBaseChildAddedCallback v;
 do
 {
 v = m;
-AgTripleCallbackB x = (AgTripleCallbackB)Delegate.Remove(v, e);
+XmlNodeBaseChildAddedCallback x = (XmlNodeBaseChildAddedCallback)Delegate.Remove(v, e);
 m = Interlocked.CompareExchange(ref childAdded, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void AddChildRemoved(AgTripleCallback e)
+public void AddChildRemoved(XmlNodeBaseChildRemovedCallback e)
 {
-AgTripleCallback m = childRemoved;
-AgTripleCallback v;
+XmlNodeBaseChildRemovedCallback m = childRemoved;
+XmlNodeBaseChildRemovedCallback v;
 do
 {
 v = m;
-AgTripleCallback x = (AgTripleCallback)Delegate.Combine(v, e);
+XmlNodeBaseChildRemovedCallback x = (XmlNodeBaseChildRemovedCallback)Delegate.Combine(v, e);
 m = Interlocked.CompareExchange(ref childRemoved, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void RemoveChildRemoved(AgTripleCallback e)
+public void RemoveChildRemoved(XmlNodeBaseChildRemovedCallback e)
 {
-AgTripleCallback m = childRemoved;
-AgTripleCallback v;
+XmlNodeBaseChildRemovedCallback m = childRemoved;
+XmlNodeBaseChildRemovedCallback v;
 do
 {
 v = m;
-AgTripleCallback x = (AgTripleCallback)Delegate.Remove(v, e);
+XmlNodeBaseChildRemovedCallback x = (XmlNodeBaseChildRemovedCallback)Delegate.Remove(v, e);
 m = Interlocked.CompareExchange(ref childRemoved, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void AddChildMoved(AgQuadCallback e)
+public void AddChildMoved(XmlNodeBaseChildMovedCallback e)
 {
-AgQuadCallback m = childMoved;
-AgQuadCallback v;
+XmlNodeBaseChildMovedCallback m = childMoved;
+XmlNodeBaseChildMovedCallback v;
 do
 {
 v = m;
-AgQuadCallback x = (AgQuadCallback)Delegate.Combine(v, e);
+XmlNodeBaseChildMovedCallback x = (XmlNodeBaseChildMovedCallback)Delegate.Combine(v, e);
 m = Interlocked.CompareExchange(ref childMoved, x, v);
 }
 while (((object)m) != ((object)v));
 }
-public void RemoveChildMoved(AgQuadCallback e)
+public void RemoveChildMoved(XmlNodeBaseChildMovedCallback e)
 {
-AgQuadCallback m = childMoved;
-AgQuadCallback v;
+XmlNodeBaseChildMovedCallback m = childMoved;
+XmlNodeBaseChildMovedCallback v;
 do
 {
 v = m;
-AgQuadCallback x = (AgQuadCallback)Delegate.Remove(v, e);
+XmlNodeBaseChildMovedCallback x = (XmlNodeBaseChildMovedCallback)Delegate.Remove(v, e);
 m = Interlocked.CompareExchange(ref childMoved, x, v);
 }
 while (((object)m) != ((object)v));

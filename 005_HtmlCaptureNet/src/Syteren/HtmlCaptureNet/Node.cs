@@ -33,10 +33,10 @@ namespace Syteren.HtmlCaptureNet
             /// Each event field below is only replaced as a whole, by the compare-and-swap loops in
             /// the Add and Remove accessors.
             /// </summary>
-            private McCallback valueChanged;
-            private McTripleCallbackB childInserted;
-            private McTripleCallback childRemoved;
-            private McQuadCallback childMoved;
+            private NodeValueChangedCallback valueChanged;
+            private NodeChildInsertedCallback childInserted;
+            private NodeChildRemovedCallback childRemoved;
+            private NodeChildMovedCallback childMoved;
         #endregion fields
 
         #region public abstract methods
@@ -377,7 +377,7 @@ namespace Syteren.HtmlCaptureNet
             {
                 // The delegate is copied to a local so that a handler removed on another thread
                 // between the check and the call cannot cause a null invocation.
-                McCallback handler = this.valueChanged;
+                NodeValueChangedCallback handler = this.valueChanged;
                 if (handler != null)
                 {
                     handler.Invoke(this);
@@ -386,7 +386,7 @@ namespace Syteren.HtmlCaptureNet
 
             protected virtual void OnChildInserted(Node child, Node after)
             {
-                McTripleCallbackB handler = this.childInserted;
+                NodeChildInsertedCallback handler = this.childInserted;
                 if (handler != null)
                 {
                     handler.Invoke(this, child, after);
@@ -395,7 +395,7 @@ namespace Syteren.HtmlCaptureNet
 
             protected virtual void OnChildRemoved(Node child, Node previous)
             {
-                McTripleCallback handler = this.childRemoved;
+                NodeChildRemovedCallback handler = this.childRemoved;
                 if (handler != null)
                 {
                     handler.Invoke(this, child, previous);
@@ -404,7 +404,7 @@ namespace Syteren.HtmlCaptureNet
 
             protected virtual void OnChildMoved(Node child, Node previous, Node after)
             {
-                McQuadCallback handler = this.childMoved;
+                NodeChildMovedCallback handler = this.childMoved;
                 if (handler != null)
                 {
                     handler.Invoke(this, child, previous, after);
@@ -576,101 +576,101 @@ namespace Syteren.HtmlCaptureNet
             /// compare-exchange, the loop retries with the newer delegate, so no handler is lost.
             /// The other Add and Remove accessors below use the same pattern.
             /// </summary>
-            public void AddValueChanged(McCallback handler)
+            public void AddValueChanged(NodeValueChangedCallback handler)
             {
-                McCallback current, original;
+                NodeValueChangedCallback current, original;
                 current = this.valueChanged;
                 do
                 {
                     original = current;
-                    McCallback combined = (McCallback)System.Delegate.Combine(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McCallback>(ref this.valueChanged, combined, original);
+                    NodeValueChangedCallback combined = (NodeValueChangedCallback)System.Delegate.Combine(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeValueChangedCallback>(ref this.valueChanged, combined, original);
                 } while (current != original);
             }
 
-            public void RemoveValueChanged(McCallback handler)
+            public void RemoveValueChanged(NodeValueChangedCallback handler)
             {
-                McCallback current, original;
+                NodeValueChangedCallback current, original;
                 current = this.valueChanged;
                 do
                 {
                     original = current;
                     // Delegate.Remove returns the list unchanged when the handler is absent, and
                     // returns null when the last handler is removed.
-                    McCallback remaining = (McCallback)System.Delegate.Remove(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McCallback>(ref this.valueChanged, remaining, original);
+                    NodeValueChangedCallback remaining = (NodeValueChangedCallback)System.Delegate.Remove(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeValueChangedCallback>(ref this.valueChanged, remaining, original);
                 } while (current != original);
             }
 
-            public void AddChildInserted(McTripleCallbackB handler)
+            public void AddChildInserted(NodeChildInsertedCallback handler)
             {
-                McTripleCallbackB current, original;
+                NodeChildInsertedCallback current, original;
                 current = this.childInserted;
                 do
                 {
                     original = current;
-                    McTripleCallbackB combined = (McTripleCallbackB)System.Delegate.Combine(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McTripleCallbackB>(ref this.childInserted, combined, original);
+                    NodeChildInsertedCallback combined = (NodeChildInsertedCallback)System.Delegate.Combine(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeChildInsertedCallback>(ref this.childInserted, combined, original);
                 } while (current != original);
             }
 
-            public void RemoveChildInserted(McTripleCallbackB handler)
+            public void RemoveChildInserted(NodeChildInsertedCallback handler)
             {
-                McTripleCallbackB current, original;
+                NodeChildInsertedCallback current, original;
                 current = this.childInserted;
                 do
                 {
                     original = current;
-                    McTripleCallbackB remaining = (McTripleCallbackB)System.Delegate.Remove(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McTripleCallbackB>(ref this.childInserted, remaining, original);
+                    NodeChildInsertedCallback remaining = (NodeChildInsertedCallback)System.Delegate.Remove(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeChildInsertedCallback>(ref this.childInserted, remaining, original);
                 } while (current != original);
             }
 
-            public void AddChildRemoved(McTripleCallback handler)
+            public void AddChildRemoved(NodeChildRemovedCallback handler)
             {
-                McTripleCallback current, original;
+                NodeChildRemovedCallback current, original;
                 current = this.childRemoved;
                 do
                 {
                     original = current;
-                    McTripleCallback combined = (McTripleCallback)System.Delegate.Combine(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McTripleCallback>(ref this.childRemoved, combined, original);
+                    NodeChildRemovedCallback combined = (NodeChildRemovedCallback)System.Delegate.Combine(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeChildRemovedCallback>(ref this.childRemoved, combined, original);
                 } while (current != original);
             }
 
-            public void RemoveChildRemoved(McTripleCallback handler)
+            public void RemoveChildRemoved(NodeChildRemovedCallback handler)
             {
-                McTripleCallback current, original;
+                NodeChildRemovedCallback current, original;
                 current = this.childRemoved;
                 do
                 {
                     original = current;
-                    McTripleCallback remaining = (McTripleCallback)System.Delegate.Remove(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McTripleCallback>(ref this.childRemoved, remaining, original);
+                    NodeChildRemovedCallback remaining = (NodeChildRemovedCallback)System.Delegate.Remove(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeChildRemovedCallback>(ref this.childRemoved, remaining, original);
                 } while (current != original);
             }
 
-            public void AddChildMoved(McQuadCallback handler)
+            public void AddChildMoved(NodeChildMovedCallback handler)
             {
-                McQuadCallback current, original;
+                NodeChildMovedCallback current, original;
                 current = this.childMoved;
                 do
                 {
                     original = current;
-                    McQuadCallback combined = (McQuadCallback)System.Delegate.Combine(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McQuadCallback>(ref this.childMoved, combined, original);
+                    NodeChildMovedCallback combined = (NodeChildMovedCallback)System.Delegate.Combine(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeChildMovedCallback>(ref this.childMoved, combined, original);
                 } while (current != original);
             }
 
-            public void RemoveChildMoved(McQuadCallback handler)
+            public void RemoveChildMoved(NodeChildMovedCallback handler)
             {
-                McQuadCallback current, original;
+                NodeChildMovedCallback current, original;
                 current = this.childMoved;
                 do
                 {
                     original = current;
-                    McQuadCallback remaining = (McQuadCallback)System.Delegate.Remove(original, handler);
-                    current = System.Threading.Interlocked.CompareExchange<McQuadCallback>(ref this.childMoved, remaining, original);
+                    NodeChildMovedCallback remaining = (NodeChildMovedCallback)System.Delegate.Remove(original, handler);
+                    current = System.Threading.Interlocked.CompareExchange<NodeChildMovedCallback>(ref this.childMoved, remaining, original);
                 } while (current != original);
             }
         #endregion public accessors
