@@ -1,4 +1,4 @@
-internal class gi : ElementBase2 {
+internal class Surface2 : ElementBase2 {
 	private ShapeAlternate fillBrush;
 	private VersionNumber2 labelName;
 	private VersionNumber2 titleName;
@@ -12,7 +12,7 @@ internal class gi : ElementBase2 {
 	/// Seeds both name fields from fixed default strings, so they hold a parsed value even when the
 	/// markup omits them.
 	/// </summary>
-	public gi()
+	public Surface2()
 	{
 		TextParsers.TryParseValueSpec(StringTable.ResolveString(-1508993202), ref this.labelName);
 		TextParsers.TryParseValueSpec(StringTable.ResolveString(-1508993168), ref this.titleName);
