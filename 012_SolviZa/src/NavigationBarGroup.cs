@@ -345,11 +345,11 @@ namespace SolviZa
 
                 if (GroupedNavigationBar.BehaviorMode != GroupedNavigationBarBehaviorMode.Windows)
                 {
-                    // In Accordion and Outlook modes, collapsing any group clears ExpandedGroup, even when this
-                    // group was not the expanded one. AllowExpandOrCollapse is not checked here.
+                    // In Accordion and Outlook modes, collapsing the expanded group clears ExpandedGroup;
+                    // collapsing another group changes nothing. AllowExpandOrCollapse is not checked here.
                     if (value)
                         GroupedNavigationBar.ExpandedGroup = this;
-                    else
+                    else if (GroupedNavigationBar.ExpandedGroup == this)
                         GroupedNavigationBar.ExpandedGroup = null;
 
                     return;

@@ -109,6 +109,9 @@ namespace SolviZa.Tests
 			// The expanded content fills the room between the headers; the others are out of sight.
 			Assert.True( bar.Groups[ 2 ].ContentControl.Height > 200 );
 			Assert.True( bar.Groups[ 0 ].ContentControl.Bottom < 0 );
+			// Collapsing a group that is already collapsed leaves the open one open.
+			bar.Groups[ 0 ].Expanded = false;
+			Assert.Same( bar.Groups[ 2 ], bar.ExpandedGroup );
 
 			Assert.Throws<InvalidOperationException>( () => { bar.BehaviorMode = GroupedNavigationBarBehaviorMode.Normal; bar.ExpandedGroup = bar.Groups[ 1 ]; } );
 		}
