@@ -72,8 +72,9 @@ Public Class CLMManageObjectSnap
             SyncLock m_canDestroyLock
                 If (Not m_doDraw) Or m_isDestroyed Then Return
                 'now get the image
-                Using fs = System.IO.File.OpenRead(m_draw_htmlfilename & ".png")
-                    m_bitmap = Drawing.Image.FromStream(fs)
+                Using fs = System.IO.File.OpenRead(m_draw_htmlfilename & ".png"), img = Drawing.Image.FromStream(fs)
+                    ' A copy, as an image read from a stream needs the stream for as long as it lives.
+                    m_bitmap = New Bitmap(img)
                     fs.Close()
                 End Using
                 If AutoHeightCSS() Then CalculateSize()
