@@ -428,11 +428,13 @@ Public Class FormSelectProject3
 
     End Sub
     ''' <summary>
-    ''' Runs FinishClick first. For styles whose description starts with V7, it then copies the
-    ''' style's Images folder into the project and adds an empty Temp folder.
+    ''' Runs FinishClick first. When that created the project, for styles whose description starts
+    ''' with V7, it then copies the style's Images folder into the project and adds an empty Temp folder.
     ''' </summary>
     Private Sub LegacyGeneratorFinishClick()
         FinishClick()
+        ' A refused finish leaves the folder alone.
+        If DialogResult <> DialogResult.OK Then Exit Sub
 
         If (m_UCCreatePage.GetCurrentStyle().Description.StartsWith("V7")) Then
             Dim CurStyle As UCCreatePage.LibStyle

@@ -162,6 +162,18 @@ Public Class WizardsTests
                                                                End Function)
             Assert.NotEqual(DialogResult.OK, form.DialogResult)
             Assert.False(Directory.Exists(Path.Combine(m_dir, "projects", "Project1")))
+            ' The legacy finish with a V7 style copies its images only into a project it created.
+            form.Show()
+            Raise(form, "legacy_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            Dim uc = Find(Of UCCreatePage)(form, "m_UCCreatePage")
+            Find(Of RadioButton)(uc, "RadioStyleV7").Checked = True
+            For Each i As ListViewItem In Find(Of ListView)(uc, "ListViewStyleV7").Items : i.Selected = i.Text.StartsWith("V7") : Next
+            Assert.StartsWith("V7", uc.GetCurrentStyle().Description)
+            Answering(Of Form, Boolean)(Sub(f) f.Close(), Function()
+                                                                   Raise(form, "next_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                                                                   Return True
+                                                               End Function)
+            Assert.False(Directory.Exists(Path.Combine(m_dir, "projects", "Project1")))
         End Using
     End Sub
 
