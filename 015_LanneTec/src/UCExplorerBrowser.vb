@@ -883,11 +883,11 @@ Public Class UCExplorerBrowser
             If Not System.IO.Directory.Exists(fileNameWebCreator) Then
                 ' Create it 
                 System.IO.Directory.CreateDirectory(fileNameWebCreator)
+            End If
 
                 ' Select it
                 PopulateAndSelectPath(fileNameWebCreator)
                 Return
-            End If
         End If
 
         If System.IO.Directory.Exists("C:\") Then
