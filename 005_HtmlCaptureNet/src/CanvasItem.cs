@@ -322,12 +322,13 @@ internal abstract class CanvasItem : XmlNodeBase
 		// no longer busy.
 		while (browser.IsBusy())
 			Thread.Sleep(100);
+		status = Status.Ok;
 
 		if (status == Status.Ok && GetLayout().GetDelayMilliseconds() > 0)
 		{
-			// After a successful load with a delay, the wait lasts until the status becomes
-			// TimeOut.
-			while (status != Status.TimeOut)
+			// After a successful load with a delay, the wait lasts that many milliseconds.
+			ExpiryTimer delay = new ExpiryTimer(GetLayout().GetDelayMilliseconds());
+			while (!delay.IsExpired())
 				Thread.Sleep(100);
 		}
 

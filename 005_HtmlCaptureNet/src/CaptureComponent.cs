@@ -248,8 +248,8 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 		object headersObject = headers;
 		webBrowser.Navigate(url, ref flags, ref targetFrame, ref postData, ref headersObject);
 
-		// Set only after Navigate returns, so a throwing Navigate leaves the engine not busy. Only
-		// Reset clears this flag; no completion event does.
+		// Set only after Navigate returns, so a throwing Navigate leaves the engine not busy. The
+		// top-level completion and Reset clear this flag.
 		bRunning = true;
 	}
 
@@ -886,6 +886,7 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 
 	private void OnComplete(CompleteEventArgs e)
 	{
+		bRunning = false;
 	}
 
 	private void OnProgress(IndexEventArgs e)

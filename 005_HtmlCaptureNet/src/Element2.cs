@@ -266,6 +266,7 @@ internal abstract class Element2 : ConfigElement
 			{
 				global::System.Threading.Thread.Sleep(100);
 			}
+			this.status = Syteren.HtmlCaptureNet.Status.Success;
 		}
 		catch
 		{
@@ -274,7 +275,8 @@ internal abstract class Element2 : ConfigElement
 		}
 		if (this.status == Syteren.HtmlCaptureNet.Status.Success && this.GetCanvas().GetDelayMilliseconds() > 0)
 		{
-			while (this.status != Syteren.HtmlCaptureNet.Status.TimeOut)
+			ExpiryTimer delay = new ExpiryTimer(this.GetCanvas().GetDelayMilliseconds());
+			while (!delay.IsExpired())
 			{
 				global::System.Threading.Thread.Sleep(100);
 			}

@@ -987,6 +987,7 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
 
     private void OnComplete(Syteren.HtmlCaptureNet.CompleteEventArgs e)
     {
+        busy = false;
     }
 
     private void OnItem(ItemEventArgs e)

@@ -245,8 +245,8 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
     /// Gets a bool indicating whether content has been loaded into the browser.
     /// </summary>
     public bool IsBusy() {
-        // Returns true from the first navigation or HTML load until the next Reset. It does not
-        // track whether loading has actually finished.
+        // Returns true from a navigation or HTML load until the top-level completion or the next
+        // Reset.
         return this.navigated;
     }
 
@@ -590,6 +590,7 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
     }
 
     private void Completed(CompleteEventArgs e) {
+        this.navigated = false;
     }
 
     private void fire_OnProgress(IndexEventArgs e) {

@@ -842,6 +842,7 @@ internal class HtmlCaptureBrowser : VisualElement, IDisposable, IBrowser, DWebBr
 
     private void OnDocumentCompleted(CompleteEventArgs result)
     {
+        busy = false;
     }
     private void OnProgressChanged(IndexEventArgs ex)
     {

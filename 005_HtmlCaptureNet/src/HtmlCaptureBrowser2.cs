@@ -783,6 +783,7 @@ internal class HtmlCaptureBrowser2 : CanvasItem, IDisposable, IBrowser, DWebBrow
 
     private void OnComplete(CompleteEventArgs e)
     {
+        this.busy = false;
     }
 
     private void OnError(ItemEventArgs e)

@@ -269,12 +269,12 @@ internal abstract class TransformableElement : Node2
         {
             Thread.Sleep(100);
         }
-        // When a delay is configured after a Complete load, this waits until the status becomes
-        // TimeOut. Nothing inside this method sets that value, so it has to be set from somewhere
-        // else.
+        this.status = Status.Complete;
+        // When a delay is configured after a Complete load, this waits that many milliseconds.
         if (this.status == Status.Complete && this.GetPageProperties().GetDelayMilliseconds() > 0)
         {
-            while (this.status != Status.TimeOut)
+            ExpiryTimer delay = new ExpiryTimer(this.GetPageProperties().GetDelayMilliseconds());
+            while (!delay.IsExpired())
             {
                 Thread.Sleep(100);
             }

@@ -264,6 +264,7 @@ internal abstract class TransformableItem : Node
             {
                 Thread.Sleep(100);
             }
+            this.status = Status.Ok;
         }
         catch
         {
@@ -271,12 +272,13 @@ internal abstract class TransformableItem : Node
             throw;
         }
 
-        // With a delay configured, a successful load waits until the status becomes TimeOut. That
-        // status has to be set elsewhere, or this loop never ends.
+        // With a delay configured, a successful load waits that many milliseconds before the
+        // snapshot.
         if (this.status == Status.Ok && this.GetPage().GetDelayMilliseconds() > 0)
         {
             #region wait TimeOut
-            while (this.status != Status.TimeOut)
+            ExpiryTimer delay = new ExpiryTimer(this.GetPage().GetDelayMilliseconds());
+            while (!delay.IsExpired())
             {
                 Thread.Sleep(100);
             }

@@ -253,11 +253,12 @@ internal abstract class VisualElement : TreeNode
         {
             Thread.Sleep(100);
         }
-        // With a delay set, waits until status becomes TimeOut, which only something outside this
-        // method can set.
+        this.status = Status.Success;
+        // With a delay set, waits that many milliseconds before the snapshot.
         if ((this.status == Status.Success) && (this.GetContainer2().GetDelayMilliseconds() > 0))
         {
-            while (this.status != Status.TimeOut)
+            ExpiryTimer delay = new ExpiryTimer(this.GetContainer2().GetDelayMilliseconds());
+            while (!delay.IsExpired())
             {
                 Thread.Sleep(100);
             }
