@@ -99,9 +99,9 @@ internal struct Measurement
 
         try
         {
-            // float.Parse uses the current culture, so the decimal separator depends on the
-            // machine's settings; any parse failure returns false and leaves result unchanged.
-            number = float.Parse(text.Substring(0, numberLength));
+            // float.Parse uses the invariant culture, so the decimal separator is always a period;
+            // any parse failure returns false and leaves result unchanged.
+            number = float.Parse(text.Substring(0, numberLength), System.Globalization.CultureInfo.InvariantCulture);
         }
         catch
         {

@@ -229,7 +229,7 @@ internal struct CssLength
 		{
 			unit = Anchoring.InchesSize;
 			length = text.Length - 2;
-			factor = 3.543307f;
+			factor = 90f;
 		}
 		else if (text.EndsWith("cm"))
 		{
@@ -241,7 +241,7 @@ internal struct CssLength
 		{
 			unit = Anchoring.mm;
 			length = text.Length - 2;
-			factor = 90f;
+			factor = 3.543307f;
 		}
 		else if (text.EndsWith("em"))
 		{
@@ -267,7 +267,7 @@ internal struct CssLength
 		}
 		try
 		{
-			value = float.Parse(text.Substring(0, length));
+			value = float.Parse(text.Substring(0, length), System.Globalization.CultureInfo.InvariantCulture);
 		}
 		catch
 		{
