@@ -689,11 +689,13 @@ namespace Syteren.HtmlCaptureNet.IE
             int zoom = (int)Math.Round((double)(this.m_data.GetZoomFactor() * 100.0f));
             if (zoom != 100)
             {
-                // Zooming requires GetDomVersion to return "3". Any other result, including an
-                // empty one, throws here.
-                if (GetDomVersion() != "3")
+                // OLECMDID_OPTICAL_ZOOM needs IE 7 or later. GetDomVersion gives the MSIE version,
+                // such as "6.0" or "7.0"; only a major version below 7 throws here. An empty result
+                // (no "MSIE" token, as in IE 11) is left to ExecWB.
+                int domMajor;
+                if (int.TryParse(GetDomVersion().Split('.')[0], out domMajor) && domMajor < 7)
                 {
-                    throw new HtmlCaptureException("Cannot zoom into document if DOM version of IE isn't equal to 3.");
+                    throw new HtmlCaptureException("Cannot zoom into document if version of IE is lower than 7.");
                 }
 
                 try
