@@ -373,14 +373,12 @@ internal sealed class CaptureDocument : ElementSettings
 	}
 
 	/// <summary>
-	/// Отсоединение корневого слоя с указанным номером.
+	/// Получение корневого слоя с указанным номером.
 	/// </summary>
 	public TextLayer GetRoot(Int32 index)
 	{
 		List<TextLayer> nodes = GetRoots();
-		// Despite the name, the layer is removed from the tree; the returned node is no longer a
-		// child of the document.
-		return (TextLayer)RemoveChild(nodes[index]);
+		return nodes[index];
 	}
 
 	/// <summary>

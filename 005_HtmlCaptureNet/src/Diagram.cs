@@ -283,8 +283,7 @@ internal sealed class Diagram : Surface
   public PageCapture GetItem(int index)
   {
     List<PageCapture> items = GetItems();
-    // Detaches the page from the tree and returns it, which also marks the page list as stale.
-    return (PageCapture)RemoveChild(items[index]);
+    return items[index];
   }
 
   public void RenameItem(int index, string name)

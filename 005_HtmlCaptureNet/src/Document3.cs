@@ -368,13 +368,9 @@ internal sealed class Document3 : StyledElement
         this.AppendChild(session);
     }
 
-    /// <summary>
-    /// Despite the name, this detaches the page from the document, and the returned session is no
-    /// longer a child.
-    /// </summary>
     public CaptureSession GetEntry(int index)
     {
-        return (CaptureSession)this.RemoveChild(this.GetEntries()[index]);
+        return this.GetEntries()[index];
     }
 
     /// <summary>

@@ -306,13 +306,10 @@ internal sealed class CaptureSurface : DocumentSettings
     AppendChild(t);
   }
 
-  /// <summary>
-  /// The page is detached from the document before it is returned.
-  /// </summary>
   public CaptureNode GetPage(int idx)
   {
     List<CaptureNode> list = GetPages();
-    return (CaptureNode)RemoveChild(list[idx]);
+    return list[idx];
   }
 
   public void SetPageText(int index, string ht)
