@@ -57,7 +57,7 @@ internal sealed class AttributeParser
 
     /// <summary>
     /// Applies each function in order onto the matrix passed in, so callers should pass an identity
-    /// or existing matrix. A later "matrix(...)" replaces all earlier steps. An empty or blank
+    /// or existing matrix. A later "matrix(...)" is composed with the earlier steps. An empty or blank
     /// string returns true with mtx unchanged.
     /// </summary>
     public static bool TryParseTransform(string strTransform, ref Matrix mtx)
@@ -132,7 +132,7 @@ internal sealed class AttributeParser
                 {
                     return false;
                 }
-                mtx = new Matrix(args[0], args[1], args[2], args[3], args[4], args[5]);
+                mtx.Multiply(new Matrix(args[0], args[1], args[2], args[3], args[4], args[5]));
             }
             else if (builder.ToString() == "translate")
             {

@@ -123,12 +123,11 @@ sealed class AttributeParser2 : Object
 
             if (transformCommand == "matrix")
             {
-                // matrix builds a new object, so any commands before it in the same string are
-                // dropped.
+                // matrix is composed with any commands before it in the same string.
                 if (paramCount != 6)
                     return false;
-                attr = new Matrix(transformParams[0], transformParams[1], transformParams[2],
-                    transformParams[3], transformParams[4], transformParams[5]);
+                attr.Multiply(new Matrix(transformParams[0], transformParams[1], transformParams[2],
+                    transformParams[3], transformParams[4], transformParams[5]));
             }
             else if (transformCommand == "translate")
             {

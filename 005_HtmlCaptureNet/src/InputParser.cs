@@ -133,9 +133,8 @@ internal sealed class InputParser
 			if (cmd.ToString () == StringTable.ResolveString (-1508994708)) {
 				if (argsCount != 6)
 					return false;
-				// This command replaces parsed_val outright, dropping every transform built so far
-				// in the string.
-				parsed_val = new Matrix (args [0], args [1], args [2], args [3], args [4], args [5]);
+				// This command is composed with every transform built so far in the string.
+				parsed_val.Multiply (new Matrix (args [0], args [1], args [2], args [3], args [4], args [5]));
 			} else if (cmd.ToString () == StringTable.ResolveString (-1508994797)) {
 				if (argsCount == 1) {
 					// With one argument the second is 0, so "(5)" moves by 5 and 0.

@@ -175,10 +175,9 @@ internal sealed class Parsers
                     return false;
                 }
 
-                // matrix() replaces the whole matrix, discarding any commands applied before it in
-                // the same string. Every other command modifies the existing matrix, so a non-null
-                // matrix must be passed in.
-                matrix = new Matrix(arguments[0], arguments[1], arguments[2], arguments[3], arguments[4], arguments[5]);
+                // matrix() is composed with any commands applied before it in the same string. Every
+                // command modifies the existing matrix, so a non-null matrix must be passed in.
+                matrix.Multiply(new Matrix(arguments[0], arguments[1], arguments[2], arguments[3], arguments[4], arguments[5]));
             }
             else if (sb.ToString() == "translate")
             {

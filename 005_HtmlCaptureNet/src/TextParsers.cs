@@ -139,12 +139,11 @@ internal sealed class TextParsers
             //goto next transform...after the parenthesis
             i = parenEnd + 1;
             string typeString = type.ToString();
-            // "matrix" replaces the whole matrix, so any transforms before it in the same list are
-            // discarded.
+            // "matrix" is composed with the transforms before it in the same list, like the others.
             if (typeString == "matrix")
             {
                 if (floatAt != 6) return false; //Matrix form is defined as a 6 float 2d transformation matrix
-                matrix = new Matrix(values[0], values[1], values[2], values[3], values[4], values[5]);
+                matrix.Multiply(new Matrix(values[0], values[1], values[2], values[3], values[4], values[5]));
             }
             else if (typeString == "translate")
             {

@@ -122,9 +122,8 @@ internal sealed class ValueParser
           return false;
         }
 
-        // This form replaces the matrix, dropping any transforms applied before it in the same
-        // string.
-        matrix = new System.Drawing.Drawing2D.Matrix(values[0], values[1], values[2], values[3], values[4], values[5]);
+        // This form is composed with any transforms applied before it in the same string.
+        matrix.Multiply(new System.Drawing.Drawing2D.Matrix(values[0], values[1], values[2], values[3], values[4], values[5]));
       }
       else if (name.ToString() == StringTable.ResolveString(-1508994797))
       {

@@ -69,6 +69,14 @@ public class SceneTests
     }
 
     [Fact]
+    public void AMatrixAfterATranslateIsComposedWithIt()
+    {
+        Matrix matrix = new Matrix();
+        Assert.True(TextParsers.TryParseTransform("translate(10 0) matrix(2 0 0 2 0 0)", ref matrix));
+        Assert.Equal(new[] { 2f, 0f, 0f, 2f, 10f, 0f }, matrix.Elements);
+    }
+
+    [Fact]
     public void ChildrenFollowTheirParentAndItemsTheirTransformAttribute()
     {
         Syteren.HtmlCaptureNet.SceneView scene = new Syteren.HtmlCaptureNet.SceneView();
