@@ -885,9 +885,9 @@ Public Class UCExplorerBrowser
                 System.IO.Directory.CreateDirectory(fileNameWebCreator)
             End If
 
-                ' Select it
-                PopulateAndSelectPath(fileNameWebCreator)
-                Return
+            ' Select it
+            PopulateAndSelectPath(fileNameWebCreator)
+            Return
         End If
 
         If System.IO.Directory.Exists("C:\") Then
