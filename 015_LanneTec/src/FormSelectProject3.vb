@@ -130,8 +130,9 @@ Public Class FormSelectProject3
     End Function
 
     Private Sub TextBoxFolder_TextChanged() Handles TextBoxFolder.TextChanged
-        ' DirectoryInfo rejects an empty path, so clearing the box keeps the current name.
-        If TextBoxFolder.Text <> "" Then
+        ' DirectoryInfo rejects an empty path, so clearing the box keeps the current name. A folder
+        ' typed that does not exist yet is made with the project, not at each keystroke.
+        If TextBoxFolder.Text <> "" AndAlso System.IO.Directory.Exists(TextBoxFolder.Text) Then
             SetDefaultProjectName()
         End If
 
@@ -194,6 +195,11 @@ Public Class FormSelectProject3
         tempDirInfo = dirInfo
 
         Do While tempDirInfo IsNot Nothing
+            ' A typed folder that does not exist yet holds no project; its parents are checked.
+            If Not tempDirInfo.Exists Then
+                tempDirInfo = tempDirInfo.Parent
+                Continue Do
+            End If
             Dim lwcfileinfo As System.IO.FileInfo() = tempDirInfo.GetFiles("*.LWC")
 
             If lwcfileinfo Is Nothing Then Exit Sub

@@ -74,6 +74,11 @@ Public Class FormSelectProjectMC
         ' folder or any ancestor already holds a .LWC or .LMC file. Projects are never nested
         ' inside another project.
         Do While Not di Is Nothing
+            ' A typed folder that does not exist yet holds no project; its parents are checked.
+            If Not di.Exists Then
+                di = di.Parent
+                Continue Do
+            End If
             fi = di.GetFiles("*.LWC")
             If fi Is Nothing Then Exit Sub
 
@@ -331,7 +336,8 @@ Public Class FormSelectProjectMC
     End Sub
 
     Private Sub TextBoxFolder_TextChanged() Handles TextBoxFolder.TextChanged
-        If TextBoxFolder.Text <> "" Then
+        ' A folder typed that does not exist yet is made with the project, not at each keystroke.
+        If TextBoxFolder.Text <> "" AndAlso System.IO.Directory.Exists(TextBoxFolder.Text) Then
             SetDefaultProjectName()
         End If
 
@@ -451,6 +457,8 @@ Public Class FormSelectProjectMC
             ' The stored directory ends with a separator, which is cut here. "C:\Sites\" becomes
             ' "C:\Sites".
             TextBoxFolder.Text = Mid(d, 1, d.Length - 1)
+            ' The stored folder is made here if it is missing, as typing no longer makes one.
+            SetDefaultProjectName()
 
             Me.Cursor = Cursors.WaitCursor
 

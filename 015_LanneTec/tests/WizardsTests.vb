@@ -34,6 +34,14 @@ Public Class WizardsTests
         End Try
     End Function
 
+    ''' <summary>Types the subfolder "sites" after the folder box's path, one key at a time.</summary>
+    Private Shared Sub TypeNewFolder(ByVal box As TextBox)
+        Dim typed = box.Text & Path.DirectorySeparatorChar & "sites"
+        For n = box.Text.Length + 1 To typed.Length
+            box.Text = typed.Substring(0, n)
+        Next
+    End Sub
+
     Private Shared Sub PumpUntil(ByVal done As Func(Of Boolean))
         Dim deadline = DateTime.Now.AddSeconds(20)
         While Not done() AndAlso DateTime.Now < deadline
@@ -139,14 +147,17 @@ Public Class WizardsTests
     <Fact>
     Public Sub NewEmptyProjectCreatesTheProjectFileAndItsPages()
         Using form As New FormSelectProject3(m_kernel)
+            ' A new folder typed key by key is made with the project, not at each key.
+            TypeNewFolder(Find(Of TextBox)(form, "TextBoxFolder"))
             Raise(form, "empty_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             Assert.Equal(DialogResult.OK, form.DialogResult)
             Dim project = form.GetProjectFilename()
-            Assert.Equal(Path.Combine(m_dir, "projects", "Project1", "Project1.lwc"), project.Replace("\", Path.DirectorySeparatorChar).Replace(Path.DirectorySeparatorChar & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar))
+            Assert.Equal(Path.Combine(m_dir, "projects", "sites", "Project1", "Project1.lwc"), project.Replace("\", Path.DirectorySeparatorChar).Replace(Path.DirectorySeparatorChar & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar))
+            Assert.False(Directory.Exists(Path.Combine(m_dir, "projects", "si")))
             Dim lines = IO.File.ReadAllLines(project)
             Assert.Equal(".\index.pag", lines(1))
             Assert.Contains("default.lml", lines)
-            Assert.True(IO.File.Exists(Path.Combine(m_dir, "projects", "Project1", "home.pag")))
+            Assert.True(IO.File.Exists(Path.Combine(m_dir, "projects", "sites", "Project1", "home.pag")))
             Assert.False(form.GetOnlyCopiedProject())
         End Using
     End Sub
@@ -185,10 +196,12 @@ Public Class WizardsTests
             Raise(form, "FormSelectProjectMC_Activated", EventArgs.Empty)
             Dim uc = Find(Of UCCreatePageMC)(form, "UCCreatePageMC")
             Find(Of ListView)(uc, "ListViewStyleV1").Items(1).Selected = True
+            TypeNewFolder(Find(Of TextBox)(form, "TextBoxFolder"))
             Raise(uc, "ButFinish_Click", EventArgs.Empty)
             Assert.Equal(DialogResult.OK, form.DialogResult)
+            Assert.False(Directory.Exists(Path.Combine(m_dir, "projects", "si")))
             Dim lines = IO.File.ReadAllLines(form.GetProjectFilename())
-            Assert.EndsWith("Project1.lmc", form.GetProjectFilename())
+            Assert.EndsWith("sites/Project1/Project1.lmc", form.GetProjectFilename().Replace("\", "/"))
             Assert.Equal(".\index.pag", lines(1))
             Assert.Contains("mc-simple.lml", lines)
         End Using
