@@ -351,6 +351,11 @@ Public Class LMTabAction
         Dim ListTabActions() As LMTabAction.EventObjectAction
         Dim eventname As String
 
+        ' Uses the current object name in case it was renamed after Init, as OK does.
+        If m_ObjectName <> m_object.objectname Then
+            RenameObjectNameInTab(m_object.objectname)
+            m_ObjectName = m_object.objectname
+        End If
         ' The script is snapshotted before the event functions are rewritten, so the whole action
         ' edit is one undo step.
         m_kernel.UndoPropertyMarkBegin(False)

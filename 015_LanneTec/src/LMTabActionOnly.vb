@@ -290,6 +290,12 @@ Public Class LMTabActionOnly
 
     Public Sub ActionsChange()
 
+        ' The functions are written under the current object name, as OK does.
+        If (m_ObjectName <> m_object.objectname) Then
+            RenameObjectNameInTab(m_object.objectname)
+            m_ObjectName = m_object.objectname
+        End If
+
         ' The script is pushed and all writes sit between the begin and end marks, so one list
         ' change undoes as a single step.
         m_kernel.UndoPropertyMarkBegin(False)

@@ -63,6 +63,17 @@ Public Class TabsTests
         Find(Of ListBox)(ea, "lbEAActions").SelectedIndex = 1
         Raise(ea, "ButAddAction_Click", EventArgs.Empty)
         Assert.Contains("OnMouseOver : LMLINE2.Hide();", Find(Of ListBox)(again, "lbEventAction").Items.Cast(Of Object).Select(Function(o) o.ToString()))
+
+        ' Renamed and shown again, the tab writes a changed action under the new name before OK.
+        m_line1.objectname = "Rule"
+        again.ActivateForm()
+        For i = 0 To elements.Items.Count - 1
+            elements.SetItemChecked(i, elements.GetNameItem(i) = "LMLINE2")
+        Next
+        Find(Of ComboBox)(ea, "cbEAEvents").SelectedIndex = 1
+        Find(Of ListBox)(ea, "lbEAActions").SelectedIndex = 0
+        Raise(ea, "ButAddAction_Click", EventArgs.Empty)
+        Assert.Contains("function Rule_OnMouseOver()", m_kernel.LMScript)
     End Sub
 
     <Fact>
