@@ -108,15 +108,15 @@ Public Class UCExplorerBrowser
     
 #Region "Imports and constants"
     Private Declare Function ScreenToClient Lib "user32.dll" (ByVal hwnd As Integer, ByRef lpPoint As POINTAPI) As Integer
-    Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As Integer) As Integer
-    Private Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As Integer)
+    Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByRef pidl As IntPtr) As Integer
+    Private Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As IntPtr)
 
     <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
     Public Shared Function SHGetFileInfo(ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
     End Function
 
     <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
-    Public Shared Function SHGetFileInfo(ByVal pidl As Integer, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+    Public Shared Function SHGetFileInfo(ByVal pidl As IntPtr, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
     End Function
 
     Private Const SHGFI_ICON As Integer = &H100
