@@ -286,6 +286,8 @@ namespace LMServicePhotogallery
                 fillCbxPhotogalleries(m_obj.m_photogalleriesItemsFromRespone);
                 fillCbxAlbums();
                 UpdateAlbumsButtonCheckbox();
+                // As after a reply, the user's changes count once the lists are filled.
+                m_instancesListIsReady = true;
             }
             else
             {
@@ -458,9 +460,12 @@ namespace LMServicePhotogallery
             try
             {
                 // A null result means the request failed, and the previous list and selection are
-                // kept.
+                // kept, and with them the user's changes once a list was shown.
                 if (e.Result == null)
+                {
+                    m_instancesListIsReady = m_obj.m_photogalleriesItemsFromRespone != null;
                     return;
+                }
                 // met le résultat de l'interrogation du WS dans la combobox des galeries
                 m_obj.m_photogalleriesItemsFromRespone = e.Result as List<Photogallery>;
                 // The stored gallery may have been renamed or changed on the service; its fields

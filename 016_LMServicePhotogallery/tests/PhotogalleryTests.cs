@@ -228,6 +228,12 @@ namespace LMServicePhotogallery.Tests
                 Assert.False(gallery.CurrentPhotogallery.AlbumsButtonVisible);
                 WaitForPreview(gallery);
                 Assert.Contains(m_server.Requests, r => r.StartsWith("GET /photogallery/en/image/1?") && r.EndsWith("albumsButtonVisible=0"));
+
+                // A tab made anew for a gallery whose list is cached takes the user's choice.
+                CLMManageObject.m_tabelems.Remove(Dll);
+                Find<ComboBox>(ShowTab(gallery), "cbxPhotogalleries").SelectedIndex = 2;
+                WaitForPreview(gallery);
+                Assert.Equal(2, gallery.CurrentPhotogallery.id);
             });
         }
 
@@ -259,6 +265,16 @@ namespace LMServicePhotogallery.Tests
                 Find<ComboBox>(tab, "cbxPhotogalleries").SelectedIndex = 1;
                 Find<ComboBox>(tab, "cbxAlbums").SelectedIndex = 2;
                 Assert.Equal(m_server.Address + "/photogallery/en/edit/1/album/13?access_token=" + gallery.WebService.getAccessToken() + "&locale=en", gallery.getInstancesEditURL());
+
+                // The manager closes signed out: the reload fails, and the lists still take the user's choice.
+                WaitForPreview(gallery);
+                gallery.WebService.RemoveAccessToken();
+                tab.GetType().GetMethod("FormWebServicesBrowser_FormClosed", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tab, new object[] { null, null });
+                PumpUntil(() => !Member<System.ComponentModel.BackgroundWorker>(tab, "bgWorkerGetInstances").IsBusy);
+                Application.DoEvents();
+                Find<ComboBox>(tab, "cbxPhotogalleries").SelectedIndex = 2;
+                WaitForPreview(gallery);
+                Assert.Equal(2, gallery.CurrentPhotogallery.id);
             });
         }
 
