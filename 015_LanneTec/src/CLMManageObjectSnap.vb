@@ -165,12 +165,17 @@ Public Class CLMManageObjectSnap
             ' helper is told to size to the content.
             If AutoHeightCSS() Then height = 1
             Task.Run(Async Function()
-                         If Await CefSharpSnapshotHelper.CaptureSnapshotAsync(urlit, snapDest, m_objectwrp.w, height, AutoHeightCSS()) Then
-                             SnapshotReady(snapDest)
-                         Else
-                             ' Clearing the flag on failure lets the next ReGenerate try again.
+                         Try
+                             If Await CefSharpSnapshotHelper.CaptureSnapshotAsync(urlit, snapDest, m_objectwrp.w, height, AutoHeightCSS()) Then
+                                 SnapshotReady(snapDest)
+                             Else
+                                 ' Clearing the flag on failure lets the next ReGenerate try again.
+                                 m_bitmapBeingCreated = False
+                             End If
+                         Catch ex As Exception
+                             ' A capture or snapshot read that throws is a failure too.
                              m_bitmapBeingCreated = False
-                         End If
+                         End Try
                      End Function)
         End If
     End Sub
