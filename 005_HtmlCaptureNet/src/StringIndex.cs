@@ -449,28 +449,28 @@ using Syteren.HtmlCaptureNet;
 		//--------------------------------------------------------------------------
 		public int GetTimeout()
 		{
-			return settings.GetDelayMilliseconds();
+			return settings.GetTimeoutMilliseconds();
 		} // GetTimeout
 
 
 		//--------------------------------------------------------------------------
 		public void SetTimeout(int id)
 		{
-			settings.SetDelayMilliseconds(id);
+			settings.SetTimeoutMilliseconds(id);
 		} // SetTimeout
 
 
 		//--------------------------------------------------------------------------
 		public int GetDelay()
 		{
-			return settings.GetTimeoutMilliseconds();
+			return settings.GetDelayMilliseconds();
 		} // GetDelay
 
 
 		//--------------------------------------------------------------------------
 		public void SetDelay(int t)
 		{
-			settings.SetTimeoutMilliseconds(t);
+			settings.SetDelayMilliseconds(t);
 		} // SetDelay
 
 
