@@ -638,7 +638,7 @@ namespace Syteren.HtmlCaptureNet.IE
             {
                 progress = (current * 100) / maximum;
             }
-            OnProgress(new IndexEventArgs(progress % 100));
+            OnProgress(new IndexEventArgs(Math.Min(progress, 100)));
         }
 
         void DWebBrowserEvents2.CommandStateChange(long command, bool enable)
