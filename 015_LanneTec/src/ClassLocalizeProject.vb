@@ -58,13 +58,15 @@ Public Class ClassLocalizeProject
             cmd = New OleDbCommand("SELECT * FROM Table1", cn)
             dataReader = cmd.ExecuteReader()
             While dataReader.Read()
-                ' Column 1 holds the English key, and columns 2 to 6 hold the translations in enum
-                ' order; column 0 is not read.
+                ' Column 1 holds the English key, and columns 2 to 7 hold the translations in enum
+                ' order; column 0 is not read. A table without the Vietnamese column 7 leaves its
+                ' list empty.
                 Tab_EN.Add(New Paire(dataReader.GetString(1).Trim(), UTF8Str(dataReader.GetString(2).Trim())))
                 Tab_FR.Add(New Paire(dataReader.GetString(1).Trim(), UTF8Str(dataReader.GetString(3).Trim())))
                 Tab_ES.Add(New Paire(dataReader.GetString(1).Trim(), UTF8Str(dataReader.GetString(4).Trim())))
                 Tab_DE.Add(New Paire(dataReader.GetString(1).Trim(), UTF8Str(dataReader.GetString(5).Trim())))
                 Tab_NL.Add(New Paire(dataReader.GetString(1).Trim(), UTF8Str(dataReader.GetString(6).Trim())))
+                If dataReader.FieldCount > 7 Then Tab_VIET.Add(New Paire(dataReader.GetString(1).Trim(), UTF8Str(dataReader.GetString(7).Trim())))
             End While
             dataReader.Close()
             cn.Close()
