@@ -148,6 +148,8 @@ Public Class FormChooseFont
             SlashAsIParsedIt = True
             strFontFace = strFontFace.Substring(1, strFontFace.Length - 2)
         End If
+        ' A face not installed here is listed too, so the list shows it and OK keeps it.
+        If strFontFace <> "" AndAlso cboFontFace.FindStringExact(strFontFace) < 0 Then cboFontFace.Items.Add(strFontFace)
         cboFontFace.Text = strFontFace
 
         Dim PixelsPerInch As Integer
@@ -244,6 +246,8 @@ Public Class FormChooseFont
             SlashAsIParsedIt = True
             strFontFace = strFontFace.Substring(1, strFontFace.Length - 2)
         End If
+        ' A face not installed here is listed too, so the list shows it and OK keeps it.
+        If strFontFace <> "" AndAlso cboFontFace.FindStringExact(strFontFace) < 0 Then cboFontFace.Items.Add(strFontFace)
         cboFontFace.Text = strFontFace
 
         Dim PixelsPerInch As Integer

@@ -97,6 +97,7 @@ Public Class ControlsTests
     <Fact>
     Public Sub ChooseFontHandsTheDialogsFontBackToTheCaller()
         Dim font As String = "-16,0,0,0,400,0,0,0,0,3,2,0,34,0,0,0,Arial"
+        Dim missing As String = "-16,0,0,0,400,0,0,0,0,3,2,0,34,NoSuch~Face"
         Dim helpers As New VBHelpers()
         Using owner As New Form(), timer As New Timer With {.Interval = 100}
             owner.Show()
@@ -109,13 +110,17 @@ Public Class ControlsTests
                                    End Sub
             timer.Start()
             Assert.True(helpers.ChooseFont(m_kernel, font))
+            ' A face this machine lacks is kept, in the dialog with the colour and in the one without.
+            Assert.True(helpers.ChooseFontNoColor(m_kernel, missing))
         End Using
         Dim dpi As Integer
         Using g = Graphics.FromHwnd(IntPtr.Zero)
             dpi = CInt(g.DpiY)
         End Using
-        ' The face is what the machine's font list holds; height, weight and the black colour follow it.
+        ' Height, weight and the black colour follow the dialog; the face stays.
         Assert.StartsWith(CInt(-24 * dpi / 72) & ",0,0,0,700,0,0,0,0,3,2,0,34,0,0,0,", font)
+        Assert.EndsWith(",Arial", font)
+        Assert.EndsWith(",NoSuch~Face", missing)
     End Sub
 
     <Fact>
