@@ -220,8 +220,8 @@ Partial Public Class LM2CheckedListBox
 
     Public Function GetCheckedItems1Count() As Integer
         Dim z
-        ' Call only after at least one Add; after ItemsClear the array is Nothing and UBound
-        ' fails.
+        ' After ItemsClear, or before any Add, the array is Nothing and the count is 0.
+        If m_checks1 Is Nothing Then Exit Function
         For z = 0 To UBound(m_checks1)
             If m_checks1(z) = 1 Then
                 GetCheckedItems1Count = GetCheckedItems1Count + 1
@@ -231,6 +231,7 @@ Partial Public Class LM2CheckedListBox
 
     Public Function GetCheckedItems2Count() As Integer
         Dim z
+        If m_checks2 Is Nothing Then Exit Function
         For z = 0 To UBound(m_checks2)
             If m_checks2(z) = 1 Then
                 GetCheckedItems2Count = GetCheckedItems2Count + 1
