@@ -258,9 +258,10 @@ namespace LMYoutube
 		{ 
             string script = "";
 
-            // The video id is the text after the first "v=" in the address. An address without
-            // "v=" leaves the id undefined.
+            // The video id is the text after the first "v=" in the address, up to a further
+            // parameter's "&". An address without "v=" leaves the id undefined.
             script += "var video_id_" + ObjectName + " = '" + encodeJsString(m_content["src"].ToString()) + "'.split('v=')[1];";
+            script += "if (video_id_" + ObjectName + ") video_id_" + ObjectName + " = video_id_" + ObjectName + ".split('&')[0];";
             // The array is a page global shared by every video element. Only the first element to
             // run injects the API script and creates the array. Later elements just add their own
             // entry.

@@ -172,6 +172,8 @@ namespace LMYoutube.Tests
             Assert.Contains(".youtube-player{ width:100%; height:100%; }", html);
             Assert.Contains("<div id='LMYoutube1'><div id='LMYoutube1_youtube_iframe' class='youtube-player'></div></div>", html);
             Assert.Contains("var video_id_LMYoutube1 = 'https://www.youtube.com/watch?v=M7lc1UVf-VE'.split('v=')[1];", html);
+            // Further parameters after the id are cut at their "&".
+            Assert.Contains("var video_id_LMYoutube1 = 'https://www.youtube.com/watch?v=M7lc1UVf-VE'.split('v=')[1];if (video_id_LMYoutube1) video_id_LMYoutube1 = video_id_LMYoutube1.split('&')[0];", html);
             Assert.Contains("new YT.Player('LMYoutube1_youtube_iframe', {videoId: video_id_LMYoutube1, playerVars: {autoplay: true, loop: 1, playlist:video_id_LMYoutube1, start: 10, end: 20, theme: 'light', rel:0}});", html);
         }
 
