@@ -213,7 +213,7 @@ Public Class UCPageSelection
         If ListView.SelectedIndices.Count = 1 Then
             ' The selection is reported only when exactly one item is selected; clearing the
             ' selection raises nothing.
-            Dim lvi As ListViewItem = ListView.FocusedItem
+            Dim lvi As ListViewItem = ListView.SelectedItems(0)
             If Not lvi Is Nothing Then
                 m_pagename = CStr(lvi.Tag)
                 RaiseEvent SelectionChanged()

@@ -79,6 +79,17 @@ Public Class ChoosersTests
             Assert.Equal(".\Pages\", folders.SelectedItem)
             Assert.Equal(newPage, form.PageName)
             Assert.Equal(2, New CLMKernel().GetTempKernel(newPage).Objects.Count)
+
+            ' A page chosen by name is the one kept, wherever the list's focus stands.
+            File.Copy(newPage, m_dir & "Pages\other.pag")
+            folders.SelectedIndex = 0
+            folders.SelectedItem = ".\Pages\"
+            Dim list = Find(Of ListView)(form, "ListView")
+            form.Show()
+            Dim pages = list.Items.Cast(Of ListViewItem)().Select(Function(i) CStr(i.Tag)).ToArray()
+            list.FocusedItem = list.Items(0)
+            form.PageName = pages(1)
+            Assert.Equal(pages(1), form.PageName)
         End Using
     End Sub
 
