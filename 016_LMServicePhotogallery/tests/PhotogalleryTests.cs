@@ -106,9 +106,15 @@ namespace LMServicePhotogallery.Tests
             var page = new TabPage();
             gallery.ShowTabElement(page);
             var tab = (TabServicePhotogallery)page.Controls[0];
+            WaitForList(tab);
+            return tab;
+        }
+
+        /// <summary>Waits until the tab's request for the list of galleries has come back (or failed).</summary>
+        private static void WaitForList(TabServicePhotogallery tab)
+        {
             PumpUntil(() => !Member<System.ComponentModel.BackgroundWorker>(tab, "bgWorkerGetInstances").IsBusy);
             Application.DoEvents();
-            return tab;
         }
 
         private static void WaitForPreview(OBJServicePhotogallery gallery) =>
@@ -270,8 +276,7 @@ namespace LMServicePhotogallery.Tests
                 WaitForPreview(gallery);
                 gallery.WebService.RemoveAccessToken();
                 tab.GetType().GetMethod("FormWebServicesBrowser_FormClosed", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tab, new object[] { null, null });
-                PumpUntil(() => !Member<System.ComponentModel.BackgroundWorker>(tab, "bgWorkerGetInstances").IsBusy);
-                Application.DoEvents();
+                WaitForList(tab);
                 Find<ComboBox>(tab, "cbxPhotogalleries").SelectedIndex = 2;
                 WaitForPreview(gallery);
                 Assert.Equal(2, gallery.CurrentPhotogallery.id);
