@@ -63,11 +63,11 @@ internal struct CookieSession
 
         var buffer = new StringBuilder(size);
 
-        // The second call fills a buffer of that size, and the cookie read is written back to the
-        // same URL.
+        // The second call fills a buffer of that size, and the given cookies are then written to
+        // the same URL.
         if (NativeMethods.InternetGetCookie(url, null, buffer, ref size))
         {
-            if (!NativeMethods.InternetSetCookie(url, buffer.ToString(), string.Empty))
+            if (!NativeMethods.InternetSetCookie(url, null, cookies))
                 Marshal.GetLastWin32Error();
         }
     }
