@@ -42,9 +42,9 @@ internal sealed class AttributeParser
             sval = sval.Trim();
             try
             {
-                // Culture-dependent parse. Overflowing or malformed text returns false without
+                // Culture-invariant parse. Overflowing or malformed text returns false without
                 // changing fVal.
-                fVal = float.Parse(sval);
+                fVal = float.Parse(sval, System.Globalization.CultureInfo.InvariantCulture);
             }
             catch
             {
@@ -117,7 +117,7 @@ internal sealed class AttributeParser
                     {
                         // More than six numbers overflow the array. The catch then turns that into
                         // false.
-                        args[index++] = float.Parse(str2);
+                        args[index++] = float.Parse(str2, System.Globalization.CultureInfo.InvariantCulture);
                     }
                 }
             }
@@ -252,11 +252,11 @@ internal sealed class AttributeParser
                 {
                     if (flag)
                     {
-                        x = float.Parse(str);
+                        x = float.Parse(str, System.Globalization.CultureInfo.InvariantCulture);
                         flag = false;
                         continue;
                     }
-                    y = float.Parse(str);
+                    y = float.Parse(str, System.Globalization.CultureInfo.InvariantCulture);
                     if (!flag2)
                     {
                         // Every segment after the first starts at the previous point.

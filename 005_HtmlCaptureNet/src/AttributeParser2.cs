@@ -43,9 +43,9 @@ sealed class AttributeParser2 : Object
 
         try
         {
-            // float.Parse follows the current thread culture, so the accepted decimal separator
-            // depends on it. On failure attr keeps its old value.
-            attr = float.Parse(floatAttr);
+            // The decimal separator is always the dot, whatever the thread culture. On failure
+            // attr keeps its old value.
+            attr = float.Parse(floatAttr, System.Globalization.CultureInfo.InvariantCulture);
         }
         catch
         {
@@ -111,7 +111,7 @@ sealed class AttributeParser2 : Object
                     // Runs of separators yield empty strings, so "1,,2" and "1 , 2" both give two
                     // numbers.
                     if (param != String.Empty)
-                        transformParams[paramCount++] = float.Parse(param);
+                        transformParams[paramCount++] = float.Parse(param, System.Globalization.CultureInfo.InvariantCulture);
                 }
             }
             catch // Not a number error received.
@@ -217,12 +217,12 @@ sealed class AttributeParser2 : Object
                 {
                     if (hasX)
                     {
-                        x = float.Parse(param);
+                        x = float.Parse(param, System.Globalization.CultureInfo.InvariantCulture);
                         hasX = false;
                     }
                     else
                     {
-                        y = float.Parse(param);
+                        y = float.Parse(param, System.Globalization.CultureInfo.InvariantCulture);
 
                         if (!firstDot)
                             attr.AddLine(start_x, start_y, x, y);

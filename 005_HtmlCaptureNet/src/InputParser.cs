@@ -61,9 +61,8 @@ internal sealed class InputParser
 			return false;
 		val = val.Trim ();
 		try {
-			// Single.Parse uses the current culture, so the decimal separator the input needs
-			// depends on the thread culture.
-			parsed_val = Single.Parse (val);
+			// The decimal separator is always the dot, whatever the thread culture.
+			parsed_val = Single.Parse (val, System.Globalization.CultureInfo.InvariantCulture);
 		} catch {
 			return false;
 		}
@@ -123,7 +122,7 @@ internal sealed class InputParser
 						continue;
 					// More than six arguments overflow args, and the exception makes the whole
 					// parse return false.
-					args [argsCount++] = Single.Parse (a);
+					args [argsCount++] = Single.Parse (a, System.Globalization.CultureInfo.InvariantCulture);
 				}
 			} catch {
 				return false;
@@ -218,10 +217,10 @@ internal sealed class InputParser
 				// A non-numeric token throws inside the try and the parse returns false; the timer
 				// started above is then never stopped.
 				if (pointToggle) {
-					x = Single.Parse (a);
+					x = Single.Parse (a, System.Globalization.CultureInfo.InvariantCulture);
 					pointToggle = false;
 				} else {
-					y = Single.Parse (a);
+					y = Single.Parse (a, System.Globalization.CultureInfo.InvariantCulture);
 					// The first point only sets the start; each later point adds a segment from
 					// the previous one, so three points give two lines.
 					if (!prev0) {

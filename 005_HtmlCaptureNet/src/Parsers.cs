@@ -67,9 +67,9 @@ internal sealed class Parsers
 
         try
         {
-            // float.Parse uses the current culture, so the decimal separator depends on the
-            // machine's settings. On failure, number keeps its previous value.
-            number = float.Parse(str);
+            // The decimal separator is always the dot, whatever the machine's settings. On
+            // failure, number keeps its previous value.
+            number = float.Parse(str, CultureInfo.InvariantCulture);
         }
         catch
         {

@@ -36,8 +36,8 @@ internal struct RectangleValue
 					if (i != string.Empty)
 					{
 						// A fifth value overflows the array and, like a bad number, is caught and
-						// returns false. float.Parse uses the current culture.
-						arr[count++] = float.Parse(i);
+						// returns false. The decimal separator is always the dot.
+						arr[count++] = float.Parse(i, System.Globalization.CultureInfo.InvariantCulture);
 					}
 				}
 			}

@@ -863,9 +863,9 @@ internal sealed class NumberLexer
 		number = text.Substring(start, position - start);
 		try
 		{
-			// float.Parse follows the current culture. On failure, value keeps the previous number
+			// The decimal separator is always the dot. On failure, value keeps the previous number
 			// and false is returned.
-			value = float.Parse(number);
+			value = float.Parse(number, System.Globalization.CultureInfo.InvariantCulture);
 		}
 		catch
 		{

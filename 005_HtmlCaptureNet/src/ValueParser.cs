@@ -32,7 +32,7 @@ internal sealed class ValueParser
       text = text.Trim();
       try
       {
-        result = float.Parse(text);
+        result = float.Parse(text, System.Globalization.CultureInfo.InvariantCulture);
       }
       catch
       {
