@@ -198,21 +198,21 @@ Public Class CManagejQuery
                     iEnd = strsubset.IndexOf(";", idx)
                     lenP = "text-shadow:".Length
                     textshadowvalue = strsubset.Substring(idx + lenP, iEnd - idx - lenP)
-                    ' Values are read from tokens 0, 2, 4 and 6 of a single-space split, so the
-                    ' stored text must place X, Y, blur and colour at those even positions.
-                    strtab = textshadowvalue.Split(" "c)
+                    ' X, Y, blur and colour are tokens 0 to 3 of a split on spaces; the empty
+                    ' pieces of a space after the colon or of repeated spaces are dropped.
+                    strtab = textshadowvalue.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
                     ' CInt fails on anything left after removing "px", such as "em". The Catch
                     ' then reports it and keeps the earlier values.
                     strtab(0) = strtab(0).Replace("px", "")
+                    strtab(1) = strtab(1).Replace("px", "")
                     strtab(2) = strtab(2).Replace("px", "")
-                    strtab(4) = strtab(4).Replace("px", "")
 
                     textshadowX = CInt(strtab(0))
-                    textshadowY = CInt(strtab(2))
-                    textshadowBlur = CInt(strtab(4))
+                    textshadowY = CInt(strtab(1))
+                    textshadowBlur = CInt(strtab(2))
 
-                    Call GetColor(strtab(6).Substring(1, 6), R, G, B)
+                    Call GetColor(strtab(3).Substring(1, 6), R, G, B)
                     textshadowColor = Color.FromArgb(255, R, G, B)
                 End If
             End If
