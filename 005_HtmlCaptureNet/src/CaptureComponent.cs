@@ -431,6 +431,13 @@ class CaptureComponent : TransformableItem, IDisposable, IBrowser, DWebBrowserEv
 		// engine holding a reference to this object.
 		cp.Unadvise(eventCookie);
 
+		((object)webBrowser as IOleObject).SetClientSite(null);
+		if (keyboardHook != null)
+		{
+			keyboardHook.Uninstall();
+			keyboardHook = null;
+		}
+
 		webBrowser = null;
 		bInitialized = false;
 	}

@@ -479,6 +479,12 @@ internal class ElementBase : Element2, System.IDisposable, IBrowser, Syteren.Htm
         }
         Marshal.ReleaseComObject(webBrowser);
 
+        if (keyboardHook != null)
+        {
+            keyboardHook.Uninstall();
+            keyboardHook = null;
+        }
+
         webBrowser = null;
         initialized = false;
     }

@@ -343,6 +343,12 @@ internal class ElementLoader : TransformableElement, IDisposable, IBrowser, DWeb
         IOleObject oleObject = this.webBrowser as IOleObject;
         oleObject.SetClientSite(null);
 
+        if (this.keyboardHook != null)
+        {
+            this.keyboardHook.Uninstall();
+            this.keyboardHook = null;
+        }
+
         this.webBrowser = null;
         // After this, ApplySettings can run again on the same instance and create a new browser.
         this.initialized = false;

@@ -364,6 +364,13 @@ internal class HtmlCaptureBrowser : VisualElement, IDisposable, IBrowser, DWebBr
         // Disconnect from the connection point, using the connection.
         connectionPoint.Unadvise(cookie);
 
+        (browser as IOleObject).SetClientSite(null);
+        if (keyboardHook != null)
+        {
+            keyboardHook.Uninstall();
+            keyboardHook = null;
+        }
+
         // Reset controls.
         browser = null;
 

@@ -345,6 +345,12 @@ internal class HtmlCaptureBrowser2 : CanvasItem, IDisposable, IBrowser, DWebBrow
         // The connection point is looked up again from the browser, because only the cookie was
         // kept from Advise.
         connectionPoint.Unadvise(this.connectionCookie);
+        (this.browser as IOleObject).SetClientSite(null);
+        if (this.keyboardHook != null)
+        {
+            this.keyboardHook.Uninstall();
+            this.keyboardHook = null;
+        }
         this.browser = null;
         this.initialized = false;
     }
