@@ -126,13 +126,13 @@ internal sealed class CaptureSettings
 	/// <param name="headers">リクエストに追加するヘッダー</param>
 	public void SetHeaders(string headers)
 	{
-		// Adds the suffix only when it is missing, so passing a folder that already ends with it
-		// does not double it. A null or empty folder is left as it is.
+		// Adds the suffix only when it is missing, so passing headers that already end with it
+		// does not double it. Null or empty headers are left as they are.
 		if(!String.IsNullOrEmpty(headers) && !headers.EndsWith(StringTable.ResolveString(-1508986333)))
 		{
 			headers += StringTable.ResolveString(-1508986333);
 		}
-		// Only the logged text has the suffix replaced. The stored folder keeps it.
+		// Only the logged text has the suffix replaced. The stored headers keep it.
 		TraceLogger.LogInfo(StringTable.ResolveString(-1508986326), new object[] { headers == null ? null : headers.Replace(StringTable.ResolveString(-1508986333), StringTable.ResolveString(-1508985906)) });
 		mHeaders = headers;
 	}

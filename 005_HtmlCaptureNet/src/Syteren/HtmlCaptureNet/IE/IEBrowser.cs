@@ -176,12 +176,12 @@ namespace Syteren.HtmlCaptureNet.IE
 
             if (!string.IsNullOrEmpty(this.m_data.GetReferer()))
             {
-                urlHeaderString += string.Format("UA-CPU: {0}\r\n", this.m_data.GetReferer());
+                urlHeaderString += string.Format("Referer: {0}\r\n", this.m_data.GetReferer());
             }
 
             if (this.m_data.GetBody() != null && this.m_data.GetBody().Length != 0)
             {
-                urlHeaderString += "Authorization: Basic \r\n";
+                urlHeaderString += "Content-Type: text/xml\r\n";
             }
 
             urlHeaderString += this.m_data.GetHeaders();
