@@ -441,9 +441,9 @@ Public Class OBJSimpleForm
             Case TechnologyDataform
                 text += "<form technology='dataform' method='post' id='" & ObjectName & "_form' name='" & ObjectName & "_form' class='action-on-element-container' enctype='multipart/form-data' action='https://webservices.formmail.example/send-form/dataform' onsubmit=""FireEvent('" & ObjectName & "_form','_OnSubmit')"" onreset=""FireEvent('" & ObjectName & "_form','_OnReset')"">" & vbLf
             Case TechnologyEmail
-                text += "<form technology='email' method='post' id='" & ObjectName & "_form' name='" & ObjectName & "_form' enctype='text/plain' action='" & m_content("config")("action").ToString & "' onsubmit=""FireEvent('" & ObjectName & "_form','_OnSubmit')"" onreset=""FireEvent('" & ObjectName & "_form','_OnReset')"">" & vbLf
+                text += "<form technology='email' method='post' id='" & ObjectName & "_form' name='" & ObjectName & "_form' enctype='text/plain' action='" & EscapeHtml(m_content("config")("action").ToString) & "' onsubmit=""FireEvent('" & ObjectName & "_form','_OnSubmit')"" onreset=""FireEvent('" & ObjectName & "_form','_OnReset')"">" & vbLf
             Case TechnologyUrl
-                text += "<form technology='url' method='post' id='" & ObjectName & "_form' name='" & ObjectName & "_form' enctype='multipart/form-data' action='" & m_content("config")("action").ToString & "' onsubmit=""FireEvent('" & ObjectName & "_form','_OnSubmit')"" onreset=""FireEvent('" & ObjectName & "_form','_OnReset')"">" & vbLf
+                text += "<form technology='url' method='post' id='" & ObjectName & "_form' name='" & ObjectName & "_form' enctype='multipart/form-data' action='" & EscapeHtml(m_content("config")("action").ToString) & "' onsubmit=""FireEvent('" & ObjectName & "_form','_OnSubmit')"" onreset=""FireEvent('" & ObjectName & "_form','_OnReset')"">" & vbLf
             Case TechnologyJS
                 text += "<form jscode='" & EscapeHtml(m_content("config")("action").ToString) & "' technology='js' method=post id='" & ObjectName & "_form' name='_form" & ObjectName & "' enctype='multipart/form-data' action='" & EscapeHtml(m_content("config")("action").ToString) & "' onsubmit=""FireEvent('" & ObjectName & "_form','_OnSubmit')"" onreset=""FireEvent('" & ObjectName & "_form','_OnReset')"">" & vbLf
         End Select
@@ -453,9 +453,9 @@ Public Class OBJSimpleForm
             text += "<input type='hidden' name='lmcheck' value='0' />" & vbLf
             text += "<input type='hidden' name='lmserialwc' value='' />" & vbLf
             text += "<input type='hidden' name='lmto' value='' />" & vbLf
-            text += "<input type='hidden' name='lmfrom' value='" & m_content("config")("from").ToString & "' />" & vbLf
-            text += "<input type='hidden' name='lmsubject' value='" & m_content("config")("subject").ToString & "' />" & vbLf
-            text += "<input type='hidden' name='lmadr' value='" & m_content("config")("redirectTo").ToString & "' />" & vbLf
+            text += "<input type='hidden' name='lmfrom' value='" & EscapeHtml(m_content("config")("from").ToString) & "' />" & vbLf
+            text += "<input type='hidden' name='lmsubject' value='" & EscapeHtml(m_content("config")("subject").ToString) & "' />" & vbLf
+            text += "<input type='hidden' name='lmadr' value='" & EscapeHtml(m_content("config")("redirectTo").ToString) & "' />" & vbLf
             text += "<input type='hidden' name='lmserial' value='' />" & vbLf
             text += "<input type='hidden' name='lmactivationkey' value='' />" & vbLf
             text += "<input type='hidden' name='lmserialemail' value='' />" & vbLf

@@ -271,12 +271,12 @@ Public Class SimpleFormTests
         dialog.Show()
         Assert.True(Find(Of Panel)(dialog, "PanelDataform").Visible)
         Find(Of TextBox)(dialog, "ToEmail").Text = "me@site.example"
-        Find(Of TextBox)(dialog, "Subject").Text = "Contact"
+        Find(Of TextBox)(dialog, "Subject").Text = "Jo's contact"
         Find(Of TextBox)(dialog, "txtUrl").Text = "thanks.html"
         Find(Of Button)(dialog, "OkButton").PerformClick()
-        Assert.Equal({"dataform", "me@site.example", "Contact", "thanks.html", ""}, {"technologytype", "to", "subject", "redirectTo", "action"}.Select(Function(k) form.m_content("config")(k).ToString()).ToArray())
+        Assert.Equal({"dataform", "me@site.example", "Jo's contact", "thanks.html", ""}, {"technologytype", "to", "subject", "redirectTo", "action"}.Select(Function(k) form.m_content("config")(k).ToString()).ToArray())
         Dim html = File.ReadAllText(m_kernel.ExportPage())
-        Assert.Contains("<input type='hidden' name='lmsubject' value='Contact' />", html)
+        Assert.Contains("<input type='hidden' name='lmsubject' value='Jo&#39;s contact' />", html)
         Assert.Contains("<input type='hidden' name='lmadr' value='thanks.html' />", html)
 
         dialog = New ConfigPopup(m_kernel, form, form.m_objectwrp)
